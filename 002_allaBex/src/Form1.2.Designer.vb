@@ -1,0 +1,59 @@
+Partial Class Form1
+    Inherits DevComponents.DotNetBar.Metro.MetroAppForm
+
+    Friend WithEvents MetroShell1 As DevComponents.DotNetBar.Metro.MetroShell
+    Friend WithEvents MetroTabPanel_Home As DevComponents.DotNetBar.Metro.MetroTabPanel
+    Friend WithEvents MetroTabPanel_View As DevComponents.DotNetBar.Metro.MetroTabPanel
+    Friend WithEvents MetroTabItem_Home As DevComponents.DotNetBar.Metro.MetroTabItem
+    Friend WithEvents MetroTabItem_View As DevComponents.DotNetBar.Metro.MetroTabItem
+    Friend WithEvents ButtonItem_QuickSave As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents StyleManager1 As DevComponents.DotNetBar.StyleManager
+    Friend WithEvents MetroTabPanel_Meeting As DevComponents.DotNetBar.Metro.MetroTabPanel
+    Friend WithEvents MetroTabItem_Admin As DevComponents.DotNetBar.Metro.MetroTabItem
+    Friend WithEvents CircularProgress1 As DevComponents.DotNetBar.Controls.CircularProgress
+    Friend WithEvents ButtonItem_CommentList As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_NewSharePage As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_NewWhitePage As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Layout1 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Layout2 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_FullScreen As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_QuizeWiz2 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_UserList As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX_Group As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_Group As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonItem_OABoard As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_NoRecieve As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_QuizeGraph As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_QuizeWiz As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_httpstatus As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Friend WithEvents TouchKeyboard1 As DevComponents.DotNetBar.Keyboard.TouchKeyboard
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+
+    Friend WithEvents ButtonItem_Pointer As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX_Repeate As System.Windows.Forms.Label
+    Friend WithEvents SwitchButton_Repeate As DevComponents.DotNetBar.Controls.SwitchButton
+    Friend WithEvents Panel_BackColor As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents Panel_LineColor As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents ButtonItem_Stamp_List As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboItem_Stamp1 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem_Stamp2 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem_Stamp3 As DevComponents.Editors.ComboItem
+    Friend WithEvents ButtonItem_Bookmark As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_EditHand As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Paint As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Rectangle As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Delete As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Hand As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Stamp As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Ellipse As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonItem_Line As DevComponents.DotNetBar.ButtonX
+End Class

@@ -1,0 +1,215 @@
+Imports EventSource4Net
+
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports System.Buffer
+Imports DevComponents.DotNetBar
+
+Partial Public Class FormOption
+    Inherits DevComponents.DotNetBar.Metro.MetroForm
+
+    ''' <summary>
+    ''' Read on every Enter of the text fields below, so it must be set before any of them can take
+    ''' focus.
+    ''' </summary>
+    Public frmForm1 As Form1
+
+    ''' <summary>
+    ''' The last text field entered, or Nothing until one is; only TextBoxX_Enter stores into it.
+    ''' </summary>
+    Private select_field As Object
+
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents ColorPickerButton_Line As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_Rect_BackColor As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_Rect_Line As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_StrikeOut As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_UnderLine As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_Ellipse_BackColor As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_Ellipse_Line As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_FreeLine As DevComponents.DotNetBar.ColorPickerButton
+    Friend WithEvents ColorPickerButton_Highlight As DevComponents.DotNetBar.ColorPickerButton
+
+    ''' <summary>
+    ''' The five line and fill handlers differ only in the button, the field and the text of the
+    ''' added entry, so a change to one usually belongs in all five.
+    ''' </summary>
+    Private Sub ColorPickerButton_FreeLine_PopupOpen(sender As Object, e As EventArgs)
+        ' Entry 0 is relabeled from resources each time the list opens, and entries 7 and 9 as
+        ' well once the list holds more than six.
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+
+        ' The no-line entry is created only while the list holds exactly ten entries. Its Click
+        ' reaches ColorPickerButton_FreeLine_ButtonItem_Click through the WithEvents field.
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count = 10) Then
+            ColorPickerButton_FreeLine_ButtonItem = New DevComponents.DotNetBar.ButtonItem()
+            ColorPickerButton_FreeLine_ButtonItem.Text = My.Resources.COLORPICKER_NOLINE
+            ' BeginGroup starts a new group, setting the entry apart from the colour choices above
+            ' it.
+            ColorPickerButton_FreeLine_ButtonItem.BeginGroup = True
+            DirectCast(ColorPickerButton_FreeLine, ButtonX).SubItems.Add(ColorPickerButton_FreeLine_ButtonItem)
+        End If
+
+    End Sub
+
+    Private Sub ColorPickerButton_Rect_Line_PopupOpen(sender As Object, e As EventArgs)
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+
+
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count = 10) Then
+            ColorPickerButton_Rect_Line_ButtonItem = New DevComponents.DotNetBar.ButtonItem()
+            ColorPickerButton_Rect_Line_ButtonItem.Text = My.Resources.COLORPICKER_NOLINE
+            ColorPickerButton_Rect_Line_ButtonItem.BeginGroup = True
+            DirectCast(ColorPickerButton_Rect_Line, ButtonX).SubItems.Add(ColorPickerButton_Rect_Line_ButtonItem)
+        End If
+
+    End Sub
+
+    Private Sub ColorPickerButton_Ellipse_Line_PopupOpen(sender As Object, e As EventArgs)
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+
+
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count = 10) Then
+            ColorPickerButton_Ellipse_Line_ButtonItem = New DevComponents.DotNetBar.ButtonItem()
+            ColorPickerButton_Ellipse_Line_ButtonItem.Text = My.Resources.COLORPICKER_NOLINE
+            ColorPickerButton_Ellipse_Line_ButtonItem.BeginGroup = True
+            DirectCast(ColorPickerButton_Ellipse_Line, ButtonX).SubItems.Add(ColorPickerButton_Ellipse_Line_ButtonItem)
+        End If
+
+    End Sub
+
+    Private Sub ColorPickerButton_Rect_BackColor_PopupOpen(sender As Object, e As EventArgs)
+
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+
+        ' Same steps as the line handlers, but the added entry offers no fill.
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count = 10) Then
+            ColorPickerButton_Rect_BackColor_ButtonItem = New DevComponents.DotNetBar.ButtonItem()
+            ColorPickerButton_Rect_BackColor_ButtonItem.Text = My.Resources.COLORPICKER_NOFILL
+            ColorPickerButton_Rect_BackColor_ButtonItem.BeginGroup = True
+            DirectCast(ColorPickerButton_Rect_BackColor, ButtonX).SubItems.Add(ColorPickerButton_Rect_BackColor_ButtonItem)
+        End If
+
+    End Sub
+
+    Private Sub ColorPickerButton_Ellipse_BackColor_PopupOpen(sender As Object, e As EventArgs)
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count = 10) Then
+            ColorPickerButton_Ellipse_BackColor_ButtonItem = New DevComponents.DotNetBar.ButtonItem()
+            ColorPickerButton_Ellipse_BackColor_ButtonItem.Text = My.Resources.COLORPICKER_NOFILL
+            ColorPickerButton_Ellipse_BackColor_ButtonItem.BeginGroup = True
+            DirectCast(ColorPickerButton_Ellipse_BackColor, ButtonX).SubItems.Add(ColorPickerButton_Ellipse_BackColor_ButtonItem)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The highlight colour only gets the relabeling; no clearing entry is added here.
+    ''' </summary>
+    Private Sub ColorPickerButton_Highlight_PopupOpen(sender As Object, e As EventArgs)
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Color.Empty, not a transparent colour, marks the no line or no fill choice; only Color.Empty
+    ''' reports IsEmpty as True.
+    ''' </summary>
+    Private Sub ColorPickerButton_Ellipse_BackColor_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_BackColor_ButtonItem.Click
+        ColorPickerButton_Ellipse_BackColor.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_Ellipse_Line_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_Line_ButtonItem.Click
+        ColorPickerButton_Ellipse_Line.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_FreeLine_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_FreeLine_ButtonItem.Click
+        ColorPickerButton_FreeLine.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_Highlight_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Highlight_ButtonItem.Click
+        ColorPickerButton_Highlight.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_Line_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Line_ButtonItem.Click
+        ColorPickerButton_Line.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_Rect_BackColor_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_BackColor_ButtonItem.Click
+        ColorPickerButton_Rect_BackColor.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_Rect_Line_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_Line_ButtonItem.Click
+        ColorPickerButton_Rect_Line.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_StrikeOut_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_StrikeOut_ButtonItem.Click
+        ColorPickerButton_StrikeOut.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ColorPickerButton_UnderLine_ButtonItem_Click(sender As Object, e As EventArgs) Handles ColorPickerButton_UnderLine_ButtonItem.Click
+        ColorPickerButton_UnderLine.SelectedColor = Color.Empty
+    End Sub
+
+    Private Sub ButtonX_keyboard_Click(sender As Object, e As EventArgs) Handles ButtonX_keyboard.Click
+        ' Checked is the only record of whether the keyboard should appear; TextBoxX_Enter reads
+        ' it.
+        If (ButtonX_keyboard.Checked) Then
+            ButtonX_keyboard.Checked = False
+        Else
+            ButtonX_keyboard.Checked = True
+            ' Turning the keyboard on returns focus to the last field entered, so its Enter
+            ' handler can show the keyboard without another tap. If no field has been entered yet,
+            ' focus stays where it is.
+            If Not (select_field Is Nothing) Then
+                DirectCast(select_field, Control).Focus()
+            End If
+
+        End If
+    End Sub
+
+    Private Sub TextBoxX_Enter(sender As Object, e As EventArgs) Handles TextBoxX_configserver.Enter, TextBoxX_GroupName.Enter, TextBoxX_WindowsDomain.Enter
+        ' The field is recorded even when no keyboard is shown, so switching the keyboard on later
+        ' can return to it.
+        select_field = sender
+
+        ' The keyboard is attached only on a touch device with the toggle on. Otherwise entering a
+        ' field does nothing more than record it.
+        If (frmForm1.g_touchdivice And ButtonX_keyboard.Checked) Then
+            TouchKeyboard1.SetShowTouchKeyboard(DirectCast(sender, Control), DevComponents.DotNetBar.Keyboard.TouchKeyboardStyle.Floating)
+        End If
+    End Sub
+
+    Private Sub TextBoxDropDown_SavePath_ButtonCustomClick(sender As Object, e As EventArgs) Handles TextBoxDropDown_SavePath.ButtonCustomClick
+        ' Cancelling the folder dialog leaves the current path text unchanged.
+        If (FolderBrowserDialog1.ShowDialog() = DialogResult.OK) Then
+            TextBoxDropDown_SavePath.Text = FolderBrowserDialog1.SelectedPath
+        End If
+    End Sub
+
+End Class
