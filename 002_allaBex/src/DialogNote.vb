@@ -204,9 +204,9 @@ Public Class DialogNote
         cfont = RichTextBox1.SelectionColor
         data = data + "<Font Color=" + Chr(34) + "#"
         ' Each channel is written as two uppercase hex digits. For example, R=10 becomes "0A".
-        data = data + Right("0" + cfont.R.ToString("X"), 2)
-        data = data + Right("0" + cfont.G.ToString("X"), 2)
-        data = data + Right("0" + cfont.B.ToString("X"), 2)
+        data = data + Strings.Right("0" + cfont.R.ToString("X"), 2)
+        data = data + Strings.Right("0" + cfont.G.ToString("X"), 2)
+        data = data + Strings.Right("0" + cfont.B.ToString("X"), 2)
         data = data + Chr(34) + ">"
         bFont = True
       End If

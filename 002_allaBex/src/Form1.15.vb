@@ -106,7 +106,9 @@ Partial Public Class Form1
     End Function
 
 #Region "UDP"
+#If False Then
     Private Delegate Sub ProcBridge(ByVal number As Integer, ByVal message As String)  '共有スレッド用
+#End If
     Private Sub ThreadEntry()
         '受信スレッド
         Dim myProc As New ProcBridge(AddressOf SetData)

@@ -16,7 +16,9 @@ Imports DevComponents.AdvTree
 Partial Public Class Form1
     Inherits DevComponents.DotNetBar.Metro.MetroAppForm
 
+#If False Then
     Public Declare Sub GetCursorPos Lib "User32" (ByRef lpPoint As POINTAPI)
+#End If
 
     Private Sub Panel_LineColor_Click(sender As Object, e As EventArgs) Handles Panel_LineColor.Click
         Dim pos As POINTAPI

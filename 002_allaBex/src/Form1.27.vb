@@ -25,9 +25,9 @@ Partial Public Class Form1
 
         ' Save Image
         Dim bmp As New Bitmap(800, 600, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        Dim gr As Graphics
+        Dim gr As System.Drawing.Graphics
         'Graphicsオブジェクトを作成する
-        gr = Graphics.FromImage(bmp)
+        gr = System.Drawing.Graphics.FromImage(bmp)
         gr.FillRectangle(Brushes.White, 0, 0, 800, 600)
         bmp.Save(PaintFile, System.Drawing.Imaging.ImageFormat.Bmp)
         bmp.Dispose()

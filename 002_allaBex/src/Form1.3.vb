@@ -25,7 +25,7 @@ Partial Public Class Form1
         Dim s As String
         Dim cfg As String
         Dim weight As Single
-        Dim gra As Graphics
+        Dim gra As System.Drawing.Graphics
         Dim dpix As Single
         Dim iw As Integer
         Dim iLen As Integer
@@ -802,10 +802,10 @@ Partial Public Class Form1
         id = 0
 
         If g_screencapturekey = "Ctrl+Alt+Space" Then
-            RegisterHotKey(Me.Handle, Keys.Space, KeyModifiers.Alt Or KeyModifiers.Control, id, lParam)
+            RegisterHotKey(Me.Handle, id, KeyModifiers.Alt Or KeyModifiers.Control, Keys.Space)
         End If
         If g_screencapturekey = "ALT+F12" Then
-            RegisterHotKey(Me.Handle, Keys.F12, KeyModifiers.Alt, id, lParam)
+            RegisterHotKey(Me.Handle, id, KeyModifiers.Alt, Keys.F12)
         End If
 
         id_x = 0
@@ -817,7 +817,7 @@ Partial Public Class Form1
             If configserver_url = "" Then
 
                 Dim TypId As New Guid("E2085F28-FEB7-404A-B8E7-E659BDEAAA02")
-                Dim tmp As UPnPDeviceFinder = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(TypId)), UPNPLib.UPnPDeviceFinder)
+                Dim tmp As UPnPDeviceFinder = New UPnPDeviceFinder()
 
                 Dim devices As UPnPDevices = tmp.FindByType("upnp:rootdevice", 0)
                 Dim wif As DialogServer = New DialogServer

@@ -77,7 +77,7 @@ Partial Public Class Form1
 
         'button Appearance
         textImage = New Bitmap(stext_len, stext_hei)
-        grap = Graphics.FromImage(textImage)
+        grap = System.Drawing.Graphics.FromImage(textImage)
         scolor = New Drawing.SolidBrush(txtcolor)
 
         ' A Color left as Nothing is Color.Empty. In that case no fill is drawn and the new

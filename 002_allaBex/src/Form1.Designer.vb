@@ -154,7 +154,7 @@ Partial Class Form1
         Me.MetroShell1.ForeColor = System.Drawing.Color.Black
         Me.MetroShell1.HelpButtonText = Nothing
         Me.MetroShell1.HelpButtonVisible = False
-        Me.MetroShell1.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.LabelItem2, Me.ButtonItem_Menu, Me.ButtonItem_QuickSave, Me.MetroTabItem_Home, Me.ButtonItem_Sync, Me.LabelItem3, Me.ButtonItem_Left, Me.ButtonItem_Right, Me.LabelItem_pagelabel, Me.TextBoxItem_currpage, Me.LabelItem_TotalPage, Me.ButtonItem_httpstatus, Me.LabelItem1, Me.ButtonItem_WindowControl, Me.ButtonItem_WindowClose})
+        Me.MetroShell1.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.LabelItem2, Me.ButtonItem_Menu, Me.ButtonItem_QuickSave, Me.MetroTabItem_Home, Me.MetroTabItem_Tool, Me.MetroTabItem_Paint, Me.MetroTabItem_View, Me.MetroTabItem_Admin, Me.ButtonItem_Sync, Me.LabelItem3, Me.ButtonItem_Left, Me.ButtonItem_Right, Me.LabelItem_pagelabel, Me.TextBoxItem_currpage, Me.LabelItem_TotalPage, Me.ButtonItem_httpstatus, Me.LabelItem1, Me.ButtonItem_WindowControl, Me.ButtonItem_WindowClose})
         Me.MetroShell1.KeyTipsFont = New System.Drawing.Font("Tahoma", 7.0!)
         Me.MetroShell1.Name = "MetroShell1"
         Me.MetroShell1.SettingsButtonVisible = False
@@ -221,6 +221,7 @@ Partial Class Form1
         Me.PanelEx1.Controls.Add(Me.ButtonItem_NoRecieve)
         Me.PanelEx1.Controls.Add(Me.Panel_BackColor)
         Me.PanelEx1.Controls.Add(Me.Panel_LineColor)
+        Me.PanelEx1.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonItem_EditHand2, Me.ButtonItem_Paint, Me.ButtonItem_Freetext, Me.ButtonItem_Rectangle, Me.ButtonItem_Ellipse, Me.ButtonItem_ArrowLine, Me.ButtonItem_Line, Me.Panel_TextColor})
         Me.PanelEx1.DisabledBackColor = System.Drawing.Color.Empty
         resources.ApplyResources(Me.PanelEx1, "PanelEx1")
         Me.PanelEx1.Name = "PanelEx1"
@@ -380,6 +381,7 @@ Partial Class Form1
         'MetroTabPanel_View
         '
         Me.MetroTabPanel_View.ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.VS2010
+        Me.MetroTabPanel_View.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonItem_NewWhitePage, Me.ButtonItem_NewSharePage, Me.ButtonItem_Layout2, Me.ButtonItem_Bookmark})
         resources.ApplyResources(Me.MetroTabPanel_View, "MetroTabPanel_View")
         Me.MetroTabPanel_View.Name = "MetroTabPanel_View"
         Me.HelpProvider1.SetShowHelp(Me.MetroTabPanel_View, CType(resources.GetObject("MetroTabPanel_View.ShowHelp"), Boolean))
@@ -510,6 +512,7 @@ Partial Class Form1
         Me.PanelEx2.CanvasColor = System.Drawing.Color.WhiteSmoke
         Me.PanelEx2.ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.Metro
         Me.PanelEx2.Controls.Add(Me.ButtonItem_Hand)
+        Me.PanelEx2.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonItem_EditHand, Me.ButtonItem_SelectText, Me.ButtonItem_Brush, Me.ButtonItem_Stamp, Me.ButtonItem_Stamp_List, Me.ButtonItem_PaintTool})
         Me.PanelEx2.DisabledBackColor = System.Drawing.Color.Empty
         resources.ApplyResources(Me.PanelEx2, "PanelEx2")
         Me.PanelEx2.Name = "PanelEx2"
@@ -818,6 +821,7 @@ Partial Class Form1
         'MetroTabPanel_Meeting
         '
         Me.MetroTabPanel_Meeting.ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.VS2010
+        Me.MetroTabPanel_Meeting.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonItem_Minutes, Me.ButtonItem_AddDoc, Me.ButtonItem_UserList, Me.ButtonItem_QuizeWiz, Me.ButtonItem_QuizeWiz2, Me.ButtonItem_QuizeGraph, Me.ButtonItem_OABoard, Me.LabelX_Group, Me.TextBox_Group})
         resources.ApplyResources(Me.MetroTabPanel_Meeting, "MetroTabPanel_Meeting")
         Me.MetroTabPanel_Meeting.Name = "MetroTabPanel_Meeting"
         Me.HelpProvider1.SetShowHelp(Me.MetroTabPanel_Meeting, CType(resources.GetObject("MetroTabPanel_Meeting.ShowHelp"), Boolean))
@@ -1250,7 +1254,7 @@ Partial Class Form1
         resources.ApplyResources(Me.MetroStatusBar1, "MetroStatusBar1")
         Me.MetroStatusBar1.DragDropSupport = True
         Me.MetroStatusBar1.ForeColor = System.Drawing.Color.Black
-        Me.MetroStatusBar1.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.LabelItem_Status, Me.LabelItem_dmy, Me.LabelItem_MeetingStatus, Me.ButtonItem_Note, Me.ButtonItem_keyboard, Me.SliderItem_Zoom})
+        Me.MetroStatusBar1.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.LabelItem_Status, Me.LabelItem_dmy, Me.LabelItem_MeetingStatus, Me.ButtonItem_Note, Me.ButtonItem_keyboard, Me.SwitchButtonItem_Rotate90, Me.SliderItem_Zoom})
         Me.MetroStatusBar1.LicenseKey = "F962CEC7-CD8F-4911-A9E9-CAB39962FC1F"
         Me.MetroStatusBar1.Name = "MetroStatusBar1"
         Me.HelpProvider1.SetShowHelp(Me.MetroStatusBar1, CType(resources.GetObject("MetroStatusBar1.ShowHelp"), Boolean))

@@ -207,7 +207,7 @@ Partial Public Class Form1
     ''' taken, for example by another program, and then no WM_HOTKEY arrives. UnregisterHotKey must
     ''' receive the same hWnd and id that were registered.
     ''' </summary>
-    <DllImport("user32")> Private Shared Function RegisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32, ByVal fsModifier As Int32, ByVal vk As Int32) As Integer
+    <DllImport("user32")> Friend Shared Function RegisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32, ByVal fsModifier As Int32, ByVal vk As Int32) As Integer
     End Function
     <DllImport("user32")> Private Shared Function UnregisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32) As Integer
     End Function

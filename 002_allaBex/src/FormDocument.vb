@@ -96,7 +96,7 @@ Public Class FormDocument
     Private e_x2 As Integer
     Private e_y2 As Integer
 
-    Private e_g As Graphics
+    Private e_g As System.Drawing.Graphics
     Private e_line As ArrayList
     ''' <summary>
     ''' Zoom at the start of a pinch.

@@ -19,14 +19,14 @@ Partial Public Class FormMinutes
     Public useritem(100) As DevComponents.DotNetBar.Controls.CheckBoxX
     Public useritem_email(1000) As String
 
-    Dim mdata_title(1000) As String
-    Dim mdata_text(1000) As String
-    Dim mdata_date(1000) As String
-    Dim mdata_auth(1000) As String
-    Dim mdata_type(1000) As String
-    Dim mdata_doc(1000) As String
-    Dim mdata_page(1000) As String
-    Dim mdata_level(1000) As Integer
+    Public mdata_title(1000) As String
+    Public mdata_text(1000) As String
+    Public mdata_date(1000) As String
+    Public mdata_auth(1000) As String
+    Public mdata_type(1000) As String
+    Public mdata_doc(1000) As String
+    Public mdata_page(1000) As String
+    Public mdata_level(1000) As Integer
     Public dlgNote As New DialogNote
     Dim tbl_roomid(100) As String
     Dim tbl_roomname(100) As String

@@ -51,6 +51,70 @@ Partial Class FormOption
     Friend WithEvents CheckBox_windows8_start As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents SwitchButton_Repeate As DevComponents.DotNetBar.Controls.SwitchButton
     Friend WithEvents LabelX_Repeate As DevComponents.DotNetBar.LabelX
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Button1 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents Button2 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents CheckBox_sync_saved As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX4 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_sybc_new As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX5 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBoxDropDown_WorkPath As DevComponents.DotNetBar.Controls.TextBoxDropDown
+    Friend WithEvents LabelX6 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_pdf_saved As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX7 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx_PrintMode As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboItem_PDFOnly As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem_PDFNote As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem_Note As DevComponents.Editors.ComboItem
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Friend WithEvents TextBoxX_FontName As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents Label_ServerURL As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_ServerURL As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX14 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBoxDropDown_ImgTool As DevComponents.DotNetBar.Controls.TextBoxDropDown
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents LabelX_Ver As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_Save_Confirm As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX9 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_Thumbnail As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents TextBox_VLab_Pass As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX16 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_LocalPort As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX15 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_tunnel As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents Button4 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents CheckBox_intopt As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX8 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_Proxy_Pass As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX13 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_Proxy_User As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX12 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_Proxy_Port As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX11 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX10 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_Proxy_Addr As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX27 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents DoubleInput_Ellipse As DevComponents.Editors.DoubleInput
+    Friend WithEvents DoubleInput_Rectangle As DevComponents.Editors.DoubleInput
+    Friend WithEvents DoubleInput_FreeLine As DevComponents.Editors.DoubleInput
+    Friend WithEvents DoubleInput_Line As DevComponents.Editors.DoubleInput
+    Friend WithEvents LabelX31 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX30 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX29 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX26 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX25 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX23 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX24 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX22 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX21 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX20 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX19 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX18 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBox_Comment As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX17 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Private speaker_list As String()
+    Private speaker_id As Integer()
     Private WithEvents ColorPickerButton_Line_ButtonItem As DevComponents.DotNetBar.ButtonItem
     Private WithEvents ColorPickerButton_UnderLine_ButtonItem As DevComponents.DotNetBar.ButtonItem
     Private WithEvents ColorPickerButton_StrikeOut_ButtonItem As DevComponents.DotNetBar.ButtonItem

@@ -217,10 +217,10 @@ Partial Public Class FormOption
                     UnregisterHotKey(frmForm1.Handle, frmForm1.id)
                 End If
                 If (ComboBoxEx_ScreenCaptureKey.GetItemText(ComboBoxEx_ScreenCaptureKey.SelectedItem) = "Ctrl+Alt+Space") Then
-                    frmForm1.RegisterHotKey(frmForm1.Handle, Keys.Space, Form1.KeyModifiers.Control Or Form1.KeyModifiers.Alt, frmForm1.id, frmForm1.lParam)
+                    frmForm1.RegisterHotKey(frmForm1.Handle, frmForm1.id, Form1.KeyModifiers.Control Or Form1.KeyModifiers.Alt, Keys.Space)
                 End If
                 If (ComboBoxEx_ScreenCaptureKey.GetItemText(ComboBoxEx_ScreenCaptureKey.SelectedItem) = "ALT+F12") Then
-                    frmForm1.RegisterHotKey(frmForm1.Handle, Keys.F12, Form1.KeyModifiers.Alt, frmForm1.id, frmForm1.lParam)
+                    frmForm1.RegisterHotKey(frmForm1.Handle, frmForm1.id, Form1.KeyModifiers.Alt, Keys.F12)
                 End If
             End If
 

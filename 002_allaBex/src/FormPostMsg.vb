@@ -45,7 +45,7 @@ Public Class FormPostMsg
             ' Fields are separated by SOH: name, message and time are Base64 so line breaks in
             ' them cannot split a record, while user id and IP are written raw, so they must not
             ' hold SOH or a line break.
-            writer.WriteLine(Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(1).Value)) & ControlChars.SOH & Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(2).Value)) & ControlChars.SOH & CStr(Me.DataGridViewX1.Rows(row).Cells(1).Tag) & ControlChars.SOH & Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(3).Value)) & ControlChars.SOH & CStr(Me.DataGridViewX1.Rows(row).Cells(0).Tag))
+            writer.WriteLine(Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(1).Value)) & Chr(1) & Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(2).Value)) & Chr(1) & CStr(Me.DataGridViewX1.Rows(row).Cells(1).Tag) & Chr(1) & Common.EncodeBase64(CStr(Me.DataGridViewX1.Rows(row).Cells(3).Value)) & Chr(1) & CStr(Me.DataGridViewX1.Rows(row).Cells(0).Tag))
         Next
         writer.Close()
 
@@ -109,7 +109,7 @@ Public Class FormPostMsg
         While reader.Peek() >= 0
             line = reader.ReadLine()
 
-            Dim values As String() = line.Split(ControlChars.SOH)
+            Dim values As String() = line.Split(Chr(1))
             Dim strMsgTime As String = ""
             Dim strIP As String = ""
 

@@ -1,0 +1,105 @@
+' Stand-in for O2S PDFView4NET: the view enums and event arguments of PDFPageView and PDFPageThumbnailView.
+Imports O2S.Components.PDFView4NET.Annotations
+
+Namespace O2S.Components.PDFView4NET
+
+    Public Enum PDFZoomMode
+        PageFit
+        FitPage
+        FitWidth
+        FitHeight
+    End Enum
+
+    Public Enum PDFPageDisplayLayout
+        OneColumn
+    End Enum
+
+    Public Enum PDFRenderingProgressDisplayMode
+        [Default]
+        Disabled
+        None
+    End Enum
+
+    Public Enum UserInteractiveWorkMode
+        [Default]
+        None
+        Normal
+        Selection
+        [Select]
+        CurrentPage
+        Edit
+        EditAnnotation
+        Pan
+        Hand
+        Zoom
+        SelectText
+        TextSelection
+        RectAreaSelection
+        EditText
+        MoveRectangleAnnotation
+        MoveEllipseAnnotation
+        MoveHighlightAnnotation
+        MoveInkAnnotation
+        MoveFreeTextAnnotation
+        INK_NEW_ANNOTATION
+        StampAnnotation
+        Pencil
+        Square
+        Circle
+        Line
+        AddHyperlink
+    End Enum
+
+    Public Class PageClickEventArgs
+        Inherits EventArgs
+    End Class
+
+    Public Class BeforeAnnotationAddEventArgs
+        Inherits EventArgs
+    End Class
+
+    Public Class AfterLinkExecuteEventArgs
+        Inherits EventArgs
+    End Class
+
+    Public Class AnnotationClickEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Annotation As PDFAnnotation
+        Friend Sub New(a As PDFAnnotation)
+            Annotation = a
+        End Sub
+    End Class
+
+    Public Class AfterAnnotationAddEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Annotation As PDFAnnotation
+        Friend Sub New(a As PDFAnnotation)
+            Annotation = a
+        End Sub
+    End Class
+
+    Public Class AfterAnnotationMoveEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Annotation As PDFAnnotation
+        Friend Sub New(a As PDFAnnotation)
+            Annotation = a
+        End Sub
+    End Class
+
+    Public Class AfterAnnotationResizeEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Annotation As PDFAnnotation
+        Friend Sub New(a As PDFAnnotation)
+            Annotation = a
+        End Sub
+    End Class
+
+    Public Class BeforeLinkExecuteEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Link As PDFLinkAnnotation
+        Friend Sub New(l As PDFLinkAnnotation)
+            Link = l
+        End Sub
+    End Class
+
+End Namespace
