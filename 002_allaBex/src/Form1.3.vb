@@ -365,7 +365,7 @@ Partial Public Class Form1
 
         g_group = ""
 
-        cfg = Reflection.Assembly.GetExecutingAssembly.Location
+        cfg = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         If InstructorKey Is Nothing Then
 
             If File.Exists(cfg & "\settings.sav") Then

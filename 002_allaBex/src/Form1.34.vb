@@ -355,7 +355,7 @@ Partial Public Class Form1
 
                     comment += newForm.PdfFileName & Chr(1)
                     comment += newForm.PdfPageView1.PageNumber & Chr(1)
-                    comment += "url2_r & Chr(1)"
+                    comment += n_filename & Chr(1)
                     comment += IO.Path.GetFileName(video_filename)
                     sendBroadcastMessage("annotation-video", comment)
                     LabelItem_Status.Text = My.Resources.MSG_SENT_VIDEOFILE

@@ -225,7 +225,7 @@ Partial Public Class Form1
     Private Function GetSwitchButton_Repeate() As Boolean
 
         Dim regkey As RegistryKey
-        regkey = Registry.CurrentUser.OpenSubKey("Software\PririLix\telnoNor Viewer", False)
+        regkey = Registry.CurrentUser.OpenSubKey("Software\System Technology i\telnoNor Viewer", False)
         If regkey IsNot Nothing Then
 
             ' A missing value defaults to "0", which converts to False; a stored 1 gives True.

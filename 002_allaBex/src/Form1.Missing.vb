@@ -68,13 +68,12 @@ Partial Public Class Form1
         If TypeOf annot Is PDFMarkupAnnotation AndAlso CType(annot, PDFMarkupAnnotation).Author = "" Then
             CType(annot, PDFMarkupAnnotation).Author = g_username
         End If
-        ' The stamp list gives g_stampmode 14 to 16 for the three custom stamps, kept at 90 by 30.
+        ' The stamp list gives g_stampmode 14 to 16 for the three custom stamps.
         If TypeOf annot Is PDFStampAnnotation AndAlso g_stampmode >= 14 AndAlso g_stampmode <= 16 Then
             Dim stamp As PDFStampAnnotation = annot
-            stamp.Appearance = New PDFImageAppearance(Choose(g_stampmode - 13, My.Resources.custom_stamp1, My.Resources.custom_stamp2, My.Resources.custom_stamp3))
+            stamp.Appearance = New PDFImageAppearance(CType(Choose(g_stampmode - 13, My.Resources.custom_stamp1, My.Resources.custom_stamp2, My.Resources.custom_stamp3), Bitmap))
             stamp.Icon = PDFStampAnnotationIcon.Unknown
             stamp.IconName = "telnoNorStamp" & (g_stampmode - 13)
-            stamp.PDFRectangle = New PDFRectangle(stamp.PDFRectangle.LLX, stamp.PDFRectangle.URY - 30, stamp.PDFRectangle.LLX + 90, stamp.PDFRectangle.URY)
         End If
         ' The in-page attachment chosen in the paint dialog (FA_InsertFalg) is filled in here.
         If newForm.FA_InsertFalg AndAlso TypeOf annot Is PDFFileAttachmentAnnotation AndAlso File.Exists(newForm.FA_FileName) Then
@@ -499,22 +498,18 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' The link action in values(idx) (type) and values(idx + 1) (URI, or zero-based page for
-    ''' GoTo); returns how many fields it took.
+    ''' GoTo); other action types carry no second field and set no action.
     ''' </summary>
-    Private Function remoteLinkAction(ByVal link As PDFLinkAnnotation, ByVal newForm As FormDocument, ByVal values() As String, ByVal idx As Integer) As Integer
+    Private Sub remoteLinkAction(ByVal link As PDFLinkAnnotation, ByVal newForm As FormDocument, ByVal values() As String, ByVal idx As Integer)
         If CInt(values(idx)) = PDFActionType.URI Then
             link.Action = New PDFUriAction(values(idx + 1))
-            Return 2
-        End If
-        If CInt(values(idx)) = PDFActionType.GoTo Then
+        ElseIf CInt(values(idx)) = PDFActionType.GoTo Then
             Dim accGoTo As New PDFGoToAction
             accGoTo.Destination = New PDFPageDestination
             accGoTo.Destination.Page = newForm.PdfDocument1.Pages(CInt(values(idx + 1)))
             link.Action = accGoTo
-            Return 2
         End If
-        Return 1
-    End Function
+    End Sub
 
     ' annotation-link: 0 action type, [1 URI or page], then author, border width, color, creation,
     ' flags, modified, rotation, rectangle (6), contents, pdf, page, id.

@@ -209,7 +209,7 @@ Partial Public Class Form1
     ''' </summary>
     <DllImport("user32")> Friend Shared Function RegisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32, ByVal fsModifier As Int32, ByVal vk As Int32) As Integer
     End Function
-    <DllImport("user32")> Private Shared Function UnregisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32) As Integer
+    <DllImport("user32")> Friend Shared Function UnregisterHotKey(ByVal hWnd As IntPtr, ByVal id As Int32) As Integer
     End Function
     ''' <summary>
     ''' Indexes for GetSystemMetrics. SM_DIGITIZER returns a bit mask of digitizer capabilities.

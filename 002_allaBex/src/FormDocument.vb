@@ -1794,6 +1794,58 @@ Public Class FormDocument
 
     End Sub
 
+    ''' <summary>
+    ''' Added with AddHandler in New. A left press starts the free-text or sticky-note box that
+    ''' PDFViewMouseUp sizes, or a brush stroke that PDFViewMouseUp sends; mouse_down_x and
+    ''' mouse_down_y place pictures and videos.
+    ''' </summary>
+    Private Sub PdfPageView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        frmForm1.msg_mousedown = True
+        mouse_down_x = e.X
+        mouse_down_y = e.Y
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        If (frmForm1.g_freetextmode Or frmForm1.g_fusenmode) And txtlbl Is Nothing Then
+            txtlbl = New TextBox
+            AddHandler txtlbl.LostFocus, AddressOf TextBox_LostFocus
+            AddHandler txtlbl.KeyDown, AddressOf TextBox_KeyDown
+            txtlbl.Left = e.X
+            txtlbl.Top = e.Y
+            txtlbl.Width = 0
+            txtlbl.Height = 0
+            txtlbl.BorderStyle = BorderStyle.FixedSingle
+            txtlbl.Font = New Font(My.Resources.PRINT_FONT, 10, FontStyle.Regular)
+            txtlbl.Multiline = True
+            PdfPageView1.Controls.Add(txtlbl)
+            lbl_flag = True
+        ElseIf frmForm1.g_brushmode Then
+            ' A stroke gets its colour and width now, in step with page_Brush as PdfPageView1_Paint needs.
+            Dim pg As Integer = PdfPageView1.PageNumber
+            If page_Brush(pg) Is Nothing Then page_Brush(pg) = New ArrayList
+            If page_Brush_Color(pg) Is Nothing Then page_Brush_Color(pg) = New ArrayList
+            If page_Brush_LineWidth(pg) Is Nothing Then page_Brush_LineWidth(pg) = New ArrayList
+            page_Brush_Color(pg).Add(frmForm1.Panel_LineColor.Style.BackColor1.Color)
+            page_Brush_LineWidth(pg).Add(CDbl(frmForm1.g_Default_FreeLine_Width))
+            brush_points = New ArrayList
+            page_Brush(pg).Add(brush_points)
+            brush_flag = True
+            PdfPageView1_MouseMove(sender, e)
+        End If
+    End Sub
+
+    Private Sub PdfPageView1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If lbl_flag And txtlbl IsNot Nothing Then
+            txtlbl.Width = Math.Max(0, e.X - txtlbl.Left)
+            txtlbl.Height = Math.Max(0, e.Y - txtlbl.Top)
+        End If
+        If brush_flag And brush_points IsNot Nothing Then
+            ' Points are kept in page units from the page's top-left corner, as PdfPageView1_Paint reads them.
+            Dim ratio() As Single = getPDFDisplayRation()
+            If ratio(2) = 0 Then Exit Sub
+            brush_points.Add(New Point(CInt((e.X - ratio(0)) * ratio(2)), CInt((e.Y - ratio(1)) * ratio(2))))
+            PdfPageView1.Invalidate()
+        End If
+    End Sub
+
     Private Sub PdfPageView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PdfPageView1.MouseUp
         frmForm1.PDFViewMouseUp(sender, e, Me)
 

@@ -10,9 +10,10 @@ Public Class FormLock
 
     Private Sub FormLock_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         lock_pass = frmForm1.g_lockpass
+        If frmForm1.WindowState = FormWindowState.Minimized Then frmForm1.WindowState = FormWindowState.Normal
         Me.Bounds = frmForm1.Bounds
-        Panel1.Left = (Me.ClientSize.Width - Panel1.Width) \ 2
-        Panel1.Top = (Me.ClientSize.Height - Panel1.Height) \ 2
+        Panel1.Left = Math.Max(0, (Me.ClientSize.Width - Panel1.Width) \ 2)
+        Panel1.Top = Math.Max(0, (Me.ClientSize.Height - Panel1.Height) \ 2)
         Me.ActiveControl = TextBoxX1
         Timer1.Enabled = True
     End Sub

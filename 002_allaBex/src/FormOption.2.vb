@@ -34,7 +34,7 @@ Partial Public Class FormOption
     ''' The five line and fill handlers differ only in the button, the field and the text of the
     ''' added entry, so a change to one usually belongs in all five.
     ''' </summary>
-    Private Sub ColorPickerButton_FreeLine_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_FreeLine_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_FreeLine.PopupOpen
         ' Entry 0 is relabeled from resources each time the list opens, and entries 7 and 9 as
         ' well once the list holds more than six.
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
@@ -56,7 +56,7 @@ Partial Public Class FormOption
 
     End Sub
 
-    Private Sub ColorPickerButton_Rect_Line_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_Rect_Line_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_Line.PopupOpen
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
@@ -73,7 +73,7 @@ Partial Public Class FormOption
 
     End Sub
 
-    Private Sub ColorPickerButton_Ellipse_Line_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_Ellipse_Line_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_Line.PopupOpen
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
 
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
@@ -91,7 +91,7 @@ Partial Public Class FormOption
 
     End Sub
 
-    Private Sub ColorPickerButton_Rect_BackColor_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_Rect_BackColor_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_BackColor.PopupOpen
 
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
@@ -109,7 +109,7 @@ Partial Public Class FormOption
 
     End Sub
 
-    Private Sub ColorPickerButton_Ellipse_BackColor_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_Ellipse_BackColor_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_BackColor.PopupOpen
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
@@ -128,7 +128,7 @@ Partial Public Class FormOption
     ''' <summary>
     ''' The highlight colour only gets the relabeling; no clearing entry is added here.
     ''' </summary>
-    Private Sub ColorPickerButton_Highlight_PopupOpen(sender As Object, e As EventArgs)
+    Private Sub ColorPickerButton_Highlight_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Highlight.PopupOpen
         DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
@@ -209,6 +209,93 @@ Partial Public Class FormOption
         ' Cancelling the folder dialog leaves the current path text unchanged.
         If (FolderBrowserDialog1.ShowDialog() = DialogResult.OK) Then
             TextBoxDropDown_SavePath.Text = FolderBrowserDialog1.SelectedPath
+        End If
+    End Sub
+
+    Private Sub TextBoxDropDown_ImgPath_ButtonCustomClick(sender As Object, e As EventArgs) Handles TextBoxDropDown_ImgPath.ButtonCustomClick
+        If (FolderBrowserDialog1.ShowDialog() = DialogResult.OK) Then
+            TextBoxDropDown_ImgPath.Text = FolderBrowserDialog1.SelectedPath
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the controls from the settings in force on frmForm1, the values Button1_Click writes back.
+    ''' </summary>
+    Private Sub FormOption_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' frmForm1 keeps the repeat switch and the OA board nowhere this form can reach, so both come
+        ' from the key.
+        Dim regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\System Technology i\telnoNor Viewer", False)
+        If regkey IsNot Nothing Then
+            SwitchButton_Repeate.Value = regkey.GetValue("SwitchButton_Repeate", "0")
+            CheckBoxX_OABoard.Checked = regkey.GetValue("oaboard", False)
+            regkey.Close()
+        End If
+        ButtonX_keyboard.Visible = frmForm1.g_touchdivice
+        CheckBox_primary.Checked = (frmForm1.g_screencapturemode = "1")
+        CheckBox_second.Checked = (frmForm1.g_screencapturemode = "2")
+        CheckBox_active.Checked = (frmForm1.g_screencapturemode = "3")
+        CheckBox_area.Checked = (frmForm1.g_screencapturemode = "4")
+        CheckBox_sync_saved.Checked = frmForm1.g_Save_ServerSync
+        CheckBox_sybc_new.Checked = frmForm1.g_Open_ServerSync
+        CheckBoxX_SyncScroll.Checked = frmForm1.g_SyncScroll
+        CheckBoxX_PageView.Checked = frmForm1.g_PageView
+        CheckBox_windows8_start.Checked = frmForm1.g_BackToWindowsStart
+        TextBoxDropDown_WorkPath.Text = frmForm1.g_ekitpath
+        TextBoxDropDown_SavePath.Text = frmForm1.g_savepath
+        TextBoxDropDown_ImgPath.Text = frmForm1.g_screencapturepath
+        ComboBoxEx_ScreenCaptureKey.SelectedIndex = ComboBoxEx_ScreenCaptureKey.FindStringExact(frmForm1.g_screencapturekey & "")
+        CheckBox_pdf_saved.Checked = frmForm1.g_NewPDFasSave
+        ComboBoxEx_PrintMode.SelectedIndex = frmForm1.g_printMode
+        TextBoxX_FontName.Text = frmForm1.g_printFontName & "," & frmForm1.g_printFontSize
+        ' Button1_Click saves the server URL only when frmForm1 allows it to be edited.
+        TextBox_ServerURL.Text = frmForm1.server_URL
+        TextBox_ServerURL.Enabled = frmForm1.server_URL_option
+        CheckBox_intopt.Checked = frmForm1.g_ProxySetting
+        TextBox_Proxy_Addr.Text = frmForm1.g_ProxyAddr
+        TextBox_Proxy_Port.Text = frmForm1.g_ProxyPort
+        TextBox_Proxy_User.Text = frmForm1.g_ProxyUser
+        TextBox_Proxy_Pass.Text = frmForm1.g_ProxyPass
+        CheckBoxX_ProxyDomain.Checked = frmForm1.g_ProxyDomman
+        ' The default "MSPAINT.EXE" names no file and would fail the check in Button1_Click; an
+        ' empty box keeps the stored tool.
+        If IO.File.Exists(frmForm1.g_PaintPath) Then TextBoxDropDown_ImgTool.Text = frmForm1.g_PaintPath
+        CheckBox_Thumbnail.Checked = frmForm1.g_thumbnail
+        CheckBox_Save_Confirm.Checked = frmForm1.g_saveConfirm
+        CheckBox_tunnel.Checked = frmForm1.g_httptunnel
+        TextBox_LocalPort.Text = frmForm1.g_tunnelport
+        TextBox_VLab_Pass.Text = frmForm1.g_vlabpass
+        CheckBox_Comment.Checked = frmForm1.g_ShowComment
+        ' "-1" (no colour) gives Color.Empty, the no line / no fill choice.
+        ColorPickerButton_Line.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Line_Color))
+        ColorPickerButton_FreeLine.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_FreeLine_Color))
+        ColorPickerButton_UnderLine.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_UnderLine_Color))
+        ColorPickerButton_StrikeOut.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_StrikeOut_Color))
+        ColorPickerButton_Rect_Line.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Rectangle_Color))
+        ColorPickerButton_Rect_BackColor.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Rectangle_BackColor))
+        ColorPickerButton_Ellipse_Line.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Ellipse_Color))
+        ColorPickerButton_Ellipse_BackColor.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Ellipse_BackColor))
+        ColorPickerButton_Highlight.SelectedColor = convertPDFRgbColorToColor(ColorToRGB(frmForm1.g_Default_Highlight_Color))
+        DoubleInput_Line.Value = frmForm1.g_Default_Line_Width
+        DoubleInput_FreeLine.Value = frmForm1.g_Default_FreeLine_Width
+        DoubleInput_Rectangle.Value = frmForm1.g_Default_Rectangle_Width
+        DoubleInput_Ellipse.Value = frmForm1.g_Default_Ellipse_Width
+        CheckBoxX_autoconfig.Checked = frmForm1.autoconfig
+        TextBoxX_configserver.Text = frmForm1.configserver_url
+        CheckBoxX_WindowsAuth.Checked = frmForm1.g_windows_auth
+        TextBoxX_WindowsDomain.Text = frmForm1.g_windows_domain
+        TextBoxX_GroupName.Text = frmForm1.g_group
+        CheckBoxX_Ins.Checked = frmForm1.g_instructor
+        CheckBoxX_nonename.Checked = frmForm1.g_nonename
+    End Sub
+
+    ''' <summary>
+    ''' The program opens the dialog by itself while no work folder is set; it then starts at that
+    ''' field.
+    ''' </summary>
+    Private Sub FormOption_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        TabControl1.SelectedTab = TabItem1
+        If (TextBoxDropDown_WorkPath.Text = "") Then
+            TextBoxDropDown_WorkPath.Focus()
         End If
     End Sub
 

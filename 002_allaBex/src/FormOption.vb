@@ -6,7 +6,7 @@ Partial Public Class FormOption
     ''' holding the field, focuses it and returns without closing the dialog. DialogResult is set to
     ''' OK only when the end of the method is reached.
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
 
         If (TextBoxDropDown_WorkPath.Text = "") Then
             MsgBox(My.Resources.MSG_ERR_PDFFOLDER, , frmForm1.oTitle)
@@ -94,7 +94,7 @@ Partial Public Class FormOption
 
         Dim regkeyV2 As Microsoft.Win32.RegistryKey
         ' Opens the key, creating it if it does not exist yet.
-        regkeyV2 = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Example Vendor\telnoNor Viewer")
+        regkeyV2 = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\System Technology i\telnoNor Viewer")
 
         If SwitchButton_Repeate.Value = True Then
             regkeyV2.SetValue("SwitchButton_Repeate", "1")
@@ -214,7 +214,7 @@ Partial Public Class FormOption
             ' the two texts below register a key. Any other choice leaves no hotkey registered.
             If (frmForm1.g_screencapturekey <> ComboBoxEx_ScreenCaptureKey.GetItemText(ComboBoxEx_ScreenCaptureKey.SelectedItem)) Then
                 If (frmForm1.g_screencapturekey <> "") Then
-                    UnregisterHotKey(frmForm1.Handle, frmForm1.id)
+                    frmForm1.UnregisterHotKey(frmForm1.Handle, frmForm1.id)
                 End If
                 If (ComboBoxEx_ScreenCaptureKey.GetItemText(ComboBoxEx_ScreenCaptureKey.SelectedItem) = "Ctrl+Alt+Space") Then
                     frmForm1.RegisterHotKey(frmForm1.Handle, frmForm1.id, Form1.KeyModifiers.Control Or Form1.KeyModifiers.Alt, Keys.Space)
@@ -441,7 +441,7 @@ Partial Public Class FormOption
         Else
             frmForm1.g_Default_Highlight_Color = String.Format("{0:X2}{1:X2}{2:X2}", ColorPickerButton_Highlight.SelectedColor.R, ColorPickerButton_Highlight.SelectedColor.G, ColorPickerButton_Highlight.SelectedColor.B)
         End If
-        regkeyV2.SetValue("Default_HighLight_Color", frmForm1.g_Default_Highlight_Color)
+        regkeyV2.SetValue("Default_Highlight_Color", frmForm1.g_Default_Highlight_Color)
 
         ' SetValue stores a Boolean as the string "True" or "False", not as the "1"/"0" strings
         ' used for the other switches. Readers of these values must expect that form.

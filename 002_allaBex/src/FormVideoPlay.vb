@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Small window the caller places over a video stamp. PlayVideo hands the file to the machine's
-''' own player (shell open: the associated program on Windows, xdg-open under Mono on Linux); the
-''' label tells which file, or why it could not be played, and a click on it plays it again.
+''' own player (shell open on Windows, xdg-open on Linux); the label tells which file, or why it
+''' could not be played, and a click on it plays it again.
 ''' </summary>
 Public Class FormVideoPlay
     Private video_path As String
@@ -16,6 +16,11 @@ Public Class FormVideoPlay
         Try
             Dim psi As New ProcessStartInfo(file_path)
             psi.UseShellExecute = True
+            ' Mono's shell open does not hand a data file to xdg-open, so it is called directly.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                psi = New ProcessStartInfo("xdg-open", """" & file_path & """")
+                psi.UseShellExecute = False
+            End If
             Process.Start(psi)
             Label1.Text = "Playing in the system video player." & vbCrLf & "Click here to play again."
         Catch ex As Exception

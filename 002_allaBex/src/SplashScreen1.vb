@@ -3,9 +3,10 @@
 ''' </summary>
 Public NotInheritable Class SplashScreen1
 
-    Private Sub SplashScreen1_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        ' Form1_Load shows the splash and then sleeps without pumping messages, so it is painted
-        ' here at once.
-        If Me.Visible Then Me.Refresh()
+    Protected Overrides Sub SetVisibleCore(value As Boolean)
+        MyBase.SetVisibleCore(value)
+        ' Form1_Load shows the splash and then sleeps without pumping messages, so the window is
+        ' mapped and painted here at once.
+        If value Then Application.DoEvents()
     End Sub
 End Class

@@ -98,7 +98,11 @@ Namespace O2S.Components.PDFView4NET
                 If String.IsNullOrEmpty(value) Then Close() : Return
                 Dim data = System.IO.File.ReadAllBytes(value)
                 Close()
-                _SecurityManager = PdfIO.Load(Me, data)
+                Try
+                    _SecurityManager = PdfIO.Load(Me, data)
+                Catch
+                    Close() : Throw
+                End Try
                 Raw = data : fpath = value
                 Touch()
             End Set
@@ -132,7 +136,7 @@ Namespace O2S.Components.PDFView4NET
     End Class
 
     Public Class PDFPageCollection
-        Inherits ObjectModel.Collection(Of PDFPage)
+        Inherits System.Collections.ObjectModel.Collection(Of PDFPage)
     End Class
 
     ' Sizes are in points of the unrotated page; annotation coordinates are relative to its lower left corner.
@@ -227,7 +231,7 @@ Namespace O2S.Components.PDFView4NET
     End Class
 
     Public Class PDFFileAttachmentCollection
-        Inherits ObjectModel.Collection(Of PDFFileAttachment)
+        Inherits System.Collections.ObjectModel.Collection(Of PDFFileAttachment)
     End Class
 
 End Namespace
@@ -266,12 +270,15 @@ Namespace O2S.Components.PDFView4NET.Graphics.Fonts
         Public Sub New(font As System.Drawing.Font, embed As Boolean, unicode As Boolean)
             _Name = font.Name : _Size = font.SizeInPoints
         End Sub
+        Friend Sub New(name As String, size As Double)
+            _Name = name : _Size = size
+        End Sub
     End Class
 End Namespace
 
 Namespace O2S.Components.PDFView4NET.Actions
     Public Enum PDFActionType
-        GoTo = 1
+        [GoTo] = 1
         LaunchAction = 2
         URI = 3
     End Enum

@@ -102,7 +102,7 @@ Namespace O2S.Components.PDFView4NET
             MyBase.OnMouseWheel(e) : Invalidate()
         End Sub
 
-        Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Dim r = Rects()
             For i = 0 To r.Length - 1
                 If RectangleF.Inflate(r(i), 4, 4).Contains(e.Location) Then
@@ -111,7 +111,7 @@ Namespace O2S.Components.PDFView4NET
                     RaiseEvent PageClick(Me, New PageClickEventArgs())
                 End If
             Next
-            MyBase.OnMouseClick(e)
+            MyBase.OnMouseDown(e)
         End Sub
     End Class
 

@@ -1,6 +1,6 @@
-' Stand-in for O2S PDFView4NET: PDFPageView. Pages are shown as blank sheets of their size in one scrolling
-' column, with the page annotations drawn over them; the work modes let the user add, select, move and resize
-' annotations with the mouse and follow links.
+' Stand-in for O2S PDFView4NET: PDFPageView. Pages are shown as blank sheets of their size (one scrolling column,
+' two columns or a single page) with the page annotations drawn over them; the work modes let the user add, select,
+' move and resize annotations with the mouse and follow links.
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
@@ -14,8 +14,8 @@ Namespace O2S.Components.PDFView4NET
         Inherits UserControl
 
         Private Const Gap As Integer = 10, Px As Double = 96 / 72 / 100
-        Private doc As PDFDocument, pg As Integer, zm As Double = 100, fit As Integer = -1, wm As UserInteractiveWorkMode
-        Private showAnn As Boolean = True, key As String, sel As PDFAnnotation, upd As Integer, noTrack As Boolean, vOn As Boolean, hOn As Boolean
+        Private doc As PDFDocument, pg As Integer, zm As Double = 100, fit As Integer = -1, wm As UserInteractiveWorkMode, lay As PDFPageDisplayLayout = PDFPageDisplayLayout.OneColumn
+        Private showAnn As Boolean = True, key As String, sel As PDFAnnotation, upd As Integer, noTrack As Boolean, vOn As Boolean
         Private ReadOnly vs As New VScrollBar(), hs As New HScrollBar()
         ' drag: 0 none, 1 new annotation, 2 move, 3 resize, 4 pan, 5 link click
         Private drag As Integer, gk As Integer, dPage As Integer, p0 As Point, p1 As Point, s0 As Point, hit As PDFAnnotation
@@ -49,7 +49,6 @@ Namespace O2S.Components.PDFView4NET
         Public Property RenderingProgressDisplay As PDFRenderingProgressDisplayMode
         Public Property RequiredFormFieldHighlightColor As Color
         Public Property SubstituteFonts As Object
-        Public Property PageDisplayLayout As PDFPageDisplayLayout
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
@@ -59,7 +58,7 @@ Namespace O2S.Components.PDFView4NET
                 AddHandler b.ValueChanged, Sub() Scrolled()
                 AddHandler b.Scroll, Sub(s, e)
                                          Dim sb = DirectCast(s, ScrollBar)
-                                         sb.Value = Math.Max(0, Math.Min(e.NewValue, sb.Maximum))
+                                         sb.Value = Clamp(sb, e.NewValue)
                                          OnScroll(e)
                                      End Sub
             Next
@@ -113,6 +112,15 @@ Namespace O2S.Components.PDFView4NET
             Set(value As PDFZoomMode)
                 fit = value : Refit()
                 RaiseEvent ZoomModeChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property PageDisplayLayout As PDFPageDisplayLayout
+            Get
+                Return lay
+            End Get
+            Set(value As PDFPageDisplayLayout)
+                lay = value : Refit() : ScrollToPage(pg) : Invalidate()
             End Set
         End Property
 
@@ -207,18 +215,22 @@ Namespace O2S.Components.PDFView4NET
             Return CSng(zm * Px)
         End Function
 
-        ' Page rectangles in control pixels (scroll applied); cw/ch get the content size.
+        ' Page rectangles in control pixels (scroll applied; empty for pages not shown); cw/ch get the content size.
         Private Function Rects(Optional ByRef cw As Single = 0, Optional ByRef ch As Single = 0) As RectangleF()
-            Dim n = Count(), r(n - 1) As RectangleF, s = Sc(), y As Single = Gap, w As Single = 0
+            Dim n = Count(), r(n - 1) As RectangleF, s = Sc(), y As Single = Gap, hw As Single = 0, rh As Single = 0
+            Dim two = lay = PDFPageDisplayLayout.TwoColumnLeft
             For i = 0 To n - 1
-                Dim z = PageMap.Size(doc.Pages(i))
-                r(i) = New RectangleF(0, y, z.Width * s, z.Height * s)
-                y += r(i).Height + Gap : w = Math.Max(w, r(i).Width)
+                If lay = PDFPageDisplayLayout.SinglePage AndAlso i <> pg Then Continue For
+                Dim z = PageMap.Size(doc.Pages(i)), w = z.Width * s
+                Dim x = If(Not two, -w / 2, If(i Mod 2 = 0, -w - Gap / 2, Gap / 2))
+                r(i) = New RectangleF(x, y, w, z.Height * s)
+                hw = Math.Max(hw, Math.Max(-x, x + w)) : rh = Math.Max(rh, r(i).Height)
+                If Not two OrElse i Mod 2 = 1 OrElse i = n - 1 Then y += rh + Gap : rh = 0
             Next
-            cw = w + 2 * Gap : ch = y
-            Dim vw = Math.Max(cw, ClientSize.Width - If(vOn, vs.Width, 0))
+            cw = 2 * (hw + Gap) : ch = y
+            Dim cx = Math.Max(cw, ClientSize.Width - If(vOn, vs.Width, 0)) / 2
             For i = 0 To n - 1
-                r(i).Offset((vw - r(i).Width) / 2 - hs.Value, -vs.Value)
+                If r(i).Width > 0 Then r(i).Offset(cx - hs.Value, -vs.Value)
             Next
             Return r
         End Function
@@ -245,7 +257,7 @@ Namespace O2S.Components.PDFView4NET
             Rects(cw, ch)
             Dim v = ch > h, hh = cw > w - If(v, vs.Width, 0)
             If hh AndAlso Not v Then v = ch > h - hs.Height
-            vOn = v : hOn = hh
+            vOn = v
             vs.SetBounds(w - vs.Width, 0, vs.Width, h - If(hh, hs.Height, 0))
             hs.SetBounds(0, h - hs.Height, w - If(v, vs.Width, 0), hs.Height)
             SetBar(vs, v, ch, vs.Height) : SetBar(hs, hh, cw, hs.Width)
@@ -262,7 +274,7 @@ Namespace O2S.Components.PDFView4NET
 
         Private Sub Scrolled()
             Invalidate()
-            If noTrack OrElse Count() = 0 Then Return
+            If noTrack OrElse Count() = 0 OrElse lay = PDFPageDisplayLayout.SinglePage Then Return
             ' The current page is the one under the middle of the view (the first one at the top).
             Dim r = Rects(), cy = ClientSize.Height / 2, i = 0
             If vs.Value > 0 Then
@@ -274,6 +286,7 @@ Namespace O2S.Components.PDFView4NET
         End Sub
 
         Private Sub ScrollToPage(i As Integer)
+            If i >= Count() Then Return
             UpdateBars()
             noTrack = True
             vs.Value = Clamp(vs, CInt(Rects()(i).Top + vs.Value - Gap))
@@ -281,9 +294,11 @@ Namespace O2S.Components.PDFView4NET
         End Sub
 
         Private Sub GoPage(i As Integer, scroll As Boolean)
+            Dim old = pg
+            pg = i
             If scroll AndAlso Count() > 0 Then ScrollToPage(i)
-            If i = pg Then Return
-            pg = i : Invalidate()
+            If i = old Then Return
+            Invalidate()
             RaiseEvent PageNumberChanged(Me, EventArgs.Empty)
         End Sub
 
@@ -304,7 +319,8 @@ Namespace O2S.Components.PDFView4NET
         Private Sub Refit()
             If fit < 0 OrElse Count() = 0 Then Return
             Dim z = PageMap.Size(doc.Pages(pg))
-            Dim kw = (ClientSize.Width - SystemInformation.VerticalScrollBarWidth - 2 * Gap) / (z.Width * Px)
+            Dim two = If(lay = PDFPageDisplayLayout.TwoColumnLeft, 2, 1)
+            Dim kw = (ClientSize.Width - SystemInformation.VerticalScrollBarWidth - (1 + two) * Gap) / (two * z.Width * Px)
             Dim kh = (ClientSize.Height - 2 * Gap) / (z.Height * Px)
             Select Case CType(fit, PDFZoomMode)
                 Case PDFZoomMode.FitWidth : SetZoom(kw)
@@ -377,7 +393,7 @@ Namespace O2S.Components.PDFView4NET
             Return RectangleF.FromLTRB(l, t, rt, b)
         End Function
 
-        ' 1 rectangle, 2 ellipse, 3 highlight, 4 line, 5 ink, 6 free text, 7 stamp, 0 none.
+        ' 1 rectangle, 2 ellipse, 3 highlight, 4 line, 5 ink, 6 free text, 7 stamp, 8 file attachment, 0 none.
         Private Function NewKind() As Integer
             Select Case wm
                 Case UserInteractiveWorkMode.MoveRectangleAnnotation, UserInteractiveWorkMode.Square : Return 1
@@ -387,6 +403,7 @@ Namespace O2S.Components.PDFView4NET
                 Case UserInteractiveWorkMode.INK_NEW_ANNOTATION, UserInteractiveWorkMode.Pencil : Return 5
                 Case UserInteractiveWorkMode.MoveFreeTextAnnotation, UserInteractiveWorkMode.EditText : Return 6
                 Case UserInteractiveWorkMode.StampAnnotation : Return 7
+                Case UserInteractiveWorkMode.FileAttachmentAnnotation : Return 8
             End Select
             Return 0
         End Function
@@ -437,7 +454,8 @@ Namespace O2S.Components.PDFView4NET
                 drag = 4 : s0 = New Point(hs.Value, vs.Value)
             ElseIf e.Button = MouseButtons.Left OrElse e.Button = MouseButtons.Right Then
                 Dim si = If(sel Is Nothing, -1, PageOf(sel))
-                If e.Button = MouseButtons.Left AndAlso si >= 0 Then
+                Dim mv = e.Button = MouseButtons.Left AndAlso wm <= UserInteractiveWorkMode.EditAnnotation
+                If mv AndAlso si >= 0 Then
                     Dim sr = Map(si).RectScr(sel.PDFRectangle)
                     For k = 0 To 7
                         If Rectangle.Inflate(Grip(sr, k), 2, 2).Contains(p0) Then drag = 3 : gk = k : dPage = si
@@ -455,7 +473,7 @@ Namespace O2S.Components.PDFView4NET
                             If e.Button = MouseButtons.Left Then drag = 5 : hit = a
                         Else
                             sel = a : Invalidate()
-                            If e.Button = MouseButtons.Left Then drag = 2 : dPage = i
+                            If mv Then drag = 2 : dPage = i
                             RaiseEvent AnnotationClick(Me, New AnnotationClickEventArgs(a))
                         End If
                     End If
@@ -485,7 +503,7 @@ Namespace O2S.Components.PDFView4NET
             ElseIf (d = 2 OrElse d = 3) AndAlso mv AndAlso sel IsNot Nothing Then
                 Dim m = Map(dPage), a = sel, o = a.PDFRectangle
                 a.PDFRectangle = m.RectPdf(Moved(m.RectScr(o), d))
-                Shift(a, o, a.PDFRectangle)
+                Shift(a, o, a.PDFRectangle, d = 3)
                 If d = 2 Then RaiseEvent AfterAnnotationMove(Me, New AfterAnnotationMoveEventArgs(a)) Else RaiseEvent AfterAnnotationResize(Me, New AfterAnnotationResizeEventArgs(a))
             ElseIf d = 5 AndAlso Not mv Then
                 RunLink(DirectCast(hit, PDFLinkAnnotation))
@@ -507,23 +525,18 @@ Namespace O2S.Components.PDFView4NET
             MyBase.OnMouseWheel(e)
         End Sub
 
-        ' Moves and scales the points of a line or text markup with its rectangle (ink points are left to
-        ' the program, which shifts them itself after a move).
-        Private Shared Sub Shift(a As PDFAnnotation, o As PDFRectangle, n As PDFRectangle)
-            Dim sx = If(o.URX = o.LLX, 1, (n.URX - n.LLX) / (o.URX - o.LLX)), sy = If(o.URY = o.LLY, 1, (n.URY - n.LLY) / (o.URY - o.LLY))
-            Dim fx As Func(Of Double, Double) = Function(x) n.LLX + (x - o.LLX) * sx
-            Dim fy As Func(Of Double, Double) = Function(y) n.LLY + (y - o.LLY) * sy
-            If TypeOf a Is PDFLineAnnotation Then
-                Dim l = DirectCast(a, PDFLineAnnotation), s = l.StartPoint, t = l.EndPoint
-                l.SetLinePoints(New PDFPoint(fx(s.X), fy(s.Y)), New PDFPoint(fx(t.X), fy(t.Y)))
-            ElseIf TypeOf a Is PDFTextMarkupAnnotation Then
-                Dim q = DirectCast(a, PDFTextMarkupAnnotation).QuadPoints
-                If q IsNot Nothing Then
-                    For k = 0 To q.Length - 2 Step 2
-                        q(k) = fx(q(k)) : q(k + 1) = fy(q(k + 1))
-                    Next
-                End If
-            End If
+        ' Moves and scales set quadrilaterals of a text markup with its rectangle, and ink strokes on a resize (a line
+        ' follows its rectangle; after a move the program shifts ink points itself).
+        Private Shared Sub Shift(a As PDFAnnotation, o As PDFRectangle, n As PDFRectangle, resize As Boolean)
+            If o.Width = 0 OrElse o.Height = 0 Then Return
+            Dim t = TryCast(a, PDFTextMarkupAnnotation), k = TryCast(a, PDFInkAnnotation)
+            Dim l As IEnumerable(Of Double()) = If(t IsNot Nothing, {t.QuadPoints}, If(k IsNot Nothing AndAlso resize, k.Points, Nothing))
+            If l Is Nothing Then Return
+            For Each q In l
+                For j = 0 To q.Length - 2 Step 2
+                    q(j) = n.LLX + (q(j) - o.LLX) * n.Width / o.Width : q(j + 1) = n.LLY + (q(j + 1) - o.LLY) * n.Height / o.Height
+                Next
+            Next
         End Sub
 
         Private Sub AddNew()
@@ -574,12 +587,15 @@ Namespace O2S.Components.PDFView4NET
                 Case 7
                     r.Size = New SizeF(90 * Sc(), 30 * Sc())
                     Dim st As New PDFStampAnnotation()
-                    st.Color = PageMap.Rgb(Color.Red)
+                    st.Color = PageMap.Rgb(Color.Red) : st.Icon = PDFStampAnnotationIcon.Draft
                     a = st
+                Case 8
+                    r.Size = New SizeF(20 * Sc(), 20 * Sc())
+                    a = New PDFFileAttachmentAnnotation() With {.Color = PageMap.Rgb(Color.Gold), .Icon = PDFFileAttachmentAnnotationIcon.Paperclip}
             End Select
             If a Is Nothing Then Return
             a.PDFRectangle = m.RectPdf(r)
-            RaiseEvent BeforeAnnotationAdd(Me, New BeforeAnnotationAddEventArgs())
+            RaiseEvent BeforeAnnotationAdd(Me, New BeforeAnnotationAddEventArgs(a))
             doc.Pages(dPage).Annotations.Add(a)
             Invalidate()
             RaiseEvent AfterAnnotationAdd(Me, New AfterAnnotationAddEventArgs(a))

@@ -140,11 +140,11 @@ Namespace O2S.Components.PDFView4NET
                 Else
                     Using p As New Pen(c, Math.Max(2 * S, 1)), fn As New Font("Arial", Math.Max(r.Height / 3, 1), FontStyle.Bold, GraphicsUnit.Pixel)
                         g.DrawRectangle(p, r.X, r.Y, r.Width, r.Height)
-                        g.DrawString(If(st.IconName, st.Icon.ToString()), fn, New SolidBrush(c), r, New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+                        g.DrawString(If(String.IsNullOrEmpty(st.IconName), st.Icon.ToString(), st.IconName), fn, New SolidBrush(c), r, New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
                     End Using
                 End If
             ElseIf TypeOf a Is PDFTextAnnotation OrElse TypeOf a Is PDFFileAttachmentAnnotation Then
-                Dim ir As New RectangleF(r.X, r.Y, 20 * S, 20 * S)
+                Dim ir = If(r.Width > 4 AndAlso r.Height > 4, r, New RectangleF(r.X, r.Y, 20 * S, 20 * S))
                 g.FillRectangle(New SolidBrush(If(c.ToArgb() = Color.Black.ToArgb(), Color.Gold, c)), ir)
                 g.DrawRectangle(Pens.Black, ir.X, ir.Y, ir.Width, ir.Height)
                 For i = 1 To 3

@@ -11,7 +11,9 @@ Namespace O2S.Components.PDFView4NET
     End Enum
 
     Public Enum PDFPageDisplayLayout
+        SinglePage
         OneColumn
+        TwoColumnLeft
     End Enum
 
     Public Enum PDFRenderingProgressDisplayMode
@@ -20,6 +22,13 @@ Namespace O2S.Components.PDFView4NET
         None
     End Enum
 
+    ' Degrees, as the program converts page rotations into it.
+    Public Enum PDFRotationMode
+        None = 0
+        Rotate180 = 180
+    End Enum
+
+    ' Modes up to EditAnnotation select, move and resize annotations; the Move*, INK, Stamp and FileAttachment ones draw new ones.
     Public Enum UserInteractiveWorkMode
         [Default]
         None
@@ -43,6 +52,7 @@ Namespace O2S.Components.PDFView4NET
         MoveFreeTextAnnotation
         INK_NEW_ANNOTATION
         StampAnnotation
+        FileAttachmentAnnotation
         Pencil
         Square
         Circle
@@ -54,12 +64,16 @@ Namespace O2S.Components.PDFView4NET
         Inherits EventArgs
     End Class
 
-    Public Class BeforeAnnotationAddEventArgs
+    Public Class AfterLinkExecuteEventArgs
         Inherits EventArgs
     End Class
 
-    Public Class AfterLinkExecuteEventArgs
+    Public Class BeforeAnnotationAddEventArgs
         Inherits EventArgs
+        Public ReadOnly Property Annotation As PDFAnnotation
+        Friend Sub New(a As PDFAnnotation)
+            Annotation = a
+        End Sub
     End Class
 
     Public Class AnnotationClickEventArgs
