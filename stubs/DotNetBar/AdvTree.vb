@@ -137,7 +137,8 @@ Namespace DevComponents.AdvTree
             RaiseEvent AfterNodeSelect(Me, New AdvTreeNodeEventArgs)
             RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
         End Sub
-        ' Column i starts where columns 0..i-1 end; cell 0 starts at the node's indented text.
+        ' Column i starts where columns 0..i-1 end (a StretchToFill column takes the width the others leave); cell 0 starts
+        ' at the node's indented text.
         Protected Overrides Sub OnDrawNode(e As DrawTreeNodeEventArgs)
             Dim n = TryCast(e.Node, Node), b = e.Bounds
             If n Is Nothing OrElse b.IsEmpty Then e.DrawDefault = True : Return
@@ -146,8 +147,10 @@ Namespace DevComponents.AdvTree
             Using br As New SolidBrush(bg)
                 e.Graphics.FillRectangle(br, b.X, b.Y, ClientSize.Width - b.X, b.Height)
             End Using
+            Dim ws = Columns.Select(Function(c) c.Width.Absolute).ToList(), k = Columns.FindIndex(Function(c) c.StretchToFill)
+            If k >= 0 Then ws(k) = Math.Max(Columns(k).MinimumWidth, ClientSize.Width - ws.Sum() + ws(k))
             For i = 0 To n.Cells.Count - 1
-                Dim w = If(i < Columns.Count, Columns(i).Width.Absolute, 150), l = If(i = 0, b.X, x)
+                Dim w = If(i < ws.Count, ws(i), 150), l = If(i = 0, b.X, x)
                 TextRenderer.DrawText(e.Graphics, If(n.Cells(i).Text, "").Replace(vbCrLf, " "), Font, New Rectangle(l, b.Y, x + w - l, b.Height),
                     If(sel, SystemColors.HighlightText, ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
                 x += w

@@ -11,7 +11,7 @@ Namespace DevComponents.DotNetBar
         Implements ISupportInitialize
         Friend ReadOnly S As New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .AutoSize = False, .Dock = DockStyle.None}
         Friend ReadOnly Tb As SubItemsCollection
-        Friend Sel As BaseItem, Pend As Integer = -1, Li As Integer = -1, AtBottom As Boolean, Only As Boolean, NoTabs As Boolean
+        Friend Sel As BaseItem, Pend As Integer = -1, Li As Integer = -1, Hb As Integer, AtBottom As Boolean, Only As Boolean, NoTabs As Boolean, Init As Boolean
         Friend SelFont As Font, Fix As Size
 
         Friend Sub New()
@@ -19,10 +19,12 @@ Namespace DevComponents.DotNetBar
             Controls.Add(S)
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
         End Sub
+        ' No selection events while the designer code initialises the control.
         Private Sub BeginInit() Implements ISupportInitialize.BeginInit
+            Init = True
         End Sub
         Private Sub EndInit() Implements ISupportInitialize.EndInit
-            Relayout()
+            Init = False : Relayout()
         End Sub
         Friend Overridable Sub Changing(t As BaseItem)
         End Sub
@@ -33,9 +35,9 @@ Namespace DevComponents.DotNetBar
         End Sub
         Friend Sub Pick(t As BaseItem)
             If t Is Sel OrElse (t IsNot Nothing AndAlso Not Tb.Contains(t)) Then Return
-            If t IsNot Nothing Then Changing(t)
+            If t IsNot Nothing AndAlso Not Init Then Changing(t)
             Sel = t : Relayout()
-            If t IsNot Nothing Then Changed()
+            If t IsNot Nothing AndAlso Not Init Then Changed()
         End Sub
         Friend Property Index As Integer
             Get
@@ -70,19 +72,25 @@ Namespace DevComponents.DotNetBar
             Next
             PerformLayout()
         End Sub
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e) : PerformLayout()
+        End Sub
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
             MyBase.OnControlAdded(e)
             If e.Control IsNot S Then Relayout()
         End Sub
-        ' The strip's band is kept out of the client area by Padding, so a docked panel fills the rest.
+        ' The strip's band is kept out of the display area, so a docked panel fills the rest.
+        Public Overrides ReadOnly Property DisplayRectangle As Rectangle
+            Get
+                Return New Rectangle(0, If(AtBottom, 0, Hb), ClientSize.Width, Math.Max(0, ClientSize.Height - Hb))
+            End Get
+        End Property
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             Dim h = 0
             For Each i As ToolStripItem In S.Items
                 If i.Available Then h = Math.Max(h, i.GetPreferredSize(Size.Empty).Height + i.Margin.Vertical + S.Padding.Vertical)
             Next
-            h = If(NoTabs, 0, If(Only, Height, Math.Max(h, 25)))
-            Dim pd = If(AtBottom, New Padding(0, 0, 0, h), New Padding(0, h, 0, 0))
-            If Padding <> pd Then Padding = pd
+            h = If(NoTabs, 0, If(Only, Height, Math.Max(h, 25))) : Hb = h
             MyBase.OnLayout(e)
             S.Visible = Not NoTabs
             S.SetBounds(0, If(AtBottom, Height - h, 0), Width, h)

@@ -15,7 +15,7 @@ Namespace DevComponents.Editors
         Public Property Image As Image
         Public Property FontSize As Single
         Public Overrides Function ToString() As String
-            Return Text
+            Return If(Text, "")
         End Function
     End Class
 
@@ -70,7 +70,7 @@ Namespace DevComponents.Editors
                 Return CInt(MyBase.Value)
             End Get
             Set(value As Integer)
-                MyBase.Value = value
+                MyBase.Value = Math.Max(Minimum, Math.Min(Maximum, value))
             End Set
         End Property
         Public ReadOnly Property BackgroundStyle As New ElementStyle
@@ -89,10 +89,13 @@ Namespace DevComponents.Editors
         Public Sub New()
             DecimalPlaces = 2 : Minimum = -1000000000 : Maximum = 1000000000
         End Sub
-        Public Shadows ReadOnly Property Value As Double
+        Public Shadows Property Value As Double
             Get
                 Return CDbl(MyBase.Value)
             End Get
+            Set(value As Double)
+                MyBase.Value = Math.Max(Minimum, Math.Min(Maximum, CDec(value)))
+            End Set
         End Property
         Public Property MaxValue As Double
             Get

@@ -403,7 +403,7 @@ Namespace DevComponents.DotNetBar
             MyBase.New(New ToolStripMenuItem)
         End Sub
         Public Overrides Function ToString() As String
-            Return Text
+            Return If(Text, "")
         End Function
     End Class
 
