@@ -11,7 +11,7 @@ Namespace DevComponents.DotNetBar
         Friend ReadOnly V As ToolStripItem, IsTab As Boolean
         Friend Own As SubItemsCollection
         Friend Pg As Control
-        Private _sub As SubItemsCollection, _bg As Boolean, _st As Boolean
+        Private _sub As SubItemsCollection, _bg As Boolean, _st As Boolean, _auto As Boolean
         Public Event Click As EventHandler
 
         Friend Sub New(v As ToolStripItem, Optional tab As Boolean = False)
@@ -29,14 +29,16 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As String)
                 V.Name = value
+                ' A button known only by its (here blank) image shows the last part of its name, so it can be found.
+                If V.Text = "" AndAlso TypeOf Me Is ButtonItem AndAlso Not IsTab Then V.Text = value.Substring(value.LastIndexOf("_"c) + 1) : _auto = True
             End Set
         End Property
         Public Overridable Property Text As String
             Get
-                Return V.Text
+                Return If(_auto, "", V.Text)
             End Get
             Set(value As String)
-                V.Text = value
+                V.Text = value : _auto = False
             End Set
         End Property
         Public Property Tooltip As String
