@@ -14,6 +14,7 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/8089) 2>/dev/null; then
 fi
 run="mono $out/allaBex.exe $out/allaBex.txt"
 [ -n "${DISPLAY:-}" ] || run="xvfb-run -a -s '-screen 0 1280x1024x24' $run"
-# each participant keeps its settings (Mono's registry lives under HOME) in a home of its own
+# each participant keeps its settings (Mono's registry lives under HOME) in a home of its own, and is a user of its own
+# (My.Application's single-instance check is per user)
 mkdir -p "$HOME/.allaBex/participant$n"
-HOME="$HOME/.allaBex/participant$n" eval exec "$run"
+HOME="$HOME/.allaBex/participant$n" USER="participant$n" eval exec "$run"

@@ -69,7 +69,7 @@ Partial Public Class Form1
         Dim telnoNorStampName1 As String = ""
         Dim whitepage_page As Integer = 0
 
-        If xml_filename.EndsWith("_whitepgae.xml") Or xml_filename.EndsWith("_whiteshare.xml") Then
+        If xml_filename.EndsWith("_whitepage.xml") Or xml_filename.EndsWith("_whiteshare.xml") Then
             Dim xtr_xml As XmlTextReader = New XmlTextReader(xml_filename)
             xtr_xml.XmlResolver = Nothing
             While xtr_xml.Read()
@@ -151,7 +151,7 @@ Partial Public Class Form1
                         End If
 
                         If Not IO.File.Exists(g_filename) Then
-                            If g_filename.EndsWith("_whitepgae.pdf") Or g_filename.EndsWith("_whiteshare.pdf") Then
+                            If g_filename.EndsWith("_whitepage.pdf") Or g_filename.EndsWith("_whiteshare.pdf") Then
                                 Dim pdfdocument1 As O2S.Components.PDF4NET.PDFDocument = New O2S.Components.PDF4NET.PDFDocument()
                                 pdfdocument1.SerialNumber = "PDF4NET-XXXXX-XXXXX-XXXXX-XXXXX-XXXXX"
                                 For index = 1 To whitepage_page

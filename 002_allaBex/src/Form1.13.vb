@@ -466,6 +466,17 @@ Partial Public Class Form1
 
         End If
         Dim blCreate As Boolean = False
+        ' The Recent list that Form1_Load reads back: FileList1 to FileList4 hold "&n path", newest first.
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\System Technology i\telnoNor Viewer")
+        Dim files As New List(Of String) From {filename}
+        For idx As Integer = 1 To 4
+            Dim v As String = CStr(key.GetValue("FileList" & idx, "")).Replace("&" & idx & " ", "")
+            If v <> "" AndAlso v <> filename Then files.Add(v)
+        Next
+        For idx As Integer = 1 To Math.Min(4, files.Count)
+            key.SetValue("FileList" & idx, "&" & idx & " " & files(idx - 1))
+        Next
+        key.Close()
 
     End Sub
 

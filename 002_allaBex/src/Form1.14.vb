@@ -1357,6 +1357,7 @@ Partial Public Class Form1
                         Dim strguid As String = guid.ToString()
 
                         pdf_manager.OwnerPassword = Encoding.UTF8.GetBytes(strguid)
+                        pdf_savedoc.SecurityManager = pdf_manager
 
                         pdf_savedoc.Save(SaveFileDialog1.FileName)
                         pdf_savedoc = Nothing

@@ -200,10 +200,13 @@ Partial Public Class Form1
                 End If
 
                 If CInt(msgs(1)) = 3 Then
+                    form.PdfPageView1.ZoomMode = PDFZoomMode.FitHeight
                 End If
                 If CInt(msgs(1)) = 2 Then
+                    ButtonItem_Layout1_Click(ButtonItem_Layout1, Nothing)
                 End If
                 If CInt(msgs(1)) = 1 Then
+                    ButtonItem_PageLayout_Click(ButtonItem_PageLayout, Nothing)
                 End If
 
             End If
@@ -330,7 +333,7 @@ Partial Public Class Form1
                 End If
 
                 g_lockpass = ""
-                For Each form3 In Me.MdiChildren
+                For Each form3 In Me.MdiChildren.OfType(Of FormDocument)()
                     form3.PdfPageView1.Visible = True
                 Next
                 LabelItem_Status.Text = My.Resources.Resources.STATUS_REMOTE_ACTION + msgs(0)
@@ -345,7 +348,7 @@ Partial Public Class Form1
                 End If
 
                 g_lockpass = DecodeBase64(msgs(1))
-                For Each form3 In Me.MdiChildren
+                For Each form3 In Me.MdiChildren.OfType(Of FormDocument)()
                     form3.PdfPageView1.Visible = False
                 Next
                 Dim lk As FormLock

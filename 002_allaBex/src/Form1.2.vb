@@ -170,8 +170,9 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub Form1_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
-        ' F1 opens the help file named by HelpProvider1 at its topic page.
-        Help.ShowHelp(Me, Me.HelpProvider1.HelpNamespace, HelpNavigator.Topic)
+        ' F1 opens the help file named by HelpProvider1 (at its default page; Mono's overload with a
+        ' HelpNavigator does nothing).
+        Help.ShowHelp(Me, Me.HelpProvider1.HelpNamespace)
     End Sub
     Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' With no document window open, the page keys do nothing.

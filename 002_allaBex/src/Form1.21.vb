@@ -21,19 +21,19 @@ Partial Class Form1
 
         Dim annotation As PDFStrikeOutAnnotation = Nothing
 
-        newForm = change_ActiveDocuemnt(str_values(8))
+        newForm = change_ActiveDocuemnt(str_values(9))
 
         If newForm Is Nothing Then
             LabelItem_Status.Text = My.Resources.STATUS_REMOTE_INVALID & str_val(0)
             Exit Sub
         End If
 
-        change_PageNumber(newForm, str_values(9))
+        change_PageNumber(newForm, str_values(10))
 
         g_adminname = DecodeBase64(str_values(0))
-        If str_values.Length > 10 Then
-            If newForm.ha_annotation_indexid.ContainsKey(str_values(10)) Then
-                annotation = DirectCast(newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid.Item(str_values(10)))), PDFStrikeOutAnnotation)
+        If str_values.Length > 11 Then
+            If newForm.ha_annotation_indexid.ContainsKey(str_values(11)) Then
+                annotation = DirectCast(newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid.Item(str_values(11)))), PDFStrikeOutAnnotation)
             End If
         Else
 
@@ -181,19 +181,19 @@ Partial Class Form1
 
         Dim annotation As PDFUnderlineAnnotation = Nothing
 
-        newForm = change_ActiveDocuemnt(str_values(8))
+        newForm = change_ActiveDocuemnt(str_values(9))
 
         If newForm Is Nothing Then
             LabelItem_Status.Text = My.Resources.STATUS_REMOTE_INVALID & str_val(0)
             Exit Sub
         End If
 
-        change_PageNumber(newForm, str_values(9))
+        change_PageNumber(newForm, str_values(10))
 
         g_adminname = DecodeBase64(str_values(0))
-        If str_values.Length > 10 Then
-            If newForm.ha_annotation_indexid.ContainsKey(str_values(10)) Then
-                annotation = DirectCast(newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid.Item(str_values(10)))), PDFUnderlineAnnotation)
+        If str_values.Length > 11 Then
+            If newForm.ha_annotation_indexid.ContainsKey(str_values(11)) Then
+                annotation = DirectCast(newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid.Item(str_values(11)))), PDFUnderlineAnnotation)
             End If
         Else
 

@@ -492,6 +492,8 @@ Partial Public Class Form1
         frmdocument.PdfPageView1.WorkMode = UserInteractiveWorkMode.SelectText
         g_workmode = UserInteractiveWorkMode.SelectText
         frmdocument.PdfPageView1.Cursor = Cursors.Arrow
+        ' The text menu (Copy text) until an annotation click attaches the annotation menu.
+        frmdocument.PdfPageView1.ContextMenuStrip = frmdocument.ContextMenuStrip4
         LabelItem_Status.Text = My.Resources.STATUS_WORKSELECT
     End Sub
 

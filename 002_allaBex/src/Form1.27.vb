@@ -221,6 +221,48 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Answer History
+    ''' </summary>
+    Private Sub ButtonItem_QuizReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_QuizReport.Click
+        Dim form = New FormHistory
+        form.frmForm1 = Me
+        form.Display_Data()
+        form.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Participant List
+    ''' </summary>
+    Private Sub ButtonItem_UserList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_UserList.Click
+        ' A checked button means frmList is open, so a second click closes it; its FormClosed unchecks the button.
+        If ButtonItem_UserList.Checked Then
+            frmList.Close()
+            Return
+        End If
+        frmList = New FormList
+        frmList.frmForm1 = Me
+        frmList.Show(Me)
+        frmList.LoadData()
+        ButtonItem_UserList.Checked = True
+    End Sub
+
+    ''' <summary>
+    ''' Comment List
+    ''' </summary>
+    Private Sub ButtonItem_CommentList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_CommentList.Click
+        If GetFormDocument() Is Nothing Then
+            Return
+        End If
+        If frmCommentList Is Nothing OrElse frmCommentList.IsDisposed Then
+            frmCommentList = New FormCommentList
+            frmCommentList.frmForm1 = Me
+            frmCommentList.Show(Me)
+        Else
+            frmCommentList.Activate()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Show Bookmark
     ''' </summary>
     ''' <param name="sender"></param>

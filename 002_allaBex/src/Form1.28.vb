@@ -576,13 +576,15 @@ Partial Public Class Form1
     Private Sub PrintPreviewDialog1_Load(sender As Object, e As EventArgs) Handles PrintPreviewDialog1.Load
         ' The same dialog instance is reused, so the toolbar is patched only on its first load.
         ' Without the flag, each load would remove the replacement button as well. Controls(1)
-        ' must be the dialog's ToolStrip, and its item 0 its print button.
+        ' is the dialog's ToolStrip, and its item 0 its print button; Mono's dialog has a ToolBar
+        ' instead, whose own print button is left as it is.
         If print_toolbar_flg = False Then
             print_toolbar_flg = True
             Dim toolStrip As ToolStrip
             Dim img As Image
 
-            toolStrip = CType(PrintPreviewDialog1.Controls(1), ToolStrip)  'ToolStrip
+            toolStrip = TryCast(PrintPreviewDialog1.Controls(1), ToolStrip)  'ToolStrip
+            If toolStrip Is Nothing Then Exit Sub
 
             img = toolStrip.Items(0).Image
             ' The built-in print button is replaced by one with the same image that calls

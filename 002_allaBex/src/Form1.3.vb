@@ -445,8 +445,9 @@ Partial Public Class Form1
             g_screencapturekey = InstructorKey.GetValue("ScreenCaptureKey", "1")
             g_screencapturepath = InstructorKey.GetValue("ScreenCapturePath", System.IO.Path.GetTempPath())
             g_screencapturemode = InstructorKey.GetValue("ScreenCaptureMode", "1")
-            If Not Mid(g_screencapturepath, g_screencapturepath.Length, 1) = "\" Then
-                g_screencapturepath = g_screencapturepath & "\"
+            ' The folder's own separator: picture files are written and read through GDI+, which does not map "\" on Mono.
+            If Not Mid(g_screencapturepath, g_screencapturepath.Length, 1) = IO.Path.DirectorySeparatorChar Then
+                g_screencapturepath = g_screencapturepath & IO.Path.DirectorySeparatorChar
             End If
             If CStr(InstructorKey.GetValue("SaveServerSync", "1")) = "1" Then
                 g_Save_ServerSync = True
@@ -564,6 +565,7 @@ Partial Public Class Form1
             g_oaboard = InstructorKey.GetValue("oaboard", False)
 
             g_instructor = InstructorKey.GetValue("instructor", False)
+            g_nonename = InstructorKey.GetValue("nonename", False)
 
 
             g_socket_packet_compress = InstructorKey.GetValue("socket_packet_compress", True)

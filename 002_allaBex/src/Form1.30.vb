@@ -493,6 +493,7 @@ Partial Public Class Form1
             If g_serverversion < 3 Then
                 Timer2.Enabled = True
             Else
+                Me.sseStop()
                 Me.sseStart()
             End If
         End If

@@ -252,7 +252,7 @@ Partial Public Class Form1
                 annotation_xml &= newForm.PdfPageView1.PageNumber & Chr(1)
                 annotation_xml &= CType(ap3, PDFAnnotation).ID
                 ' The ink ID is recorded in ha_annotation_indexid before either send path is
-                ' chosen. Highlights are recorded the same way, and the other types are not.
+                ' chosen. Highlights are recorded the same way, the other types by AfterAnnotationAdd.
                 newForm.ha_annotation_indexid.Add(CType(ap3, PDFAnnotation).ID, CType(ap3, PDFAnnotation).ID)
                 ' The length of the whole serialized string is compared with max_bookmark_count.
                 ' Shorter payloads are broadcast inline. Longer ones are uploaded, and only the

@@ -189,9 +189,34 @@ Partial Public Class Form1
         If flag = True Then
 
             ButtonItem_AllDelete.Enabled = True
+            If Not Timer_AutoSave.Enabled Then Timer_AutoSave.Interval = Math.Max(1, g_AutoSave_Interval) * 60000 : Timer_AutoSave.Start()
 
         End If
 
+    End Sub
+
+    ' Autosave for recovery (MSG_CONF_RECOV): g_AutoSave_Interval minutes after a change, each changed document in the
+    ' user's temp folder is saved as <file>.sav and its notes as <file>.note, which Download_Contents/Load_Contents read back.
+    Friend WithEvents Timer_AutoSave As New System.Windows.Forms.Timer
+    Private Sub Timer_AutoSave_Tick(sender As Object, e As EventArgs) Handles Timer_AutoSave.Tick
+        Timer_AutoSave.Stop()
+        If IsDisposed Then Return
+        For Each doc As FormDocument In MdiChildren.OfType(Of FormDocument)()
+            If Not (doc.DocumentChange AndAlso doc.FileName.StartsWith(Path.GetTempPath & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(g_username)) & "\")) Then Continue For
+            doc.PdfDocument1.Save(doc.FileName & ".sav")
+            Using w As New System.Xml.XmlTextWriter(doc.FileName & ".note", System.Text.Encoding.UTF8)
+                w.WriteStartElement("telnoNorView_View")
+                For Each id As String In doc.ha_origianl_id.Keys
+                    w.WriteStartElement("telnoNorView_OriginalAnnotation") : w.WriteAttributeString("ID", id) : w.WriteEndElement()
+                Next
+                For p As Integer = 0 To doc.PdfDocument1.PageCount - 1
+                    w.WriteStartElement("telnoNorView_Page") : w.WriteAttributeString("page", CStr(p + 1))
+                    w.WriteStartElement("telnoNorView_Notes") : w.WriteAttributeString("CreationDate", doc.notes_creationDate(p)) : w.WriteAttributeString("ModifiedDate", doc.notes_modifiedDate(p))
+                    w.WriteString(doc.notes_text(p)) : w.WriteEndElement() : w.WriteEndElement()
+                Next
+                w.WriteEndElement()
+            End Using
+        Next
     End Sub
 
 
@@ -223,11 +248,13 @@ Partial Public Class Form1
 
         ' In the shared whiteboard window, annotations are always broadcast, whatever the admin
         ' and sync state.
-        If Me.Text = My.Resources.TEXT_SHAREDWHITEBOARD Then
+        If newForm.Text = My.Resources.TEXT_SHAREDWHITEBOARD Then
             flag = True
         End If
 
         AfterAnnotation(e.Annotation, flag, newForm)
+        ' A sent annotation is known by its own ID, which its later edits, moves and deletion carry to the others.
+        If flag AndAlso Not newForm.ha_annotation_indexid.ContainsKey(e.Annotation.ID) Then newForm.ha_annotation_indexid.Add(e.Annotation.ID, e.Annotation.ID)
 
         ' This count is captured before save_AnnotationInfo for the same reason: the difference
         ' grows the comment list by exactly the new entries.

@@ -149,9 +149,9 @@ Partial Public Class Form1
                                         Dim roomids() As String = rommid_list.Item(i).InnerText.Split(",")
                                         For sti As Integer = 0 To sttdates.Length - 1
                                             If System.IO.Directory.Exists(g_ekitpath & CourseID.Item(i).InnerText) Then
-                                                init_text(i) = "○"
+                                                init_text(index) = "○"
                                             Else
-                                                init_text(i) = ""
+                                                init_text(index) = ""
                                             End If
                                             ' These arrays are keyed by the running row index,
                                             ' not by the course index i. One course can yield
@@ -161,7 +161,7 @@ Partial Public Class Form1
                                             courseids(index) = course_Name.Item(i).InnerText
                                             courseschids(index) = courseschid.Item(i).InnerText
 
-                                            Dim itm() As String = {CourseID.Item(i).InnerText, course_Name.Item(i).InnerText, sttdates(sti) & " " & stttimes(sti) & "～" & endtimes(sti), "", roomnames(sti), init_text(i)}
+                                            Dim itm() As String = {CourseID.Item(i).InnerText, course_Name.Item(i).InnerText, sttdates(sti) & " " & stttimes(sti) & "～" & endtimes(sti), "", roomnames(sti), init_text(index)}
                                             Dim lvi As New ListViewItem(itm)
 
                                             lvi.Tag = index

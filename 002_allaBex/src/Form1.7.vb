@@ -649,7 +649,7 @@ Partial Public Class Form1
                 g_filename = tag
                 g_pdf_filename = tag
 
-                ButtonItem_New_Click(Nothing, Nothing)
+                ButtonItem_New_Click(sender, e)
 
             Else
                 g_xml_filename = tag

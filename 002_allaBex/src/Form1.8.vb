@@ -658,7 +658,7 @@ Partial Public Class Form1
 
             value_whitepage.Add("UserID", g_iesUserID)
             value_whitepage.Add("CourseID", g_courseid)
-            value_whitepage.Add("FileName", g_courseid & "_whitepage.xml")
+            value_whitepage.Add("FileName", g_courseid & "_whitepage.pdf")
             data_whitepage.Add("xml", MakeRestXML(value_whitepage))
             data_whitepage2 = HTTPSend_PostData(strwhitepageUrl, data_whitepage, -1)
             Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " ホワイトボードのダウンロード終了 " & g_courseid & "_whitepage.xml")
@@ -792,7 +792,7 @@ Partial Public Class Form1
 
             value_whitepage_shere.Add("UserID", g_iesUserID)
             value_whitepage_shere.Add("CourseID", g_courseid)
-            value_whitepage_shere.Add("FileName", g_courseid & "_whiteshare.xml")
+            value_whitepage_shere.Add("FileName", g_courseid & "_whiteshare.pdf")
             data_whitepage_shere.Add("xml", MakeRestXML(value_whitepage_shere))
             data_whitepage2_shere = HTTPSend_PostData(strwhitepageUrl_shere, data_whitepage_shere, -1)
             Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " ホワイトボードのダウンロード終了 " & g_courseid & "_whiteshare.xml")

@@ -94,6 +94,7 @@ Partial Public Class Form1
 
                     pdfname = r.GetAttribute("file")
                     pdftitle = r.GetAttribute("name")
+                    pdfzip = ""
                     If r.GetAttribute("zip") IsNot Nothing Then
                         pdfzip = r.GetAttribute("zip")
                         If (pdfzip = "true") Then
@@ -122,7 +123,7 @@ Partial Public Class Form1
         Dim user_folder As String
         user_folder = Convert.ToBase64String(Encoding.UTF8.GetBytes(g_username))
 
-        course_data = New System.IO.StreamWriter(tmp + user_folder + "\course.tmp", False, System.Text.Encoding.UTF8)
+        course_data = New System.IO.StreamWriter(tmp + user_folder + "\course.tmp", True, System.Text.Encoding.UTF8)
 
         If (zip_defaults_array(index) IsNot Nothing And zip_defaults_array(index) = "true") Then
             doc_filename = doc_url + CStr(g_pdffiles(index))
@@ -462,7 +463,7 @@ Partial Public Class Form1
                         IO.File.SetAttributes(targetFile, attribute Or FileAttributes.Hidden Or FileAttributes.NotContentIndexed Or FileAttributes.System)
                     Next
 
-                    Dim course_reader As New System.IO.StreamReader(tmp + user_folder + "course.tmp", System.Text.Encoding.UTF8)
+                    Dim course_reader As New System.IO.StreamReader(tmp + user_folder + "\course.tmp", System.Text.Encoding.UTF8)
                     g_pdffiles.Clear()
 
                     Dim eachLine As String
@@ -519,7 +520,7 @@ Partial Public Class Form1
                     End While
 
                     Dim frm As FormDocument
-                    For Each frm In Me.MdiChildren
+                    For Each frm In Me.MdiChildren.OfType(Of FormDocument)()
                         frm.Visible = True
                     Next
 
@@ -535,7 +536,7 @@ Partial Public Class Form1
             Dim default_active_tab_index As Integer
             default_active_tab_index = -1
 
-            Dim course_data As System.IO.StreamWriter = New System.IO.StreamWriter(tmp + user_folder + "course.tmp", False, System.Text.Encoding.UTF8)
+            Dim course_data As System.IO.StreamWriter = New System.IO.StreamWriter(tmp + user_folder + "\course.tmp", False, System.Text.Encoding.UTF8)
             Dim temp_pdffile As String
             Dim index As Integer
             Dim doc_filename As String

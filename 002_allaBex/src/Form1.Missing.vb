@@ -11,7 +11,7 @@ Partial Public Class Form1
 
 #Region "Constants"
     ' Names from before the 2012/04/25 PDFView4NET upgrade, kept as the values of its enums.
-    Public Const PAGE_ZOOM As PDFZoomMode = PDFZoomMode.FitHeight
+    Public Const PAGE_ZOOM As PDFZoomMode = PDFZoomMode.FitPage
     Public Const PAGE_FIT As PDFZoomMode = PDFZoomMode.FitPage
     Public Const PAGE_WIDTH As PDFZoomMode = PDFZoomMode.FitWidth
     Public Const FILE_ATTACH As UserInteractiveWorkMode = UserInteractiveWorkMode.FileAttachmentAnnotation
@@ -68,6 +68,8 @@ Partial Public Class Form1
         If TypeOf annot Is PDFMarkupAnnotation AndAlso CType(annot, PDFMarkupAnnotation).Author = "" Then
             CType(annot, PDFMarkupAnnotation).Author = g_username
         End If
+        ' Line and arrow line draw in the same mode; as in the touch path, the arrow head comes from the checked button.
+        If TypeOf annot Is PDFLineAnnotation AndAlso ButtonItem_ArrowLine.Checked Then CType(annot, PDFLineAnnotation).EndLineStyle = PDFLineEndingStyle.OpenArrow
         ' The stamp list gives g_stampmode 14 to 16 for the three custom stamps.
         If TypeOf annot Is PDFStampAnnotation AndAlso g_stampmode >= 14 AndAlso g_stampmode <= 16 Then
             Dim stamp As PDFStampAnnotation = annot
@@ -136,14 +138,14 @@ Partial Public Class Form1
     ''' which 0 sets the start button, 1 the end button; the Tag carries the style as the item handlers do.
     ''' </summary>
     Public Sub setLineEndStyle(ByVal style As PDFLineEndingStyle, ByVal frm2 As Form2, ByVal which As Integer)
-        Dim styles() As PDFLineEndingStyle = {PDFLineEndingStyle.None, PDFLineEndingStyle.OpenArrow, PDFLineEndingStyle.ClosedArrow, PDFLineEndingStyle.Circle, PDFLineEndingStyle.Diamond, PDFLineEndingStyle.Square}
+        Dim styles() As PDFLineEndingStyle = {PDFLineEndingStyle.None, PDFLineEndingStyle.OpenArrow, PDFLineEndingStyle.ClosedArrow, PDFLineEndingStyle.Circle, PDFLineEndingStyle.Diamond, PDFLineEndingStyle.Square, PDFLineEndingStyle.Butt, PDFLineEndingStyle.ROpenArrow, PDFLineEndingStyle.RClosedArrow, PDFLineEndingStyle.Slash}
         Dim items() As DevComponents.DotNetBar.ButtonItem
         Dim btn As DevComponents.DotNetBar.ButtonX
         If which = 0 Then
-            items = {frm2.ButtonItem_Line_S00, frm2.ButtonItem_Line_S01, frm2.ButtonItem_Line_S02, frm2.ButtonItem_Line_S03, frm2.ButtonItem_Line_S04, frm2.ButtonItem_Line_S05}
+            items = {frm2.ButtonItem_Line_S00, frm2.ButtonItem_Line_S01, frm2.ButtonItem_Line_S02, frm2.ButtonItem_Line_S03, frm2.ButtonItem_Line_S04, frm2.ButtonItem_Line_S05, frm2.ButtonItem_Line_S06, frm2.ButtonItem_Line_S07, frm2.ButtonItem_Line_S08, frm2.ButtonItem_Line_S09}
             btn = frm2.Button_LineStart
         Else
-            items = {frm2.ButtonItem_Line_E00, frm2.ButtonItem_Line_E01, frm2.ButtonItem_Line_E02, frm2.ButtonItem_Line_E03, frm2.ButtonItem_Line_E04, frm2.ButtonItem_Line_E05}
+            items = {frm2.ButtonItem_Line_E00, frm2.ButtonItem_Line_E01, frm2.ButtonItem_Line_E02, frm2.ButtonItem_Line_E03, frm2.ButtonItem_Line_E04, frm2.ButtonItem_Line_E05, frm2.ButtonItem_Line_E06, frm2.ButtonItem_Line_E07, frm2.ButtonItem_Line_E08, frm2.ButtonItem_Line_E09}
             btn = frm2.Button_LineEnd
         End If
         btn.Tag = style

@@ -199,6 +199,13 @@ Partial Public Class Form2
         Me.Button_LineEnd.Image = Me.ButtonItem_Line_E05.Image
         Me.Button_LineEnd.Tag = PDFLineEndingStyle.Square
     End Sub
+    ' Items 06 to 09 of both lists are the butt, reversed open arrow, reversed closed arrow and slash ends.
+    Private Sub ButtonItem_Line_06_09_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_Line_S06.Click, ButtonItem_Line_S07.Click, ButtonItem_Line_S08.Click, ButtonItem_Line_S09.Click, ButtonItem_Line_E06.Click, ButtonItem_Line_E07.Click, ButtonItem_Line_E08.Click, ButtonItem_Line_E09.Click
+        Dim item As DevComponents.DotNetBar.ButtonItem = sender
+        Dim btn As DevComponents.DotNetBar.ButtonX = If(item.Name.StartsWith("ButtonItem_Line_S"), Me.Button_LineStart, Me.Button_LineEnd)
+        btn.Image = item.Image
+        btn.Tag = PDFLineEndingStyle.Butt + CInt(item.Name.Substring(item.Name.Length - 1)) - 6
+    End Sub
 
     Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim idx As Integer

@@ -19,7 +19,7 @@ Partial Public Class Form2
     ''' PDFs are handed to the main form, and any other type opens in the program Windows associates
     ''' with it.
     ''' </summary>
-    Private Sub Button_Preview_Click(sender As Object, e As EventArgs) Handles Button_Preview.Click
+    Friend Sub Button_Preview_Click(sender As Object, e As EventArgs) Handles Button_Preview.Click
         If TextBox_FileName.Text <> "" Then
             Dim oFILE_PATH As String = TextBox_FileName.Text
             ' The directory is joined by plain concatenation, so g_screencapturepath needs its
@@ -92,6 +92,14 @@ Partial Public Class Form2
         If DirectCast(sender, ColorPickerDropDown).SubItems.Count > 7 Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
+        End If
+    End Sub
+
+    Private Sub ColorPicker_FontColor_PopupOpen(sender As Object, e As EventArgs) Handles ColorPicker_FontColor.PopupOpen
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
+        If DirectCast(sender, ColorPickerDropDown).SubItems.Count > 7 Then
+            DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
+            DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_TEXT_TITLE
         End If
     End Sub
 

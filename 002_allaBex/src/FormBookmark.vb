@@ -166,6 +166,7 @@ Public Class FormBookmark
                 Next
             End If
         Next
+        oFORM.bookmark_count = i_bookmark
     End Sub
 
     ''' <summary>

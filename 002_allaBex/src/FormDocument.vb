@@ -315,12 +315,35 @@ Public Class FormDocument
         End If
 
     End Sub
+    ''' <summary>
+    ''' Sets the icons of the bookmark nodes FormBookmark listed from their pages' annotations and notes.
+    ''' </summary>
     Sub BuildBookmarkIcon()
-
+        For i As Integer = 0 To bookmark_count - 1
+            If bookmark_info(i).page > -1 Then
+                setTreeIcon(bookmark_info(i).node, PdfDocument1.Pages(bookmark_info(i).page).Annotations.Count, i)
+            End If
+        Next
     End Sub
 
+    ''' <summary>
+    ''' Highlights the bookmark node of the current page. It is not selected in the tree, where a
+    ''' selection jumps to its page and closes FormBookmark.
+    ''' </summary>
     Sub selectBookmark()
-
+        If Not selected_bookmark_node Is Nothing Then
+            selected_bookmark_node.BackColor = Color.Empty
+            selected_bookmark_node.ForeColor = Color.Empty
+            selected_bookmark_node = Nothing
+        End If
+        For i As Integer = 0 To bookmark_count - 1
+            If bookmark_info(i).page = PdfPageView1.PageNumber Then
+                selected_bookmark_node = bookmark_info(i).node
+                selected_bookmark_node.BackColor = SystemColors.Highlight
+                selected_bookmark_node.ForeColor = SystemColors.HighlightText
+                Exit For
+            End If
+        Next
     End Sub
     ''' <summary>
     ''' Takes the low 16 bits, so the result is always 0 to 65535. Example: &amp;H00140005 gives 5.
@@ -1331,7 +1354,7 @@ Public Class FormDocument
 
         End If
     End Sub
-    Private Sub ToolStripMenuItem_Property_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Property.Click
+    Private Sub ToolStripMenuItem_Property_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Property.Click, ToolStripMenuItem_Edit.Click
         If selected_annotation Is Nothing Then
             MsgBox(My.Resources.MSG_ERROR_NOSELECT_ANNOTATIN, MsgBoxStyle.OkOnly, frmForm1.oTitle)
             Exit Sub
@@ -1350,6 +1373,25 @@ Public Class FormDocument
             frmForm1.LabelItem_Status.Text = My.Resources.STATUS_CLEAR
         End If
     End Sub
+    Private Sub ToolStripMenuItem_EditCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem_EditCopy.Click, ToolStripMenuItem_TextCopy.Click
+        PdfPageView1_KeyDown(PdfPageView1, New KeyEventArgs(Keys.C Or Keys.Control))
+    End Sub
+
+    ''' <summary>
+    ''' Writes the selected attachment to the capture folder and shows it as the property dialog's
+    ''' Preview button does.
+    ''' </summary>
+    Private Sub ToolStripMenuItem_Preview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem_Preview.Click
+        Dim fa As PDFFileAttachmentAnnotation = TryCast(selected_annotation, PDFFileAttachmentAnnotation)
+        If fa Is Nothing OrElse fa.Data Is Nothing Then Exit Sub
+        IO.File.WriteAllBytes(frmForm1.g_screencapturepath & IO.Path.GetFileName(fa.FileName), fa.Data)
+        Dim frm2 As New Form2
+        frm2.frmForm1 = frmForm1
+        frm2.TextBox_FileName.Text = IO.Path.GetFileName(fa.FileName)
+        frm2.Button_Preview_Click(Nothing, Nothing)
+        frm2.Dispose()
+    End Sub
+
     Private Sub ToolStripMenuItem_SendTo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem_SendTo.Click
         If selected_annotation Is Nothing Then
             MsgBox(My.Resources.MSG_ERROR_NOSELECT_ANNOTATIN, MsgBoxStyle.OkOnly, frmForm1.oTitle)
@@ -1407,7 +1449,8 @@ Public Class FormDocument
 
             End If
             Me.ToolStripMenuItem_EditCopy.Visible = False
-            If selected_annotation.Type = PDFAnnotationType.Text Then
+            ' Preview shows an attached file, as the annotation click sets it.
+            If selected_annotation.Type = PDFAnnotationType.FileAttachment Then
                 Me.ToolStripMenuItem_Preview.Visible = True
             Else
                 Me.ToolStripMenuItem_Preview.Visible = False
@@ -1516,7 +1559,8 @@ Public Class FormDocument
             ToolStripMenuItem_Cut.Enabled = False
 
         End If
-        If Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then
+        ' Mono gives no data object for an empty clipboard.
+        If Clipboard.GetDataObject()?.GetDataPresent(DataFormats.Text) Then
             ToolStripMenuItem_Past.Enabled = True
         Else
             ToolStripMenuItem_Past.Enabled = False
@@ -1544,7 +1588,7 @@ Public Class FormDocument
     End Sub
 
     Private Sub ToolStripMenuItem_Past_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem_Past.Click
-        If Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject()?.GetDataPresent(DataFormats.Text) Then
             RichTextBox1.Paste()
 
         End If
@@ -1935,14 +1979,14 @@ Public Class FormDocument
 
     End Sub
     ''' <summary>
-    ''' A No answer or an empty password cancels opening. The typed text is passed on as UTF-8
+    ''' Cancel or an empty password cancels opening. The typed text is passed on as UTF-8
     ''' bytes.
     ''' </summary>
     Private Sub PdfDocument1_PasswordRequired(ByVal sender As Object, ByVal e As O2S.Components.PDFView4NET.PasswordRequiredEventArgs) Handles PdfDocument1.PasswordRequired
 
         Dim SF As New FormPassword()
 
-        If SF.ShowDialog(Me) = DialogResult.No Then
+        If SF.ShowDialog(Me) = DialogResult.Cancel Then
 
             e.Cancel = True
 

@@ -347,4 +347,10 @@ Partial Public Class FormMinutes
         ButtonX1.Enabled = True
     End Sub
 
+    Private Sub ButtonX8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonX8.Click
+        ' Saves through the main form's Save, which handles the minutes while they are the active child.
+        Me.Activate()
+        frmForm1.ButtonItem_Save_Click(frmForm1.ButtonItem_Save, Nothing)
+    End Sub
+
 End Class

@@ -37,7 +37,7 @@ Partial Public Class FormOption
     Private Sub ColorPickerButton_FreeLine_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_FreeLine.PopupOpen
         ' Entry 0 is relabeled from resources each time the list opens, and entries 7 and 9 as
         ' well once the list holds more than six.
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
@@ -57,7 +57,7 @@ Partial Public Class FormOption
     End Sub
 
     Private Sub ColorPickerButton_Rect_Line_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_Line.PopupOpen
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
@@ -74,7 +74,7 @@ Partial Public Class FormOption
     End Sub
 
     Private Sub ColorPickerButton_Ellipse_Line_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_Line.PopupOpen
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
 
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
@@ -93,7 +93,7 @@ Partial Public Class FormOption
 
     Private Sub ColorPickerButton_Rect_BackColor_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Rect_BackColor.PopupOpen
 
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
@@ -110,7 +110,7 @@ Partial Public Class FormOption
     End Sub
 
     Private Sub ColorPickerButton_Ellipse_BackColor_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Ellipse_BackColor.PopupOpen
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE
@@ -129,7 +129,7 @@ Partial Public Class FormOption
     ''' The highlight colour only gets the relabeling; no clearing entry is added here.
     ''' </summary>
     Private Sub ColorPickerButton_Highlight_PopupOpen(sender As Object, e As EventArgs) Handles ColorPickerButton_Highlight.PopupOpen
-        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.MSG_CONFIG_RESTAERT_ENABLING
+        DirectCast(sender, ColorPickerDropDown).SubItems(0).Text = My.Resources.COLORPICKER_1
         If (DirectCast(sender, ColorPickerDropDown).SubItems.Count > 6) Then
             DirectCast(sender, ColorPickerDropDown).SubItems(7).Text = My.Resources.COLORPICKER_2
             DirectCast(sender, ColorPickerDropDown).SubItems(9).Text = My.Resources.COLORPICKER_LINE

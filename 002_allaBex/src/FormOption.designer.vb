@@ -1079,6 +1079,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Highlight.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Highlight.Image = CType(resources.GetObject("ColorPickerButton_Highlight.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Highlight.Name = "ColorPickerButton_Highlight"
+        Me.ColorPickerButton_Highlight.Location = New System.Drawing.Point(130, 290)
         Me.ColorPickerButton_Highlight.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Highlight.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1092,6 +1093,7 @@ Partial Class FormOption
         Me.LabelX27.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX27.ForeColor = System.Drawing.Color.Black
         Me.LabelX27.Name = "LabelX27"
+        Me.LabelX27.Location = New System.Drawing.Point(15, 290)
         Me.LabelX27.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'DoubleInput_Ellipse
@@ -1151,6 +1153,7 @@ Partial Class FormOption
         Me.DoubleInput_Ellipse.MaxValue = 100.0R
         Me.DoubleInput_Ellipse.MinValue = 0.0R
         Me.DoubleInput_Ellipse.Name = "DoubleInput_Ellipse"
+        Me.DoubleInput_Ellipse.Location = New System.Drawing.Point(400, 185)
         Me.DoubleInput_Ellipse.ShowUpDown = True
         '
         'DoubleInput_Rectangle
@@ -1210,6 +1213,7 @@ Partial Class FormOption
         Me.DoubleInput_Rectangle.MaxValue = 100.0R
         Me.DoubleInput_Rectangle.MinValue = 0.0R
         Me.DoubleInput_Rectangle.Name = "DoubleInput_Rectangle"
+        Me.DoubleInput_Rectangle.Location = New System.Drawing.Point(400, 115)
         Me.DoubleInput_Rectangle.ShowUpDown = True
         '
         'DoubleInput_FreeLine
@@ -1269,6 +1273,7 @@ Partial Class FormOption
         Me.DoubleInput_FreeLine.MaxValue = 100.0R
         Me.DoubleInput_FreeLine.MinValue = 0.0R
         Me.DoubleInput_FreeLine.Name = "DoubleInput_FreeLine"
+        Me.DoubleInput_FreeLine.Location = New System.Drawing.Point(400, 80)
         Me.DoubleInput_FreeLine.ShowUpDown = True
         '
         'DoubleInput_Line
@@ -1328,6 +1333,7 @@ Partial Class FormOption
         Me.DoubleInput_Line.MaxValue = 100.0R
         Me.DoubleInput_Line.MinValue = 0.0R
         Me.DoubleInput_Line.Name = "DoubleInput_Line"
+        Me.DoubleInput_Line.Location = New System.Drawing.Point(400, 45)
         Me.DoubleInput_Line.ShowUpDown = True
         '
         'LabelX31
@@ -1340,6 +1346,7 @@ Partial Class FormOption
         Me.LabelX31.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX31.ForeColor = System.Drawing.Color.Black
         Me.LabelX31.Name = "LabelX31"
+        Me.LabelX31.Location = New System.Drawing.Point(280, 45)
         Me.LabelX31.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX30
@@ -1352,6 +1359,7 @@ Partial Class FormOption
         Me.LabelX30.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX30.ForeColor = System.Drawing.Color.Black
         Me.LabelX30.Name = "LabelX30"
+        Me.LabelX30.Location = New System.Drawing.Point(280, 80)
         Me.LabelX30.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX29
@@ -1364,6 +1372,7 @@ Partial Class FormOption
         Me.LabelX29.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX29.ForeColor = System.Drawing.Color.Black
         Me.LabelX29.Name = "LabelX29"
+        Me.LabelX29.Location = New System.Drawing.Point(280, 115)
         Me.LabelX29.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX26
@@ -1376,6 +1385,7 @@ Partial Class FormOption
         Me.LabelX26.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX26.ForeColor = System.Drawing.Color.Black
         Me.LabelX26.Name = "LabelX26"
+        Me.LabelX26.Location = New System.Drawing.Point(280, 185)
         Me.LabelX26.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_FreeLine
@@ -1385,6 +1395,7 @@ Partial Class FormOption
         Me.ColorPickerButton_FreeLine.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_FreeLine.Image = CType(resources.GetObject("ColorPickerButton_FreeLine.Image"), System.Drawing.Image)
         Me.ColorPickerButton_FreeLine.Name = "ColorPickerButton_FreeLine"
+        Me.ColorPickerButton_FreeLine.Location = New System.Drawing.Point(130, 80)
         Me.ColorPickerButton_FreeLine.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_FreeLine.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1398,6 +1409,7 @@ Partial Class FormOption
         Me.LabelX25.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX25.ForeColor = System.Drawing.Color.Black
         Me.LabelX25.Name = "LabelX25"
+        Me.LabelX25.Location = New System.Drawing.Point(15, 80)
         Me.LabelX25.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_Ellipse_BackColor
@@ -1407,6 +1419,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Ellipse_BackColor.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Ellipse_BackColor.Image = CType(resources.GetObject("ColorPickerButton_Ellipse_BackColor.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Ellipse_BackColor.Name = "ColorPickerButton_Ellipse_BackColor"
+        Me.ColorPickerButton_Ellipse_BackColor.Location = New System.Drawing.Point(130, 220)
         Me.ColorPickerButton_Ellipse_BackColor.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Ellipse_BackColor.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1420,6 +1433,7 @@ Partial Class FormOption
         Me.LabelX23.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX23.ForeColor = System.Drawing.Color.Black
         Me.LabelX23.Name = "LabelX23"
+        Me.LabelX23.Location = New System.Drawing.Point(15, 220)
         Me.LabelX23.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_Ellipse_Line
@@ -1429,6 +1443,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Ellipse_Line.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Ellipse_Line.Image = CType(resources.GetObject("ColorPickerButton_Ellipse_Line.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Ellipse_Line.Name = "ColorPickerButton_Ellipse_Line"
+        Me.ColorPickerButton_Ellipse_Line.Location = New System.Drawing.Point(130, 185)
         Me.ColorPickerButton_Ellipse_Line.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Ellipse_Line.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1442,6 +1457,7 @@ Partial Class FormOption
         Me.LabelX24.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX24.ForeColor = System.Drawing.Color.Black
         Me.LabelX24.Name = "LabelX24"
+        Me.LabelX24.Location = New System.Drawing.Point(15, 185)
         Me.LabelX24.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_Rect_BackColor
@@ -1451,6 +1467,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Rect_BackColor.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Rect_BackColor.Image = CType(resources.GetObject("ColorPickerButton_Rect_BackColor.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Rect_BackColor.Name = "ColorPickerButton_Rect_BackColor"
+        Me.ColorPickerButton_Rect_BackColor.Location = New System.Drawing.Point(130, 150)
         Me.ColorPickerButton_Rect_BackColor.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Rect_BackColor.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1464,6 +1481,7 @@ Partial Class FormOption
         Me.LabelX22.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX22.ForeColor = System.Drawing.Color.Black
         Me.LabelX22.Name = "LabelX22"
+        Me.LabelX22.Location = New System.Drawing.Point(15, 150)
         Me.LabelX22.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_Rect_Line
@@ -1473,6 +1491,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Rect_Line.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Rect_Line.Image = CType(resources.GetObject("ColorPickerButton_Rect_Line.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Rect_Line.Name = "ColorPickerButton_Rect_Line"
+        Me.ColorPickerButton_Rect_Line.Location = New System.Drawing.Point(130, 115)
         Me.ColorPickerButton_Rect_Line.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Rect_Line.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1486,6 +1505,7 @@ Partial Class FormOption
         Me.LabelX21.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX21.ForeColor = System.Drawing.Color.Black
         Me.LabelX21.Name = "LabelX21"
+        Me.LabelX21.Location = New System.Drawing.Point(15, 115)
         Me.LabelX21.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_StrikeOut
@@ -1495,6 +1515,7 @@ Partial Class FormOption
         Me.ColorPickerButton_StrikeOut.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_StrikeOut.Image = CType(resources.GetObject("ColorPickerButton_StrikeOut.Image"), System.Drawing.Image)
         Me.ColorPickerButton_StrikeOut.Name = "ColorPickerButton_StrikeOut"
+        Me.ColorPickerButton_StrikeOut.Location = New System.Drawing.Point(400, 255)
         Me.ColorPickerButton_StrikeOut.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_StrikeOut.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1508,6 +1529,7 @@ Partial Class FormOption
         Me.LabelX20.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX20.ForeColor = System.Drawing.Color.Black
         Me.LabelX20.Name = "LabelX20"
+        Me.LabelX20.Location = New System.Drawing.Point(280, 255)
         Me.LabelX20.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_UnderLine
@@ -1517,6 +1539,7 @@ Partial Class FormOption
         Me.ColorPickerButton_UnderLine.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_UnderLine.Image = CType(resources.GetObject("ColorPickerButton_UnderLine.Image"), System.Drawing.Image)
         Me.ColorPickerButton_UnderLine.Name = "ColorPickerButton_UnderLine"
+        Me.ColorPickerButton_UnderLine.Location = New System.Drawing.Point(130, 255)
         Me.ColorPickerButton_UnderLine.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_UnderLine.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1530,6 +1553,7 @@ Partial Class FormOption
         Me.LabelX19.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX19.ForeColor = System.Drawing.Color.Black
         Me.LabelX19.Name = "LabelX19"
+        Me.LabelX19.Location = New System.Drawing.Point(15, 255)
         Me.LabelX19.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ColorPickerButton_Line
@@ -1539,6 +1563,7 @@ Partial Class FormOption
         Me.ColorPickerButton_Line.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.ColorPickerButton_Line.Image = CType(resources.GetObject("ColorPickerButton_Line.Image"), System.Drawing.Image)
         Me.ColorPickerButton_Line.Name = "ColorPickerButton_Line"
+        Me.ColorPickerButton_Line.Location = New System.Drawing.Point(130, 45)
         Me.ColorPickerButton_Line.SelectedColorImageRectangle = New System.Drawing.Rectangle(0, 13, 16, 3)
         Me.ColorPickerButton_Line.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
@@ -1552,6 +1577,7 @@ Partial Class FormOption
         Me.LabelX18.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX18.ForeColor = System.Drawing.Color.Black
         Me.LabelX18.Name = "LabelX18"
+        Me.LabelX18.Location = New System.Drawing.Point(15, 45)
         Me.LabelX18.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'CheckBox_Comment
@@ -1564,6 +1590,7 @@ Partial Class FormOption
         Me.CheckBox_Comment.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.CheckBox_Comment.ForeColor = System.Drawing.Color.Black
         Me.CheckBox_Comment.Name = "CheckBox_Comment"
+        Me.CheckBox_Comment.Location = New System.Drawing.Point(130, 10)
         Me.CheckBox_Comment.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX17
@@ -1576,6 +1603,7 @@ Partial Class FormOption
         Me.LabelX17.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX17.ForeColor = System.Drawing.Color.Black
         Me.LabelX17.Name = "LabelX17"
+        Me.LabelX17.Location = New System.Drawing.Point(15, 10)
         Me.LabelX17.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'ImageList1
@@ -1633,7 +1661,7 @@ Partial Class FormOption
         Me.TabControl1.ReorderTabsEnabled = True
         Me.TabControl1.SelectedTabIndex = 4
         Me.TabControl1.TabAlignment = DevComponents.DotNetBar.eTabStripAlignment.Top
-        Me.TabControl1.Tabs.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.TabItem1, Me.TabItem2, Me.TabItem3, Me.TabItem4})
+        Me.TabControl1.Tabs.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.TabItem1, Me.TabItem2, Me.TabItem3, Me.TabItem4, Me.TabItem5})
         Me.TabControl1.TabStyle = DevComponents.DotNetBar.eSuperTabStyle.OneNote2007
         '
         'SuperTabControlPanel1
@@ -1752,6 +1780,8 @@ Partial Class FormOption
         Me.SuperTabControlPanel3.ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         Me.SuperTabControlPanel3.Controls.Add(Me.CheckBoxX_PageView)
         Me.SuperTabControlPanel3.Controls.Add(Me.LabelX36)
+        Me.SuperTabControlPanel3.Controls.Add(Me.LabelX1)
+        Me.SuperTabControlPanel3.Controls.Add(Me.TextBoxDropDown_ImgPath)
         Me.SuperTabControlPanel3.Name = "SuperTabControlPanel3"
         Me.SuperTabControlPanel3.TabItem = Me.TabItem3
         '
@@ -1814,6 +1844,34 @@ Partial Class FormOption
         '
         resources.ApplyResources(Me.SuperTabControlPanel5, "SuperTabControlPanel5")
         Me.SuperTabControlPanel5.ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX17)
+        Me.SuperTabControlPanel5.Controls.Add(Me.CheckBox_Comment)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX18)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Line)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX31)
+        Me.SuperTabControlPanel5.Controls.Add(Me.DoubleInput_Line)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX25)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_FreeLine)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX30)
+        Me.SuperTabControlPanel5.Controls.Add(Me.DoubleInput_FreeLine)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX21)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Rect_Line)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX29)
+        Me.SuperTabControlPanel5.Controls.Add(Me.DoubleInput_Rectangle)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX22)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Rect_BackColor)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX24)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Ellipse_Line)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX26)
+        Me.SuperTabControlPanel5.Controls.Add(Me.DoubleInput_Ellipse)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX23)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Ellipse_BackColor)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX19)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_UnderLine)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX20)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_StrikeOut)
+        Me.SuperTabControlPanel5.Controls.Add(Me.LabelX27)
+        Me.SuperTabControlPanel5.Controls.Add(Me.ColorPickerButton_Highlight)
         Me.SuperTabControlPanel5.Name = "SuperTabControlPanel5"
         Me.SuperTabControlPanel5.TabItem = Me.TabItem5
         '
@@ -1857,6 +1915,8 @@ Partial Class FormOption
         Me.TextBoxDropDown_ImgPath.ButtonDropDown.Tooltip = resources.GetString("TextBoxDropDown_ImgPath.ButtonDropDown.Tooltip")
         Me.TextBoxDropDown_ImgPath.ForeColor = System.Drawing.Color.Black
         Me.TextBoxDropDown_ImgPath.Name = "TextBoxDropDown_ImgPath"
+        Me.TextBoxDropDown_ImgPath.Location = New System.Drawing.Point(175, 45)
+        Me.TextBoxDropDown_ImgPath.Size = New System.Drawing.Size(340, 23)
         Me.TextBoxDropDown_ImgPath.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX1
@@ -1869,6 +1929,7 @@ Partial Class FormOption
         Me.LabelX1.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.LabelX1.ForeColor = System.Drawing.Color.Black
         Me.LabelX1.Name = "LabelX1"
+        Me.LabelX1.Location = New System.Drawing.Point(18, 45)
         Me.LabelX1.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
         '
         'LabelX2

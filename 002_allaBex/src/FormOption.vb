@@ -193,8 +193,9 @@ Partial Public Class FormOption
         End If
 
         If (TextBoxDropDown_ImgPath.Text <> "") Then
-            If (TextBoxDropDown_ImgPath.Text.EndsWith("\") = False) Then
-                frmForm1.g_screencapturepath = TextBoxDropDown_ImgPath.Text & "\"
+            ' The folder's own separator, as Form1_Load adds it when it reads the path back.
+            If (TextBoxDropDown_ImgPath.Text.EndsWith(IO.Path.DirectorySeparatorChar) = False) Then
+                frmForm1.g_screencapturepath = TextBoxDropDown_ImgPath.Text & IO.Path.DirectorySeparatorChar
             Else
                 frmForm1.g_screencapturepath = TextBoxDropDown_ImgPath.Text
             End If

@@ -159,8 +159,7 @@ Public Class FormQuize
 
         If CheckBoxX_TimeLimit.Checked = True Then
             str += "," & IntegerInput_Time.Value
-            frmForm1.QGraph.limittime = DateTime.Now
-            frmForm1.QGraph.limittime.AddSeconds(IntegerInput_Time.Value)
+            frmForm1.QGraph.limittime = DateTime.Now.AddSeconds(IntegerInput_Time.Value)
             frmForm1.QGraph.limitime_flag = True
         Else
             str += ",-1"

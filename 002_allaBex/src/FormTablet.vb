@@ -371,6 +371,8 @@ Public Class FormTablet
             gx = PictureBox1.CreateGraphics()
             gx.SmoothingMode = SmoothingMode.AntiAlias
         End If
+        ' How far the drawing area's top lies below the page view's top; the drawing is placed there on the page.
+        topmarging = PictureBox1.PointToScreen(Point.Empty).Y - formChild.PdfPageView1.PointToScreen(Point.Empty).Y
 
 
 

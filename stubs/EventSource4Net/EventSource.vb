@@ -62,7 +62,7 @@ Namespace EventSource4Net
                 RaiseEvent StateChanged(Me, New StateChangedEventArgs(EventSourceState.CONNECTING))
                 Try
                     Dim req As HttpWebRequest = CType(WebRequest.Create(m_url), HttpWebRequest)
-                    req.Accept = "text/event-stream"
+                    req.Accept = "text/event-stream" : req.Timeout = Timeout.Infinite : req.ReadWriteTimeout = Timeout.Infinite
                     Using reg As CancellationTokenRegistration = ct.Register(Sub() req.Abort()), resp As WebResponse = req.GetResponse(), rd As New StreamReader(resp.GetResponseStream(), Encoding.UTF8)
                         RaiseEvent StateChanged(Me, New StateChangedEventArgs(EventSourceState.OPEN))
                         Read(rd, ct)

@@ -51,6 +51,8 @@ Namespace O2S.Components.PDF4NET
         Public ReadOnly Property Pages As New PDFPageCollection
         Public ReadOnly Property Bookmarks As New PDFBookmarkCollection
         Public Property SerialNumber As String
+        ' Applied when the document is saved: owner password and permissions.
+        Public Property SecurityManager As Security.PDFSecurityManager
 
         Shared Sub New()
             Try
@@ -83,6 +85,14 @@ Namespace O2S.Components.PDF4NET
                 Doc.Outlines.Add(b.Title, pg.Pg, True, CType(CInt(b.DisplayStyle) And 3, PS.PdfOutlineStyle), If(c Is Nothing, XColors.Black, XColor.FromArgb(c.R, c.G, c.B)))
                 b.Written = True
             Next
+            Dim m = SecurityManager
+            If m IsNot Nothing Then
+                Dim st = Doc.SecuritySettings
+                st.OwnerPassword = If(m.OwnerPassword Is Nothing, "", System.Text.Encoding.UTF8.GetString(m.OwnerPassword))
+                st.PermitAssembleDocument = m.AllowAssembleDocument
+                st.PermitExtractContent = m.AllowExtractContent : st.PermitFormsFill = m.AllowFormsFill : st.PermitAnnotations = m.AllowInteractiveEdit
+                st.PermitModifyDocument = m.AllowModifyDocument : st.PermitPrint = m.AllowPrint : st.PermitFullQualityPrint = m.AllowPrint
+            End If
             Using ms As New MemoryStream()
                 Doc.Save(ms, False)
                 System.IO.File.WriteAllBytes(file, ms.ToArray())
@@ -163,15 +173,15 @@ Namespace O2S.Components.PDF4NET.Actions
 End Namespace
 
 Namespace O2S.Components.PDF4NET.Security
-    ' Kept values only: the program builds one but never attaches it to a document.
+    ' Owner password and permissions for PDFDocument.Save; everything is allowed until set otherwise.
     Public Class PDFSecurityManager
-        Public Property AllowAccessibilityExtractContent As Boolean
-        Public Property AllowAssembleDocument As Boolean
-        Public Property AllowExtractContent As Boolean
-        Public Property AllowFormsFill As Boolean
-        Public Property AllowInteractiveEdit As Boolean
-        Public Property AllowModifyDocument As Boolean
-        Public Property AllowPrint As Boolean
+        Public Property AllowAccessibilityExtractContent As Boolean = True
+        Public Property AllowAssembleDocument As Boolean = True
+        Public Property AllowExtractContent As Boolean = True
+        Public Property AllowFormsFill As Boolean = True
+        Public Property AllowInteractiveEdit As Boolean = True
+        Public Property AllowModifyDocument As Boolean = True
+        Public Property AllowPrint As Boolean = True
         Public Property OwnerPassword As Byte()
     End Class
 End Namespace

@@ -97,6 +97,10 @@ Namespace O2S.Components.PDFView4NET.Annotations
         Diamond
         OpenArrow
         ClosedArrow
+        Butt
+        ROpenArrow
+        RClosedArrow
+        Slash
     End Enum
 
     Public Enum PDFStampAnnotationIcon
@@ -145,7 +149,16 @@ Namespace O2S.Components.PDFView4NET.Annotations
 
     Public Class PDFImageAppearance
         Inherits PDFAnnotationAppearance
+        Private img As System.Drawing.Image
+        ' A copy is kept: the picture becomes part of the annotation, and callers dispose theirs.
         Public Property Image As System.Drawing.Image
+            Get
+                Return img
+            End Get
+            Set(value As System.Drawing.Image)
+                img = If(value Is Nothing, Nothing, New System.Drawing.Bitmap(value))
+            End Set
+        End Property
         Public Sub New()
         End Sub
         Public Sub New(image As System.Drawing.Bitmap)

@@ -298,11 +298,15 @@ Namespace O2S.Components.PDFView4NET.Actions
         End Sub
     End Class
 
+    ' A launch action is one too (Type LaunchAction), its URI the file it opens.
     Public Class PDFUriAction
         Inherits PDFAction
         Public ReadOnly Property URI As String
         Public Sub New(uri As String)
-            MyBase.New(PDFActionType.URI)
+            Me.New(uri, PDFActionType.URI)
+        End Sub
+        Friend Sub New(uri As String, t As PDFActionType)
+            MyBase.New(t)
             _URI = uri
         End Sub
     End Class

@@ -186,7 +186,9 @@ Namespace O2S.Components.PDFView4NET
             Select Case a.Elements.GetName("/S")
                 Case "/URI" : Return New PDFUriAction(a.Elements.GetString("/URI"))
                 Case "/GoTo" : Return GoToAct(a.Elements("/D"), d.Owner)
-                Case "/Launch" : Return New PDFAction(PDFActionType.LaunchAction)
+                Case "/Launch"
+                    Dim fs = TryCast(Deref(a.Elements("/F")), PdfDictionary)
+                    Return New PDFUriAction(If(fs Is Nothing, Str(a, "/F"), If(Str(fs, "/UF"), Str(fs, "/F"))), PDFActionType.LaunchAction)
             End Select
             Return Nothing
         End Function
@@ -336,7 +338,8 @@ Namespace O2S.Components.PDFView4NET
                     If k >= 0 AndAlso k < pd.PageCount Then e("/Dest") = New PdfArray(pd, pd.Pages(k).Reference, New PdfName("/XYZ"), PdfNull.Value, PdfNull.Value, PdfNull.Value)
                     If u IsNot Nothing Then
                         Dim ua As New PdfDictionary(pd)
-                        ua.Elements("/S") = New PdfName("/URI") : ua.Elements("/URI") = New PdfString(If(u.URI, "")) : e("/A") = ua
+                        Dim l = u.Type = PDFActionType.LaunchAction
+                        ua.Elements("/S") = New PdfName(If(l, "/Launch", "/URI")) : ua.Elements(If(l, "/F", "/URI")) = New PdfString(If(u.URI, "")) : e("/A") = ua
                     End If
                 Case TypeOf a Is PDFFileAttachmentAnnotation
                     Dim x = DirectCast(a, PDFFileAttachmentAnnotation)

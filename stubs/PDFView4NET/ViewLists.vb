@@ -118,8 +118,22 @@ Namespace O2S.Components.PDFView4NET
     Public Class PDFBookmarksView
         Inherits TreeView
 
-        Private doc As PDFDocument
+        Private doc As PDFDocument, auto As Boolean
         Public Property PageView As PDFPageView
+
+        ' Only the user selects: Mono's tree would select a node by itself on ExpandAll and when it gets the focus.
+        Public Shadows Sub ExpandAll()
+            auto = True : MyBase.ExpandAll() : auto = False
+        End Sub
+
+        Protected Overrides Sub OnGotFocus(e As EventArgs)
+            auto = True : MyBase.OnGotFocus(e) : auto = False
+        End Sub
+
+        Protected Overrides Sub OnBeforeSelect(e As TreeViewCancelEventArgs)
+            e.Cancel = auto
+            MyBase.OnBeforeSelect(e)
+        End Sub
 
         Public Property Document As PDFDocument
             Get

@@ -17,7 +17,7 @@ Namespace O2S.Components.PDFView4NET
         Private doc As PDFDocument, pg As Integer, zm As Double = 100, fit As Integer = -1, wm As UserInteractiveWorkMode, lay As PDFPageDisplayLayout = PDFPageDisplayLayout.OneColumn
         Private showAnn As Boolean = True, key As String, sel As PDFAnnotation, upd As Integer, noTrack As Boolean, vOn As Boolean
         Private ReadOnly vs As New VScrollBar(), hs As New HScrollBar()
-        ' drag: 0 none, 1 new annotation, 2 move, 3 resize, 4 pan, 5 link click
+        ' drag: 0 none, 1 new annotation, 2 move, 3 resize, 4 pan (a click without moving follows a link), 5 link click
         Private drag As Integer, gk As Integer, dPage As Integer, p0 As Point, p1 As Point, s0 As Point, hit As PDFAnnotation
         Private ReadOnly pts As New List(Of PointF)
 
@@ -451,10 +451,10 @@ Namespace O2S.Components.PDFView4NET
                     drag = 1 : dPage = i : pts.Clear() : pts.Add(p0)
                 End If
             ElseIf e.Button = MouseButtons.Left AndAlso (wm = UserInteractiveWorkMode.Pan OrElse wm = UserInteractiveWorkMode.Hand) Then
-                drag = 4 : s0 = New Point(hs.Value, vs.Value)
+                drag = 4 : s0 = New Point(hs.Value, vs.Value) : hit = HitAnn(i, p0)
             ElseIf e.Button = MouseButtons.Left OrElse e.Button = MouseButtons.Right Then
                 Dim si = If(sel Is Nothing, -1, PageOf(sel))
-                Dim mv = e.Button = MouseButtons.Left AndAlso wm <= UserInteractiveWorkMode.EditAnnotation
+                Dim mv = e.Button = MouseButtons.Left AndAlso wm <= UserInteractiveWorkMode.EditAnnotation AndAlso wm <> UserInteractiveWorkMode.None
                 If mv AndAlso si >= 0 Then
                     Dim sr = Map(si).RectScr(sel.PDFRectangle)
                     For k = 0 To 7
@@ -505,7 +505,7 @@ Namespace O2S.Components.PDFView4NET
                 a.PDFRectangle = m.RectPdf(Moved(m.RectScr(o), d))
                 Shift(a, o, a.PDFRectangle, d = 3)
                 If d = 2 Then RaiseEvent AfterAnnotationMove(Me, New AfterAnnotationMoveEventArgs(a)) Else RaiseEvent AfterAnnotationResize(Me, New AfterAnnotationResizeEventArgs(a))
-            ElseIf d = 5 AndAlso Not mv Then
+            ElseIf (d = 5 OrElse d = 4 AndAlso TypeOf hit Is PDFLinkAnnotation) AndAlso Not mv Then
                 RunLink(DirectCast(hit, PDFLinkAnnotation))
             End If
             Invalidate()
@@ -582,7 +582,7 @@ Namespace O2S.Components.PDFView4NET
                 Case 6
                     If small Then r.Size = New SizeF(150 * Sc(), 30 * Sc())
                     Dim f As New PDFFreeTextAnnotation()
-                    f.BorderColor = PageMap.Rgb(Color.Black) : f.TextColor = PageMap.Rgb(Color.Black) : f.BorderWidth = 1
+                    f.BorderColor = PageMap.Rgb(Color.Black) : f.TextColor = PageMap.Rgb(Color.Black) : f.BorderWidth = 1 : f.Font = New Graphics.Fonts.TrueTypeFont("Arial", 10)
                     a = f
                 Case 7
                     r.Size = New SizeF(90 * Sc(), 30 * Sc())

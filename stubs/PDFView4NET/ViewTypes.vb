@@ -29,20 +29,21 @@ Namespace O2S.Components.PDFView4NET
     End Enum
 
     ' Modes up to EditAnnotation select, move and resize annotations; the Move*, INK, Stamp and FileAttachment ones draw new ones.
+    ' Normal, Edit and EditAnnotation are one mode, as are SelectText and TextSelection (the program sets one name and tests the other).
     Public Enum UserInteractiveWorkMode
         [Default]
         None
-        Normal
         Selection
         [Select]
         CurrentPage
-        Edit
-        EditAnnotation
+        Normal
+        Edit = Normal
+        EditAnnotation = Normal
         Pan
         Hand
         Zoom
         SelectText
-        TextSelection
+        TextSelection = SelectText
         RectAreaSelection
         EditText
         MoveRectangleAnnotation

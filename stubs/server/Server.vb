@@ -28,6 +28,8 @@ Module Server
         Public Seq As Integer, Key, From, Text As String
     End Class
     Private ReadOnly Msgs As New List(Of Msg)
+    Private LastSeq As Integer
+    Private ReadOnly Streams As New Dictionary(Of String, Object) ' the newest event stream of each reader; older ones stop
     Private ReadOnly Cursor As New Dictionary(Of String, Integer)
     Private Class Att
         Public Room As String, First, Since As Date, Total As Double, InCourse, Sync As Boolean
@@ -186,15 +188,22 @@ Module Server
             Log(rq.HttpMethod & " " & raw)
             Select Case name
                 Case "autolist.php"
-                    Reply(rs, "version=3|127.0.0.1:" & Port & ";allaBex server 127.0.0.1:" & Port)
+                    ' One more server per data/autoconfig-<site>.txt: this one under /<site>, its settings added to autoconfig.txt's.
+                    Dim s As String = "version=3|127.0.0.1:" & Port & ";allaBex server 127.0.0.1:" & Port
+                    For Each fp In Directory.GetFiles(DataDir, "autoconfig-*.txt").OrderBy(Function(v) v)
+                        Dim site As String = Path.GetFileNameWithoutExtension(fp).Substring(11)
+                        s &= "|127.0.0.1:" & Port & "/" & site & ";allaBex " & site & " server 127.0.0.1:" & Port & "/" & site
+                    Next
+                    Reply(rs, s)
                 Case "autoconfig.php"
                     Dim s As String = "version=3|server_type=2|server_url=" & Base & "|doc_url=" & Base & "/member/|control_url=" & Base &
                         "/control.php|relay_url=" & Base & "|msgserver_url=" & Base & "/restmessage.php"
-                    If File.Exists(D("autoconfig.txt")) Then
-                        For Each ln In File.ReadAllLines(D("autoconfig.txt"))
+                    For Each fp In {D("autoconfig.txt"), D("autoconfig-" & p.Split("/"c)(1) & ".txt")}
+                        If Not File.Exists(fp) Then Continue For
+                        For Each ln In File.ReadAllLines(fp)
                             If ln.Contains("=") Then s &= "|" & ln.Trim()
                         Next
-                    End If
+                    Next
                     Reply(rs, s)
                 Case "restmessage.php", "eventstream.php"
                     Relay(q, f, rs, name = "eventstream.php")
@@ -579,9 +588,10 @@ Module Server
     '---- message relay: restmessage.php?mode=send|recv|end, eventstream.php?mode=recv (server-sent events)
 
     ' Messages for the room/group or addressed to the user that the user has not had yet (one place per room and one for
-    ' direct messages). A first read starts at the current end, or at the beginning with reset=yes. Call inside SyncLock Lk.
+    ' direct messages). A first read starts at the current end, or at the beginning of the meeting with reset=yes; the
+    ' meeting's messages are dropped when its last reader ends. Call inside SyncLock Lk.
     Private Function Take(user As String, group As String, reset As Boolean) As List(Of String)
-        Dim r As New List(Of String), last As Integer = Msgs.Count, keys As String() = {group, user}
+        Dim r As New List(Of String), last As Integer = LastSeq, keys As String() = {group, user}
         For Each k In keys
             If Not Cursor.ContainsKey(user & vbTab & k) Then Cursor(user & vbTab & k) = If(reset, 0, last)
         Next
@@ -600,7 +610,8 @@ Module Server
             Case "send"
                 If G(q, "to") = "" OrElse G(f, "xml") = "" Then Reply(rs, "no destination or message") : Return
                 SyncLock Lk
-                    Msgs.Add(New Msg With {.Seq = Msgs.Count + 1, .Key = G(q, "to"), .From = user, .Text = G(f, "xml")})
+                    LastSeq += 1
+                    Msgs.Add(New Msg With {.Seq = LastSeq, .Key = G(q, "to"), .From = user, .Text = G(f, "xml")})
                     Monitor.PulseAll(Lk)
                 End SyncLock
                 Reply(rs, "")
@@ -612,13 +623,18 @@ Module Server
             Case "end"
                 SyncLock Lk
                     Cursor.Remove(user & vbTab & group)
+                    Streams.Remove(user & vbTab & group)
+                    If Not Cursor.Keys.Any(Function(k) k.EndsWith(vbTab & group)) Then Msgs.RemoveAll(Function(m) m.Key = group)
                 End SyncLock
                 Reply(rs, "")
             Case "sse"
                 rs.ContentType = "text/event-stream; charset=utf-8"
                 rs.SendChunked = True
                 rs.Headers("Cache-Control") = "no-cache"
-                Dim o As Stream = rs.OutputStream, s As String = ": open" & vbLf & vbLf
+                Dim o As Stream = rs.OutputStream, s As String = ": open" & vbLf & vbLf, mine As New Object, k As String = user & vbTab & group
+                SyncLock Lk
+                    Streams(k) = mine
+                End SyncLock
                 Do
                     Dim b As Byte() = Utf8.GetBytes(s)
                     Try
@@ -628,9 +644,10 @@ Module Server
                         Return ' reader gone; it keeps its place and gets the rest on its next call
                     End Try
                     SyncLock Lk
-                        l = Take(user, group, reset)
-                        If l.Count = 0 Then Monitor.Wait(Lk, 15000) : l = Take(user, group, reset)
+                        l = If(Streams.ContainsKey(k) AndAlso Streams(k) Is mine, Take(user, group, reset), Nothing)
+                        If l IsNot Nothing AndAlso l.Count = 0 Then Monitor.Wait(Lk, 15000) : l = If(Streams.ContainsKey(k) AndAlso Streams(k) Is mine, Take(user, group, reset), Nothing)
                     End SyncLock
+                    If l Is Nothing Then Return
                     s = If(l.Count = 0, ": ping" & vbLf, "data: " & String.Join(ChrW(2), l).Replace(vbCr, "").Replace(vbLf, "") & vbLf & vbLf)
                 Loop
             Case Else

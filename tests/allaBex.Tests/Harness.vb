@@ -39,8 +39,8 @@ Public Module Harness
                              Catch ex As Exception
                                  err = ex
                              End Try
+                             answers.Clear()
                          End Sub)
-        answers.Clear()
         If err IsNot Nothing Then Throw New Exception(err.GetType().Name & ": " & err.Message & vbLf & err.StackTrace, err)
     End Sub
 
@@ -91,7 +91,7 @@ Public Module Harness
                 Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
                 l.Stop()
                 Dim exe = Path.Combine(RepoRoot, "stubs/server/bin/Debug/net48/allaBexServer.exe")
-                Dim work = Path.Combine(Environment.CurrentDirectory, "server")
+                Dim work = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server")
                 server = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" ""{3}""", exe, port, Path.Combine(Path.GetDirectoryName(exe), "data"), work)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
                 server.StandardOutput.ReadLine()
                 AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() server.Kill()

@@ -4,64 +4,77 @@ Imports Microsoft.Win32
 Public Class OptionTests
     Private Const Key As String = "Software\System Technology i\telnoNor Viewer"
 
-    ' OK in the options dialog saves; the next start reads back what was chosen (the values are restored afterwards).
+    ' Job: the options dialog saves on OK and the next start (Form1_Load) reads back what was chosen; the dialog shows it again.
     <Fact>
-    Public Sub OptionsSavedAreReadAtNextStart()
-        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key)
-        Dim old = k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
+    Public Sub OptionsSavedAreInForceAfterRestart()
+        Dim k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, False)
+        Dim old = If(k Is Nothing, Nothing, k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n)))
+        If k IsNot Nothing Then k.Close()
+        Registry.CurrentUser.DeleteSubKeyTree(Key, False)
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "allaBexOption")).FullName
+        Dim main As Form1 = Nothing, shown As String = Nothing, repeat As Boolean
         Try
-            Dim f1 As New Form1 With {.server_URL_option = True}
-            Dim frm As New FormOption With {.frmForm1 = f1}
-            frm.Show()
-            frm.TextBoxDropDown_WorkPath.Text = dir
-            frm.TextBoxDropDown_ImgPath.Text = dir
-            frm.CheckBox_intopt.Checked = False
-            frm.TextBox_Proxy_Addr.Text = "http://127.0.0.1"
-            frm.TextBox_Proxy_Port.Text = "3128"
-            frm.ColorPickerButton_Line.SelectedColor = Color.FromArgb(0, 128, 255)
-            frm.ColorPickerButton_Highlight.SelectedColor = Color.FromArgb(1, 2, 3)
-            frm.ComboBoxEx_PrintMode.SelectedIndex = 2
-            frm.TextBox_ServerURL.Text = "http://127.0.0.1:8089"
-            frm.SwitchButton_Repeate.Value = True
-            frm.CheckBoxX_SyncScroll.Checked = False
-            frm.Button1.PerformClick()
-            Assert.Equal(DialogResult.OK, frm.DialogResult)
-            frm.Dispose()
+            ' No configserver_url in the config, so the program takes its server from the settings.
+            File.WriteAllLines(ConfigFile, {"autoconfig,1"})
+            OnUi(Sub()
+                     ' configserver_url as the dialog will show it, so OK brings no restart notice.
+                     Dim f1 As New Form1 With {.configserver_url = ServerUrl}
+                     Dim frm As New FormOption With {.frmForm1 = f1}
+                     frm.Show()
+                     frm.TextBoxDropDown_WorkPath.Text = dir
+                     frm.TextBoxDropDown_SavePath.Text = dir
+                     frm.TextBoxDropDown_ImgPath.Text = dir
+                     frm.TextBox_Proxy_Addr.Text = "http://127.0.0.1"
+                     frm.TextBox_Proxy_Port.Text = "3128"
+                     frm.ColorPickerButton_Line.SelectedColor = Color.FromArgb(0, 128, 255)
+                     frm.ColorPickerButton_Highlight.SelectedColor = Color.FromArgb(1, 2, 3)
+                     frm.ComboBoxEx_PrintMode.SelectedIndex = 2
+                     frm.TextBoxX_configserver.Text = ServerUrl
+                     frm.SwitchButton_Repeate.Value = True
+                     frm.CheckBoxX_SyncScroll.Checked = False
+                     frm.CheckBoxX_nonename.Checked = True
+                     frm.Button1.PerformClick()
+                     Assert.Equal(DialogResult.OK, frm.DialogResult)
+                     frm.Dispose()
+                     f1.Dispose()
 
-            ' A new start: read as Form1_Load and GetSwitchButton_Repeate read, then shown again by the dialog.
-            Dim f2 As New Form1
-            k = Registry.CurrentUser.OpenSubKey(Key, False)
-            f2.g_ekitpath = k.GetValue("eKitPath", "")
-            f2.g_screencapturepath = k.GetValue("ScreenCapturePath", "")
-            f2.g_ProxySetting = k.GetValue("ProxySetting", True)
-            f2.g_ProxyAddr = k.GetValue("ProxyAddr", "")
-            f2.g_ProxyPort = k.GetValue("ProxyPort", "")
-            f2.g_Default_Line_Color = k.GetValue("Default_Line_Color", "FF0000")
-            f2.g_Default_Highlight_Color = k.GetValue("Default_Highlight_Color", "F2FB03")
-            f2.g_printMode = k.GetValue("PrintMode", 0)
-            f2.server_URL = k.GetValue("server_URL", "")
-            f2.g_SyncScroll = (CStr(k.GetValue("SyncScroll", "1")) = "1")
-            k.Close()
-            Assert.True(CBool(GetType(Form1).GetMethod("GetSwitchButton_Repeate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f2, Nothing)))
-            Dim frm2 As New FormOption With {.frmForm1 = f2}
-            frm2.Show()
-            Assert.Equal(dir & "\", frm2.TextBoxDropDown_WorkPath.Text)
-            Assert.Equal(dir & "\", frm2.TextBoxDropDown_ImgPath.Text)
-            Assert.False(frm2.CheckBox_intopt.Checked)
-            Assert.Equal("http://127.0.0.1:3128", frm2.TextBox_Proxy_Addr.Text & ":" & frm2.TextBox_Proxy_Port.Text)
-            Assert.Equal(Color.FromArgb(0, 128, 255), frm2.ColorPickerButton_Line.SelectedColor)
-            Assert.Equal(Color.FromArgb(1, 2, 3), frm2.ColorPickerButton_Highlight.SelectedColor)
-            Assert.Equal(2, frm2.ComboBoxEx_PrintMode.SelectedIndex)
-            Assert.Equal("http://127.0.0.1:8089", frm2.TextBox_ServerURL.Text)
-            Assert.False(frm2.CheckBoxX_SyncScroll.Checked)
-            Assert.True(frm2.SwitchButton_Repeate.Value)
-            frm2.Dispose()
+                     Answer(Of DialogServer)(Sub(d)
+                                                 d.ListBox1.SelectedIndex = 0
+                                                 d.DialogResult = DialogResult.OK
+                                             End Sub)
+                     Answer(Of DialogLogin)(Sub(d) d.Close())
+                     Answer(Of Form1)(Sub(f)
+                                          main = f
+                                          repeat = GetType(Form1).GetMethod("GetSwitchButton_Repeate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+                                          Dim o As New FormOption With {.frmForm1 = f}
+                                          o.Show()
+                                          shown = String.Join("|", o.TextBoxDropDown_WorkPath.Text, o.TextBox_Proxy_Port.Text, o.ColorPickerButton_Line.SelectedColor.ToArgb() And &HFFFFFF, o.ComboBoxEx_PrintMode.SelectedIndex, o.TextBoxX_configserver.Text, o.SwitchButton_Repeate.Value, o.CheckBoxX_SyncScroll.Checked)
+                                          o.Close()
+                                          f.Close()
+                                      End Sub, Function(f) Not f.LabelItem_pagelabel.Visible)
+                     Call New Global.allaBex.My.MyApplication().Run({})
+                 End Sub)
+            Assert.NotNull(main)
+            Assert.Equal(dir & "\", main.g_ekitpath)
+            Assert.Equal(dir & "\", main.g_savepath)
+            Assert.Equal(dir & Path.DirectorySeparatorChar, main.g_screencapturepath)
+            Assert.Equal("http://127.0.0.1:3128", main.g_ProxyAddr & ":" & main.g_ProxyPort)
+            Assert.Equal("0080FF", main.g_Default_Line_Color)
+            Assert.Equal("010203", main.g_Default_Highlight_Color)
+            Assert.Equal(2, main.g_printMode)
+            Assert.Equal(ServerUrl, main.configserver_url)
+            Assert.Equal(ServerUrl, main.server_URL)
+            Assert.False(main.g_SyncScroll)
+            Assert.True(main.g_nonename)
+            Assert.True(repeat)
+            Assert.Equal(dir & "\|3128|" & &H80FF & "|2|" & ServerUrl & "|True|False", shown)
         Finally
-            k = Registry.CurrentUser.CreateSubKey(Key)
-            For Each n As String In k.GetValueNames() : k.DeleteValue(n) : Next
-            For Each n As String In old.Keys : k.SetValue(n, old(n)) : Next
-            k.Close()
+            Registry.CurrentUser.DeleteSubKeyTree(Key, False)
+            If old IsNot Nothing Then
+                k = Registry.CurrentUser.CreateSubKey(Key)
+                For Each n As String In old.Keys : k.SetValue(n, old(n)) : Next
+                k.Close()
+            End If
         End Try
     End Sub
 End Class
