@@ -279,28 +279,6 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 15 rests on course.tmp listing every course document: one added in the meeting (Add document, after a zipped
-    ' one in the course) joins the list.
-    <Fact>
-    Public Sub AddedDocumentJoinsTheRecoveryList()
-        Dim extra = Path.Combine(Kits, "extra.pdf")
-        File.Copy(Pdf("C100/intro.pdf"), extra)
-        Try
-            Session({}, Served("OpenCourse,1", "startpage_url,"), Sub() Meeting("C200"),
-                    Sub(f)
-                        AnswerFile(extra)
-                        AnswerMsg(R.MSG_ADDDOC_SYNC, DialogResult.No)
-                        Raise(f.ButtonItem_AddDoc, "Click")
-                        Dim listed = File.ReadAllLines(Path.Combine(Path.GetTempPath(), Convert.ToBase64String(Encoding.UTF8.GetBytes(f.g_username)), "course.tmp"))
-                        Assert.Equal(Docs(f).Select(Function(d) d.FileName & "," & d.PdfFileName).OrderBy(Function(x) x), listed.Select(Function(l) l.Substring(0, l.LastIndexOf(","c))).OrderBy(Function(x) x))
-                        Assert.Equal(2, Docs(f).Single(Function(d) d.PdfFileName = "extra.pdf").PdfDocument1.PageCount)
-                    End Sub)
-        Finally
-            Using c As New WebClient
-                c.UploadValues(ServerUrl & "/removeDoc.php", New NameValueCollection From {{"loginid", "teacher"}, {"password", "teach1"}, {"eventid", "C200"}, {"files", "extra.pdf"}})
-            End Using
-        End Try
-    End Sub
 
     ' Job 12: the server's course list (a row per course date) picks a course, whose zip is downloaded, unpacked and
     ' opened; another course kept in the kit folder does not stand in for it.

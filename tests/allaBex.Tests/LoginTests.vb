@@ -106,7 +106,7 @@ Public Class LoginTests
 
     ' What the server was asked since it logged `from` bytes.
     Private Shared Function Requests(Optional from As Long = 0) As String
-        Dim s = File.ReadAllBytes(Path.Combine(Environment.CurrentDirectory, "server", "requests.log"))
+        Dim s = File.ReadAllBytes(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "requests.log"))
         Return Encoding.UTF8.GetString(s, CInt(from), s.Length - CInt(from))
     End Function
 
@@ -128,7 +128,7 @@ Public Class LoginTests
     ' Job 3: a version.xml that lists this program with another version makes the program say a new one is out.
     <Fact>
     Public Sub NewVersionOnTheServerIsAnnounced()
-        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(Environment.CurrentDirectory, "server", "docs")).FullName, "version.xml"),
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "docs")).FullName, "version.xml"),
                           "<modules><module name=""" & Path.GetFileName(Application.ExecutablePath) & """ version=""0.0.0.1""/></modules>")
         WriteConfig("download_url," & ServerUrl & "/")
         Dim said As String = Nothing
@@ -221,7 +221,7 @@ Public Class LoginTests
                 End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
             reply = Rest("auth", "<LoginID>bob</LoginID><Password>bob2</Password>")
         Finally
-            File.Delete(Path.Combine(Environment.CurrentDirectory, "server", "users.txt")) ' the next run starts with bob1 again
+            File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "users.txt")) ' the next run starts with bob1 again
         End Try
         Assert.Equal("Please change your password.", asked)
         Assert.True(fields)
@@ -415,7 +415,7 @@ Public Class LoginTests
                                          courseTmp = Path.Combine(Path.GetTempPath(), Convert.ToBase64String(Encoding.UTF8.GetBytes(f.g_username)), "course.tmp")
                                          Assert.True(File.Exists(courseTmp) AndAlso temps.All(Function(t) File.Exists(t)))
                                          Assert.Equal("true", Rest("isjoin", "<UserID>u1</UserID><CourseID>C100</CourseID>"))
-                                         mark = New FileInfo(Path.Combine(Environment.CurrentDirectory, "server", "requests.log")).Length
+                                         mark = New FileInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "requests.log")).Length
                                      End Sub)
         Assert.Equal("false", Rest("isjoin", "<UserID>u1</UserID><CourseID>C100</CourseID>"))
         Assert.Contains("/restmessage.php?mode=end&from=u1&group=r1", Requests(mark))
