@@ -435,7 +435,7 @@ Partial Public Class Form1
                                 If (selectTrainingCorp = 0) Or (selectTrainingCorp = 1 And xmltco_list.Item(row).InnerText = "cydatro-i.co.jp") Or (selectTrainingCorp = 2 And xmltco_list.Item(row).InnerText <> "cydatro-i.co.jp") Then
                                     seliststr = {xmlcid_list.Item(row).InnerText, xmlcnm_list.Item(row).InnerText, "", "", xmlcdt_list.Item(row).InnerText}
 
-                                    selitem = New System.Windows.Forms.ListViewItem(seliststr)
+                                    selitem = New System.Windows.Forms.ListViewItem(seliststr) With {.Tag = row}
                                     f.ListViewEx1.Items.Add(selitem)
                                     ' Column 1 takes the widths of columns 2 and 3, and columns 2,
                                     ' 3 and 5 are hidden. With widths 100, 50, 50 the first row
@@ -462,8 +462,8 @@ Partial Public Class Form1
                         End If
 
                         g_courseid = f.selected_CourseID
-                        g_coursename = xmlcnm_list.Item(f.selected_index).InnerText
-                        g_courseschid = xmlss_list.Item(f.selected_index).InnerText
+                        g_coursename = xmlcnm_list.Item(f.ListViewEx1.Items(f.selected_index).Tag).InnerText
+                        g_courseschid = xmlss_list.Item(f.ListViewEx1.Items(f.selected_index).Tag).InnerText
 
                     Else
                         ' When the server lists no courses, nothing is written locally either.

@@ -241,7 +241,7 @@ Partial Public Class Form1
                 End If
                 If System.IO.Path.GetFileName(pdfPath) = System.IO.Path.GetFileName(pdffilename) Then
                     If blnMinutes = False Then
-                        TabStrip1.SelectedTabIndex = nIndex - 1
+                        TabStrip1.SelectedTab = TabStrip1.Tabs.OfType(Of DevComponents.DotNetBar.SuperTabItem)().First(Function(t) t.Text = frm.Text)
                     End If
                     doc = CType(frm, FormDocument)
                     Exit For

@@ -41,13 +41,11 @@ Partial Public Class Form1
             whiteext = "_whiteshare.pdf"
         End If
 
-        ' n counts every MDI child, not only FormDocument windows, so selecting tab n assumes
-        ' TabStrip1 tabs follow MdiChildren order.
         For Each child As Form In Me.MdiChildren
             If child.Name = "FormDocument" Then
                 Dim doc1 As FormDocument = child
                 If doc1.PdfFileName = g_courseid + whiteext Then
-                    TabStrip1.SelectedTabIndex = n
+                    TabStrip1.SelectedTab = TabStrip1.Tabs.OfType(Of DevComponents.DotNetBar.SuperTabItem)().First(Function(t) t.Text = child.Text)
                     Exit Sub
                 End If
             End If

@@ -1891,6 +1891,7 @@ Public Class FormDocument
     End Sub
 
     Private Sub PdfPageView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PdfPageView1.MouseUp
+        If PdfPageView1.WorkMode = UserInteractiveWorkMode.TextSelection Then selected_text = PdfPageView1.SelectedText
         frmForm1.PDFViewMouseUp(sender, e, Me)
 
     End Sub

@@ -51,6 +51,10 @@ Public Class FormQGraph
 
     Private Sub FormQGraph_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        ' ZedGraphControl makes its window in its constructor, before this form has one; under Mono that window stays
+        ' outside the form (never shown) until the control is added again.
+        Controls.Remove(ZedGraphControl1)
+        Controls.Add(ZedGraphControl1)
         ZedGraphControl1.Visible = False
         ' Column widths are scaled only at exactly 150% DPI. Width is an Integer, so the product
         ' is rounded; for example 75 * 1.5 = 112.5 becomes 112.

@@ -54,7 +54,8 @@ Namespace DevComponents.DotNetBar
                 Return V.Available
             End Get
             Set(value As Boolean)
-                V.Available = value
+                ' Mono lays out the holder again only for an item already placed in it.
+                V.Available = value : V.Owner?.PerformLayout()
             End Set
         End Property
         Public Overridable Property Enabled As Boolean

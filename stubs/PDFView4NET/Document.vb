@@ -144,6 +144,7 @@ Namespace O2S.Components.PDFView4NET
         Private rot As PDFPageRotation
         Friend ReadOnly Document As PDFDocument
         Friend OX, OY As Double
+        Friend ReadOnly Words As New List(Of KeyValuePair(Of PDFRectangle, String))
         Public ReadOnly Property Width As Double
         Public ReadOnly Property Height As Double
         Public ReadOnly Property Annotations As Global.O2S.Components.PDFView4NET.Annotations.PDFAnnotationCollection

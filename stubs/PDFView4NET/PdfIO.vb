@@ -8,6 +8,7 @@ Imports System.Text.RegularExpressions
 Imports PdfSharp.Drawing
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.Advanced
+Imports PdfSharp.Pdf.Content.Objects
 Imports PdfSharp.Pdf.IO
 Imports O2S.Components.PDFView4NET.Actions
 Imports O2S.Components.PDFView4NET.Annotations
@@ -64,6 +65,7 @@ Namespace O2S.Components.PDFView4NET
                 Dim b = If(pg.HasCropBox, pg.CropBoxReadOnly, pg.MediaBoxReadOnly)
                 Dim p As New PDFPage(doc, Math.Abs(b.Width), Math.Abs(b.Height), pg.Rotate) With {.OX = Math.Min(b.X1, b.X2), .OY = Math.Min(b.Y1, b.Y2)}
                 doc.Pages.Add(p)
+                ReadText(pg, p)
                 If pg.Reference IsNot Nothing Then map(pg.Reference.ObjectNumber) = p
             Next
             For i = 0 To pd.PageCount - 1
@@ -90,6 +92,32 @@ Namespace O2S.Components.PDFView4NET
             map = Nothing : dests = Nothing
             Return If(enc, New PDFSecurityManager(pd.SecuritySettings), Nothing)
         End Function
+
+        ' The page's text, roughly: each shown string at its text position (Tf, TL, Td, TD, Tm, T*, Tj, TJ, '), about
+        ' half the font size wide a character; the text matrix's scaling is left out.
+        Private Sub ReadText(pg As PS.PdfPage, p As PDFPage)
+            Dim lx, ly, x, sz, lead As Double
+            Try
+                For Each o In PdfSharp.Pdf.Content.ContentReader.ReadContent(pg).OfType(Of COperator)()
+                    Dim v = o.Operands.Select(Function(c) If(TypeOf c Is CInteger, DirectCast(c, CInteger).Value, If(TypeOf c Is CReal, DirectCast(c, CReal).Value, 0.0))).ToArray()
+                    Select Case o.Name
+                        Case "BT" : lx = 0 : ly = 0 : x = 0
+                        Case "Tf" : sz = v(1)
+                        Case "TL" : lead = v(0)
+                        Case "Td", "TD" : lx += v(0) : ly += v(1) : x = lx : If o.Name = "TD" Then lead = -v(1)
+                        Case "Tm" : lx = v(4) : ly = v(5) : x = lx
+                        Case "T*", "'" : ly -= lead : x = lx
+                    End Select
+                    If o.Name = "Tj" OrElse o.Name = "TJ" OrElse o.Name = "'" Then
+                        Dim t = String.Concat(If(o.Name = "TJ", DirectCast(o.Operands(0), CSequence), o.Operands).OfType(Of CString).Select(Function(c) c.Value))
+                        Dim w = t.Length * sz / 2
+                        p.Words.Add(New KeyValuePair(Of PDFRectangle, String)(PageMap.NewRect(x - p.OX, ly - p.OY - sz / 5, x - p.OX + w, ly - p.OY + sz * 4 / 5), t))
+                        x += w
+                    End If
+                Next
+            Catch
+            End Try
+        End Sub
 
         Private Function ReadAnnot(d As PdfDictionary, page As PDFPage) As PDFAnnotation
             Dim t As PDFAnnotationType

@@ -1,6 +1,6 @@
 ' Stand-in for O2S PDFView4NET: PDFPageView. Pages are shown as blank sheets of their size (one scrolling column,
-' two columns or a single page) with the page annotations drawn over them; the work modes let the user add, select,
-' move and resize annotations with the mouse and follow links.
+' two columns or a single page) with the page annotations and selected text runs marked over them; the work modes let
+' the user add, select, move and resize annotations with the mouse, select text and follow links.
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
@@ -17,9 +17,13 @@ Namespace O2S.Components.PDFView4NET
         Private doc As PDFDocument, pg As Integer, zm As Double = 100, fit As Integer = -1, wm As UserInteractiveWorkMode, lay As PDFPageDisplayLayout = PDFPageDisplayLayout.OneColumn
         Private showAnn As Boolean = True, key As String, sel As PDFAnnotation, upd As Integer, noTrack As Boolean, vOn As Boolean
         Private ReadOnly vs As New VScrollBar(), hs As New HScrollBar()
-        ' drag: 0 none, 1 new annotation, 2 move, 3 resize, 4 pan (a click without moving follows a link), 5 link click
+        ' drag: 0 none, 1 new annotation, 2 move, 3 resize, 4 pan (a click without moving follows a link), 5 link click, 6 text
         Private drag As Integer, gk As Integer, dPage As Integer, p0 As Point, p1 As Point, s0 As Point, hit As PDFAnnotation
         Private ReadOnly pts As New List(Of PointF)
+        Private txt As New List(Of PDFRectangle)
+
+        ' The text the last drag in text selection mode went over (Nothing when none).
+        Public ReadOnly Property SelectedText As Text.PDFTextSelection
 
         Public Event PageClick As EventHandler(Of PageClickEventArgs)
         Public Event AnnotationClick As EventHandler(Of AnnotationClickEventArgs)
@@ -348,8 +352,11 @@ Namespace O2S.Components.PDFView4NET
                 g.FillRectangle(Brushes.DarkGray, r(i).X + 3, r(i).Y + 3, r(i).Width, r(i).Height)
                 g.FillRectangle(Brushes.White, r(i))
                 g.DrawRectangle(Pens.Gray, r(i).X, r(i).Y, r(i).Width, r(i).Height)
-                If Not showAnn Then Continue For
                 Dim m As New PageMap(doc.Pages(i), r(i).Location, s)
+                For Each w In doc.Pages(i).Words.Where(Function(v) txt.Contains(v.Key))
+                    g.FillRectangle(Brushes.LightBlue, m.RectScr(w.Key))
+                Next
+                If Not showAnn Then Continue For
                 For Each a As PDFAnnotation In doc.Pages(i).Annotations
                     m.Draw(g, a)
                 Next
@@ -365,6 +372,7 @@ Namespace O2S.Components.PDFView4NET
                 End If
             Next
             If drag = 1 Then DrawNew(g)
+            If drag = 6 Then g.DrawRectangle(Pens.Blue, Rectangle.Round(PageMap.Norm(p0, p1)))
             MyBase.OnPaint(e)
         End Sub
 
@@ -444,6 +452,7 @@ Namespace O2S.Components.PDFView4NET
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Focus()
             p0 = e.Location : p1 = p0 : drag = 0
+            If e.Button = MouseButtons.Left AndAlso txt.Count > 0 Then txt.Clear() : _SelectedText = Nothing : Invalidate()
             Dim i = PageAt(p0)
             If e.Button = MouseButtons.Left AndAlso NewKind() > 0 Then
                 If i >= 0 Then
@@ -467,6 +476,7 @@ Namespace O2S.Components.PDFView4NET
                         If i >= 0 Then GoPage(i, False)
                         If sel IsNot Nothing Then sel = Nothing : Invalidate()
                         RaiseEvent PageClick(Me, New PageClickEventArgs())
+                        If wm = UserInteractiveWorkMode.SelectText AndAlso e.Button = MouseButtons.Left AndAlso i >= 0 Then drag = 6 : dPage = i
                     Else
                         GoPage(i, False)
                         If TypeOf a Is PDFLinkAnnotation AndAlso Not EditMode() Then
@@ -505,6 +515,10 @@ Namespace O2S.Components.PDFView4NET
                 a.PDFRectangle = m.RectPdf(Moved(m.RectScr(o), d))
                 Shift(a, o, a.PDFRectangle, d = 3)
                 If d = 2 Then RaiseEvent AfterAnnotationMove(Me, New AfterAnnotationMoveEventArgs(a)) Else RaiseEvent AfterAnnotationResize(Me, New AfterAnnotationResizeEventArgs(a))
+            ElseIf d = 6 Then
+                Dim r = Map(dPage).RectPdf(PageMap.Norm(p0, p1)), ws = doc.Pages(dPage).Words.Where(Function(w) w.Key.LLX < r.URX AndAlso w.Key.URX > r.LLX AndAlso w.Key.LLY < r.URY AndAlso w.Key.URY > r.LLY).ToList()
+                txt = ws.Select(Function(w) w.Key).ToList()
+                If ws.Count > 0 Then _SelectedText = New Text.PDFTextSelection(String.Join(vbCrLf, ws.Select(Function(w) w.Value)))
             ElseIf (d = 5 OrElse d = 4 AndAlso TypeOf hit Is PDFLinkAnnotation) AndAlso Not mv Then
                 RunLink(DirectCast(hit, PDFLinkAnnotation))
             End If

@@ -1,5 +1,5 @@
 ' Stand-in for O2S PDFView4NET: page geometry and annotation drawing shared by the views. Page content is
-' not rendered (no renderer); annotations are drawn as plain shapes in their colours and widths.
+' not rendered (no renderer; the page view marks selected text); annotations are plain shapes in their colours and widths.
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports O2S.Components.PDFView4NET.Annotations

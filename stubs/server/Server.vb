@@ -570,6 +570,7 @@ Module Server
                     a.Room = room
                 Case "exit"
                     If a IsNot Nothing AndAlso a.InCourse Then a.Total += (now - a.Since).TotalHours : a.InCourse = False : a.Sync = False
+                    If a IsNot Nothing AndAlso Not Present.Values.Any(Function(v) v.InCourse AndAlso v.Room = a.Room) Then Msgs.RemoveAll(Function(m) m.Key = a.Room)
                 Case "syncon", "syncoff"
                     If a IsNot Nothing Then a.Sync = (mode = "syncon")
                 Case "cost"
@@ -589,7 +590,7 @@ Module Server
 
     ' Messages for the room/group or addressed to the user that the user has not had yet (one place per room and one for
     ' direct messages). A first read starts at the current end, or at the beginning of the meeting with reset=yes; the
-    ' meeting's messages are dropped when its last reader ends. Call inside SyncLock Lk.
+    ' meeting's messages are dropped when its last reader ends or its last participant leaves. Call inside SyncLock Lk.
     Private Function Take(user As String, group As String, reset As Boolean) As List(Of String)
         Dim r As New List(Of String), last As Integer = LastSeq, keys As String() = {group, user}
         For Each k In keys

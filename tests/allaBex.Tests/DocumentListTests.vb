@@ -14,6 +14,10 @@ Public Class DocumentListTests
     Implements IDisposable
     Private Const Key As String = "Software\System Technology i\telnoNor Viewer"
     Private Shared ReadOnly Guest As String = "docs" & Process.GetCurrentProcess().Id
+    ' The tests' files, and a folder outside the temp folder (documents there go to the Recent list); both are removed
+    ' after each test with the guest's temp folder.
+    Private Shared ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "allaBexDocs" & Process.GetCurrentProcess().Id)
+    Private Shared ReadOnly Own As String = "/var/tmp/allaBexDocs" & Process.GetCurrentProcess().Id
     Private ReadOnly Kits As String = Folder("kits")
 
     ' Starts Form1 with the config lines and the settings given (restored after; the kit folder is Kits), answers the
@@ -54,6 +58,9 @@ Public Class DocumentListTests
                      unexpected()
                      Dim f As New Form1, shown = False
                      AddHandler f.Shown, Sub() shown = True
+                     ' A dialog still open after 60 s (a broken job) is cancelled, so that the test fails instead of waiting.
+                     Dim guard As New Windows.Forms.Timer With {.Interval = 60000, .Enabled = True}
+                     AddHandler guard.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList().ForEach(Sub(o) o.DialogResult = DialogResult.Cancel)
                      Try
                          f.Show()
                          Assert.True(Pump(Function() shown OrElse err IsNot Nothing, 60))
@@ -63,6 +70,7 @@ Public Class DocumentListTests
                              d.DocumentChange = False
                          Next
                          f.Close()
+                         guard.Dispose()
                          RemoveHandler Application.ThreadException, onErr
                      End Try
                  End Sub)
@@ -86,7 +94,7 @@ Public Class DocumentListTests
     End Function
 
     Private Shared Function Folder(name As String) As String
-        Dim d = Path.Combine(Environment.CurrentDirectory, name)
+        Dim d = Path.Combine(Work, name)
         If Directory.Exists(d) Then Directory.Delete(d, True)
         Return Directory.CreateDirectory(d).FullName
     End Function
@@ -109,7 +117,7 @@ Public Class DocumentListTests
 
     ' The kit on "CD": K1.iekit, the kit zip encrypted as Load_Contents decrypts it (DES, key and IV from the kit key).
     Private Shared Function CdWithKit() As String
-        Dim cd = Folder("cd"), zip = Path.Combine(Environment.CurrentDirectory, "K1.zip")
+        Dim cd = Folder("cd"), zip = Path.Combine(Work, "K1.zip")
         If File.Exists(zip) Then File.Delete(zip)
         ZipFile.CreateFromDirectory(KitFolder(Folder("kitsrc")), zip)
         Dim kb = Encoding.UTF8.GetBytes("YOUR-EKIT-KEY"), dk(7) As Byte
@@ -222,15 +230,12 @@ Public Class DocumentListTests
         Return f.TabStrip1.Tabs.Cast(Of Object).Select(Function(t) CStr(CallByName(t, "Text", CallType.Get))).ToArray()
     End Function
 
-    ' A folder outside the temp folder (documents there go to the Recent list); removed after the test with the guest's.
-    Private Shared ReadOnly Own As String = "/var/tmp/allaBexDocs" & Process.GetCurrentProcess().Id
-
     Private Shared Function OwnFolder() As String
         Return Directory.CreateDirectory(Own).FullName
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each d In {Own, UserTemp()}
+        For Each d In {Work, Own, UserTemp()}
             If Directory.Exists(d) Then Directory.Delete(d, True)
         Next
     End Sub
@@ -279,6 +284,32 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
+    ' Job 15: a document added to the meeting (control-add-document from the presenter) joins the recovery list course.tmp
+    ' beside the meeting's own.
+    <Fact>
+    Public Sub AddedDocumentJoinsTheRecoveryList()
+        Session({}, Served("OpenCourse,1", "startpage_url,"), Sub() Meeting("C100"),
+                Sub(f)
+                    Dim b = "--b" & vbCrLf & "Content-Disposition: form-data; name=""{0}""" & vbCrLf & vbCrLf & "{1}" & vbCrLf
+                    Using c As New WebClient
+                        c.Headers(HttpRequestHeader.ContentType) = "multipart/form-data; boundary=b"
+                        Dim head = String.Format(b, "loginid", "teacher") & String.Format(b, "password", "teach1") & String.Format(b, "eventid", "C100") &
+                            "--b" & vbCrLf & "Content-Disposition: form-data; name=""upfile[]""; filename=""added.pdf""" & vbCrLf & vbCrLf
+                        c.UploadData(ServerUrl & "/restupload.php", Encoding.ASCII.GetBytes(head).Concat(File.ReadAllBytes(Pdf("C200/agenda.pdf"))).Concat(Encoding.ASCII.GetBytes(vbCrLf & "--b--" & vbCrLf)).ToArray())
+                        c.Headers(HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
+                        c.UploadString(ServerUrl & "/restmessage.php?mode=send&from=x1&to=r1", "xml=control-add-document%2Cr1%2C")
+                    End Using
+                    Try
+                        Assert.True(Pump(Function() Docs(f).Any(Function(d) d.PdfFileName = "added.pdf"), 20))
+                        Dim listed = File.ReadAllLines(Path.Combine(Path.GetTempPath(), Convert.ToBase64String(Encoding.UTF8.GetBytes(f.g_username)), "course.tmp"))
+                        Assert.Equal({"intro.pdf", "added.pdf"}, listed.Select(Function(l) l.Split(","c)(1)))
+                    Finally
+                        Using c As New WebClient
+                            c.UploadValues(ServerUrl & "/removeDoc.php", New NameValueCollection From {{"loginid", "teacher"}, {"password", "teach1"}, {"eventid", "C100"}, {"files", "added.pdf"}})
+                        End Using
+                    End Try
+                End Sub)
+    End Sub
 
     ' Job 12: the server's course list (a row per course date) picks a course, whose zip is downloaded, unpacked and
     ' opened; another course kept in the kit folder does not stand in for it.
@@ -367,6 +398,34 @@ Public Class DocumentListTests
                     Click(f, "ButtonItem_RefDoc")
                     Assert.Equal(before + 1, Docs(f).Length)
                     Assert.Equal(2, Docs(f).Single(Function(d) d.PdfFileName = "intro.pdf").PdfDocument1.PageCount)
+                End Sub)
+    End Sub
+
+    ' The server's course list as Save (FormDocument's closing calls it) offers it for a document without a course,
+    ' filtered to one training company: the row picked gives its own course's name and schedule, though a row the
+    ' filter leaves out comes before it.
+    <Fact>
+    Public Sub CourseChosenFromAFilteredListIsTheOnePicked()
+        Dim mine = Path.Combine(OwnFolder(), "corp.pdf")
+        File.Copy(Pdf("C100/intro.pdf"), mine)
+        Session({"OpenServerSync", "0"}, Served(),
+                Sub()
+                    Answer(Of DialogLogin)(Sub(d)
+                                               d.TextBox_LoginID.Text = "dave"
+                                               d.TextBox_Password.Text = "dave1"
+                                               d.Button1.PerformClick()
+                                           End Sub)
+                End Sub,
+                Sub(f)
+                    AnswerFile(mine)
+                    Click(f, "ButtonItem_New")
+                    Answer(Of FormSelTrCorp)(Sub(c)
+                                                 c.CheckBoxX2.Checked = True
+                                                 c.ButtonX1.PerformClick()
+                                             End Sub)
+                    PickRow(Function(r) r.Text = "C200")
+                    f.ButtonItem_Save_Click(Nothing, Nothing)
+                    Assert.Equal({"C200", "Project meeting", "S200"}, {f.g_courseid, f.g_coursename, f.g_courseschid})
                 End Sub)
     End Sub
 

@@ -31,8 +31,11 @@ Public Class LoginTests
                                                                    f.Close()
                                                                End Sub))
                                   End Sub, Function(f) main Is Nothing AndAlso ready(f))
-                 Call New Global.allaBex.My.MyApplication().Run({})
-                 guard.Dispose()
+                 Try
+                     Call New Global.allaBex.My.MyApplication().Run({})
+                 Finally
+                     guard.Dispose() ' a guard left running would close the next test's forms
+                 End Try
              End Sub)
         Assert.NotNull(main)
         If err IsNot Nothing Then Throw New Exception(err.Message & vbLf & err.StackTrace, err)
@@ -221,7 +224,7 @@ Public Class LoginTests
                 End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
             reply = Rest("auth", "<LoginID>bob</LoginID><Password>bob2</Password>")
         Finally
-            File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "users.txt")) ' the next run starts with bob1 again
+            File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "users.txt")) ' servers started later in this run (same HOME) start with bob1 again
         End Try
         Assert.Equal("Please change your password.", asked)
         Assert.True(fields)
@@ -330,13 +333,14 @@ Public Class LoginTests
     End Sub
 
     ' Job 10: joining a meeting (isjoin, join, clientconfig.php) downloads its manifest and documents, a PDF and a zip
-    ' kit, and each opens in a tab of its own; the server counts the user in, and the course's settings apply.
+    ' kit, and each opens in a tab of its own; the server counts the user in, and the course's settings apply (quiz=0).
     <Fact>
     Public Sub JoiningDownloadsTheDocumentsIntoTabs()
-        Dim tabs As String() = Nothing, pages As Integer() = Nothing, joined As String = Nothing, quiz As Boolean = True
+        Dim tabs As String() = Nothing, pages As Integer() = Nothing, joined As String = Nothing, quiz As Boolean = True, start As Boolean = True
         InMeeting("C200", Sub(f)
                               tabs = f.TabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray()
                               pages = f.MdiChildren.OfType(Of FormDocument).Select(Function(d) d.PdfDocument1.PageCount).ToArray()
+                              start = f.MdiChildren.OfType(Of FormWebBrowser).Any()
                               joined = Rest("isjoin", "<UserID>u1</UserID><CourseID>C200</CourseID>")
                               quiz = f.g_quizefunc
                           End Sub)
@@ -344,6 +348,7 @@ Public Class LoginTests
         Assert.Equal({1, 1}, pages)
         Assert.Equal("true", joined)
         Assert.False(quiz)
+        Assert.False(start) ' startpage_url configured empty
     End Sub
 
     ' Job 10's whiteboards: the annotation file of a whiteboard whose blank PDF is gone gets its pages made anew (as a

@@ -22,6 +22,6 @@ Public Class StartupTests
         Assert.False(main.ButtonItem_Help.Visible)
         Assert.True(main.ButtonItem_UserList.Visible)
         Assert.Equal(ServerUrl, main.server_URL)
-        Assert.Equal(Path.GetTempPath(), main.g_ekitpath)
+        Assert.Equal("/tmp/", main.g_ekitpath) ' settings.sav
     End Sub
 End Class

@@ -4,7 +4,8 @@ Imports System.Reflection
 Imports O2S.Components.PDFView4NET
 Imports PS = PdfSharp.Pdf
 
-' Viewing jobs (38-44, 78-80, 34-36) on documents opened in the program, as a user runs them.
+' Viewing jobs (38-45, 78-80, 34-36) on documents opened in the program, as a user runs them. Job 46 (on-screen
+' keyboard) has none: its button shows only on a touch digitizer and starts Windows' TabTip.exe.
 Public Class ViewingTests
 
 #Region "helpers"
@@ -36,6 +37,8 @@ Public Class ViewingTests
                                              d.ListBox1.SelectedIndex = 0
                                              d.DialogResult = DialogResult.OK
                                          End Sub)
+                 ' Autosaves that another run left in the shared temp folder raise a recovery prompt at start-up: declined.
+                 Answer(Of Form)(Sub(m) Press(m, "No"), Function(m) TypeNamed(m, "MessageBoxForm") AndAlso CStr(m.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)) = Global.allaBex.My.Resources.MSG_CONF_RECOV)
                  answers()
                  Dim f As New Form1, shown = False
                  AddHandler f.Shown, Sub() shown = True
@@ -258,11 +261,13 @@ Public Class ViewingTests
                       End Sub, pdf)
     End Sub
 
-    ' Job 44: the Notes button opens the note box; each page keeps its own note.
+    ' Job 44: the Notes button, shown in the status bar once a document is open, opens the note box; each page
+    ' keeps its own note.
     <Fact>
     Public Sub NotesAreKeptPerPage()
         WithDocuments(Sub(f)
                           Dim d = f.GetFormDocument()
+                          Assert.True(Items(f.MetroStatusBar1).Single(Function(i) i.Name = "ButtonItem_Note").Visible)
                           Click(f, "ButtonItem_Note")
                           Assert.True(d.RichTextBox1.Visible)
                           d.RichTextBox1.Text = "page one"
@@ -308,6 +313,29 @@ Public Class ViewingTests
                 Assert.Equal({"note_text_s", "intro.pdf", "0"}, {m(0), m(2), m(3)})
                 Assert.Equal(b64(New String("x"c, 1000)), web.DownloadString(m(1)))
             End Sub)
+    End Sub
+
+    ' Job 45: the window button minimizes the main window; pressed again it restores it. X minimizes, and Mono reads
+    ' the state back, only through a window manager that keeps _NET_WM_STATE: jwm manages the display meanwhile.
+    <Fact>
+    Public Sub WindowButtonMinimizesAndRestores()
+        WithDocuments(Sub(f)
+                          Dim wm As Process = Nothing
+                          Try
+                              wm = Process.Start(New ProcessStartInfo("jwm") With {.UseShellExecute = False, .RedirectStandardError = True})
+                          Catch ex As ComponentModel.Win32Exception
+                          End Try
+                          Assert.True(wm IsNot Nothing, "no window manager: .ci/run must install jwm")
+                          Try
+                              Threading.Thread.Sleep(1000)
+                              Click(f, "ButtonItem_WindowControl")
+                              Assert.True(Pump(Function() f.WindowState = FormWindowState.Minimized, 5), "not minimized")
+                              Click(f, "ButtonItem_WindowControl")
+                              Assert.True(Pump(Function() f.WindowState = FormWindowState.Normal, 5), "not restored")
+                          Finally
+                              wm.Kill() : wm.WaitForExit(5000)
+                          End Try
+                      End Sub)
     End Sub
 
     ' Job 34: Print (its menu item is hidden by Form1_Load; clicked as it is) takes the print dialog's OK and the
