@@ -72,6 +72,16 @@ Public Module Harness
         Return True
     End Function
 
+    ' Mono's WindowsFormsSynchronizationContext posts to one control made on the first UI thread; a later test runs on
+    ' a new UI thread, where awaited web requests (Download_PDF) would never complete.
+    Public Sub OwnSyncContext()
+        Dim fi = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+        If fi Is Nothing OrElse Not CType(fi.GetValue(Nothing), Control).InvokeRequired Then Return
+        Dim c As New Control
+        c.CreateControl()
+        fi.SetValue(Nothing, c)
+    End Sub
+
     Public ReadOnly Property RepoRoot As String
         Get
             Dim d = AppDomain.CurrentDomain.BaseDirectory

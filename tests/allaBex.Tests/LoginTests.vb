@@ -42,16 +42,6 @@ Public Class LoginTests
         Return main
     End Function
 
-    ' Mono's WindowsFormsSynchronizationContext posts to one control made on the first UI thread; a later test runs on
-    ' a new UI thread (Harness), where awaited web requests (Download_PDF) would never complete.
-    Private Shared Sub OwnSyncContext()
-        Dim fi = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic)
-        If fi Is Nothing OrElse Not CType(fi.GetValue(Nothing), Control).InvokeRequired Then Return
-        Dim c As New Control
-        c.CreateControl()
-        fi.SetValue(Nothing, c)
-    End Sub
-
     Private Shared Sub PickServer(i As Integer, Optional listed As List(Of String) = Nothing)
         Answer(Of DialogServer)(Sub(d)
                                     listed?.AddRange(d.ListBox1.Items.Cast(Of Object).Select(Function(x) x.ToString()))

@@ -68,16 +68,6 @@ Public Class SharingTests
         Return {"autoconfig,1", "configserver_url," & ServerUrl, "OpenCourse,1", "startpage_url,"}.Concat(lines).ToArray()
     End Function
 
-    ' Mono's WindowsFormsSynchronizationContext posts to one control made on the first UI thread; a later test runs on
-    ' a new UI thread (Harness), where awaited web requests (Download_PDF) would never complete.
-    Private Shared Sub OwnSyncContext()
-        Dim fi = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic)
-        If fi Is Nothing OrElse Not CType(fi.GetValue(Nothing), Control).InvokeRequired Then Return
-        Dim c As New Control
-        c.CreateControl()
-        fi.SetValue(Nothing, c)
-    End Sub
-
     Private Shared Function Nodes(c As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return c.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
     End Function
