@@ -38,6 +38,7 @@ Namespace DevComponents.DotNetBar
                 Return If(_auto, "", V.Text)
             End Get
             Set(value As String)
+                If OffThread(Sub() Text = value) Then Return
                 V.Text = value : _auto = False
             End Set
         End Property
@@ -63,9 +64,19 @@ Namespace DevComponents.DotNetBar
                 Return V.Enabled
             End Get
             Set(value As Boolean)
+                If OffThread(Sub() Enabled = value) Then Return
                 V.Enabled = value
             End Set
         End Property
+        ' The program sets some items from other threads (download progress from a web callback, the event stream's
+        ' state); the change is handed to the thread of the strip that shows the item, since Mono's drawing is not
+        ' safe from two threads at once.
+        Friend Function OffThread(change As Action) As Boolean
+            Dim o As Control = V.Owner
+            If o Is Nothing OrElse Not o.IsHandleCreated OrElse Not o.InvokeRequired Then Return False
+            o.BeginInvoke(change)
+            Return True
+        End Function
         Public Property BeginGroup As Boolean
             Get
                 Return _bg
@@ -195,6 +206,7 @@ Namespace DevComponents.DotNetBar
                 Return _en
             End Get
             Set(value As Boolean)
+                If OffThread(Sub() Enabled = value) Then Return
                 _en = value : MyBase.Enabled = value OrElse _dis IsNot Nothing : ShowImg()
             End Set
         End Property

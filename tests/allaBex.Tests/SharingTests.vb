@@ -291,6 +291,13 @@ Public Class SharingTests
                                     Dim page = Function() f.GetFormDocument().PdfDocument1.Pages(0).Annotations
                                     Seen(Function() page().Count = made.Count - 1 AndAlso page().OfType(Of PDFTextMarkupAnnotation).All(Function(a) a.Contents = "changed"))
                                     got = page().ToArray()
+                                    ' Job 59: the video that came with a stamp is played from the capture folder on a double-click.
+                                    Dim d = f.GetFormDocument()
+                                    d.selected_annotation = got.OfType(Of PDFStampAnnotation).Single(Function(a) a.IconName = "VideoFile")
+                                    f.AnnotationDoubleClick(Nothing, Nothing, d)
+                                    Dim player = Opened(Of FormVideoPlay)()
+                                    Assert.Equal({CByte(1), CByte(2), CByte(3)}, File.ReadAllBytes(f.g_screencapturepath & player.Text))
+                                    Assert.DoesNotContain("not found", player.Label1.Text)
                                 End Sub)
         ' Free text is shown as a text stamp, as the program makes its own.
         Assert.Equal(made.Skip(1).Select(Function(a) If(a.Type = PDFAnnotationType.FreeText, PDFAnnotationType.Stamp, a.Type)), got.Select(Function(a) a.Type))
