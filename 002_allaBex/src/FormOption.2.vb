@@ -218,16 +218,42 @@ Partial Public Class FormOption
         End If
     End Sub
 
+    Private Sub TextBoxDropDown_WorkPath_ButtonCustomClick(sender As Object, e As EventArgs) Handles TextBoxDropDown_WorkPath.ButtonCustomClick
+        If (FolderBrowserDialog1.ShowDialog() = DialogResult.OK) Then
+            TextBoxDropDown_WorkPath.Text = FolderBrowserDialog1.SelectedPath
+        End If
+    End Sub
+
+    Private Sub TextBoxDropDown_ImgTool_ButtonCustomClick(sender As Object, e As EventArgs) Handles TextBoxDropDown_ImgTool.ButtonCustomClick
+        If (OpenFileDialog1.ShowDialog() = DialogResult.OK) Then
+            TextBoxDropDown_ImgTool.Text = OpenFileDialog1.FileName
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The box is read-only and holds "name,size", the form Button1_Click splits.
+    ''' </summary>
+    Private Sub TextBoxX_FontName_ButtonCustom2Click(sender As Object, e As EventArgs) Handles TextBoxX_FontName.ButtonCustom2Click
+        If (FontDialog1.ShowDialog() = DialogResult.OK) Then
+            TextBoxX_FontName.Text = FontDialog1.Font.Name & "," & FontDialog1.Font.Size
+        End If
+    End Sub
+
     ''' <summary>
     ''' Fills the controls from the settings in force on frmForm1, the values Button1_Click writes back.
     ''' </summary>
     Private Sub FormOption_Load(sender As Object, e As EventArgs) Handles Me.Load
-        ' frmForm1 keeps the repeat switch and the OA board nowhere this form can reach, so both come
-        ' from the key.
+        ' frmForm1 keeps the repeat switch and the OA board nowhere this form can reach, and Button1_Click
+        ' writes page view, thumbnails and Windows logon to the key only (frmForm1 keeps the values of
+        ' the start), so these come from the key.
         Dim regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\System Technology i\telnoNor Viewer", False)
         If regkey IsNot Nothing Then
             SwitchButton_Repeate.Value = regkey.GetValue("SwitchButton_Repeate", "0")
             CheckBoxX_OABoard.Checked = regkey.GetValue("oaboard", False)
+            CheckBoxX_PageView.Checked = regkey.GetValue("PageView", "0")
+            CheckBox_Thumbnail.Checked = regkey.GetValue("Thumbnail", False)
+            CheckBoxX_WindowsAuth.Checked = regkey.GetValue("windows_auth", False)
+            TextBoxX_WindowsDomain.Text = regkey.GetValue("windows_domain", "")
             regkey.Close()
         End If
         ButtonX_keyboard.Visible = frmForm1.g_touchdivice
@@ -238,7 +264,6 @@ Partial Public Class FormOption
         CheckBox_sync_saved.Checked = frmForm1.g_Save_ServerSync
         CheckBox_sybc_new.Checked = frmForm1.g_Open_ServerSync
         CheckBoxX_SyncScroll.Checked = frmForm1.g_SyncScroll
-        CheckBoxX_PageView.Checked = frmForm1.g_PageView
         CheckBox_windows8_start.Checked = frmForm1.g_BackToWindowsStart
         TextBoxDropDown_WorkPath.Text = frmForm1.g_ekitpath
         TextBoxDropDown_SavePath.Text = frmForm1.g_savepath
@@ -259,7 +284,6 @@ Partial Public Class FormOption
         ' The default "MSPAINT.EXE" names no file and would fail the check in Button1_Click; an
         ' empty box keeps the stored tool.
         If IO.File.Exists(frmForm1.g_PaintPath) Then TextBoxDropDown_ImgTool.Text = frmForm1.g_PaintPath
-        CheckBox_Thumbnail.Checked = frmForm1.g_thumbnail
         CheckBox_Save_Confirm.Checked = frmForm1.g_saveConfirm
         CheckBox_tunnel.Checked = frmForm1.g_httptunnel
         TextBox_LocalPort.Text = frmForm1.g_tunnelport
@@ -281,8 +305,6 @@ Partial Public Class FormOption
         DoubleInput_Ellipse.Value = frmForm1.g_Default_Ellipse_Width
         CheckBoxX_autoconfig.Checked = frmForm1.autoconfig
         TextBoxX_configserver.Text = frmForm1.configserver_url
-        CheckBoxX_WindowsAuth.Checked = frmForm1.g_windows_auth
-        TextBoxX_WindowsDomain.Text = frmForm1.g_windows_domain
         TextBoxX_GroupName.Text = frmForm1.g_group
         CheckBoxX_Ins.Checked = frmForm1.g_instructor
         CheckBoxX_nonename.Checked = frmForm1.g_nonename

@@ -1683,6 +1683,9 @@ Partial Class FormOption
         Me.SuperTabControlPanel1.Controls.Add(Me.SwitchButton_Repeate)
         Me.SuperTabControlPanel1.Controls.Add(Me.LabelX_Repeate)
         Me.SuperTabControlPanel1.Controls.Add(Me.LabelX6)
+        Me.SuperTabControlPanel1.Controls.Add(Me.CheckBox_windows8_start)
+        Me.SuperTabControlPanel1.Controls.Add(Me.LabelX14)
+        Me.SuperTabControlPanel1.Controls.Add(Me.TextBoxDropDown_ImgTool)
         Me.SuperTabControlPanel1.Name = "SuperTabControlPanel1"
         Me.SuperTabControlPanel1.TabItem = Me.TabItem1
         '
@@ -1764,6 +1767,11 @@ Partial Class FormOption
         Me.SuperTabControlPanel2.Controls.Add(Me.TextBox_Proxy_User)
         Me.SuperTabControlPanel2.Controls.Add(Me.LabelX11)
         Me.SuperTabControlPanel2.Controls.Add(Me.LabelX12)
+        Me.SuperTabControlPanel2.Controls.Add(Me.CheckBox_tunnel)
+        Me.SuperTabControlPanel2.Controls.Add(Me.LabelX15)
+        Me.SuperTabControlPanel2.Controls.Add(Me.TextBox_LocalPort)
+        Me.SuperTabControlPanel2.Controls.Add(Me.LabelX16)
+        Me.SuperTabControlPanel2.Controls.Add(Me.TextBox_VLab_Pass)
         Me.SuperTabControlPanel2.Name = "SuperTabControlPanel2"
         Me.SuperTabControlPanel2.TabItem = Me.TabItem2
         '
@@ -1782,6 +1790,10 @@ Partial Class FormOption
         Me.SuperTabControlPanel3.Controls.Add(Me.LabelX36)
         Me.SuperTabControlPanel3.Controls.Add(Me.LabelX1)
         Me.SuperTabControlPanel3.Controls.Add(Me.TextBoxDropDown_ImgPath)
+        Me.SuperTabControlPanel3.Controls.Add(Me.LabelX2)
+        Me.SuperTabControlPanel3.Controls.Add(Me.ComboBoxEx_ScreenCaptureKey)
+        Me.SuperTabControlPanel3.Controls.Add(Me.LabelX3)
+        Me.SuperTabControlPanel3.Controls.Add(Me.GroupBox1)
         Me.SuperTabControlPanel3.Name = "SuperTabControlPanel3"
         Me.SuperTabControlPanel3.TabItem = Me.TabItem3
         '
@@ -1830,6 +1842,15 @@ Partial Class FormOption
         Me.SuperTabControlPanel4.Controls.Add(Me.LabelX34)
         Me.SuperTabControlPanel4.Controls.Add(Me.TextBoxX_configserver)
         Me.SuperTabControlPanel4.Controls.Add(Me.CheckBoxX_autoconfig)
+        Me.SuperTabControlPanel4.Controls.Add(Me.LabelX33)
+        Me.SuperTabControlPanel4.Controls.Add(Me.TextBoxX_GroupName)
+        Me.SuperTabControlPanel4.Controls.Add(Me.LabelX4)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBox_sync_saved)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBox_sybc_new)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBoxX_SyncScroll)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBoxX_OABoard)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBoxX_Ins)
+        Me.SuperTabControlPanel4.Controls.Add(Me.CheckBoxX_nonename)
         Me.SuperTabControlPanel4.Name = "SuperTabControlPanel4"
         Me.SuperTabControlPanel4.TabItem = Me.TabItem4
         '

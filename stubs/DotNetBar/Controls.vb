@@ -313,13 +313,16 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property SwitchBackColor As Color
     End Class
 
-    ' ButtonCustom, when made visible, is a button inside the box that raises ButtonCustomClick.
+    ' ButtonCustom (ButtonCustom2), when made visible, is a button inside the box that raises ButtonCustomClick (ButtonCustom2Click).
     Public Class TextBoxX
         Inherits TextBox
         Public Event ButtonCustomClick As EventHandler
+        Public Event ButtonCustom2Click As EventHandler
         Public Sub New()
             Controls.Add(ButtonCustom.B)
             AddHandler ButtonCustom.B.Click, Sub(s, e) RaiseEvent ButtonCustomClick(Me, e)
+            Controls.Add(ButtonCustom2.B)
+            AddHandler ButtonCustom2.B.Click, Sub(s, e) RaiseEvent ButtonCustom2Click(Me, e)
         End Sub
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
             If PreventEnterBeep AndAlso e.KeyChar = ChrW(13) Then e.Handled = True

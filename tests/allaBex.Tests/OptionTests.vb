@@ -12,7 +12,7 @@ Public Class OptionTests
         If k IsNot Nothing Then k.Close()
         Registry.CurrentUser.DeleteSubKeyTree(Key, False)
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "allaBexOption")).FullName
-        Dim main As Form1 = Nothing, shown As String = Nothing, repeat As Boolean
+        Dim main As Form1 = Nothing, shown As String = Nothing, repeat As Boolean, tool As String = GetType(Form1).Assembly.Location
         Try
             ' No configserver_url in the config, so the program takes its server from the settings.
             File.WriteAllLines(ConfigFile, {"autoconfig,1"})
@@ -21,6 +21,10 @@ Public Class OptionTests
                      Dim f1 As New Form1 With {.configserver_url = ServerUrl}
                      Dim frm As New FormOption With {.frmForm1 = f1}
                      frm.Show()
+                     ' Each setting that OK saves is on a tab (GroupBox1 by its CheckBox_area).
+                     For Each n In "TextBoxDropDown_ImgTool CheckBoxX_Ins CheckBoxX_OABoard CheckBoxX_SyncScroll CheckBoxX_nonename CheckBox_sybc_new CheckBox_sync_saved CheckBox_tunnel CheckBox_windows8_start ComboBoxEx_ScreenCaptureKey CheckBox_area TextBoxX_GroupName TextBox_LocalPort TextBox_VLab_Pass".Split(" "c)
+                         Assert.Single(frm.TabControl1.Controls.Find(n, True))
+                     Next
                      frm.TextBoxDropDown_WorkPath.Text = dir
                      frm.TextBoxDropDown_SavePath.Text = dir
                      frm.TextBoxDropDown_ImgPath.Text = dir
@@ -33,8 +37,18 @@ Public Class OptionTests
                      frm.SwitchButton_Repeate.Value = True
                      frm.CheckBoxX_SyncScroll.Checked = False
                      frm.CheckBoxX_nonename.Checked = True
+                     frm.TextBoxDropDown_ImgTool.Text = tool
+                     frm.CheckBoxX_PageView.Checked = True
+                     frm.TextBoxX_WindowsDomain.Text = "DOM"
                      frm.Button1.PerformClick()
                      Assert.Equal(DialogResult.OK, frm.DialogResult)
+                     frm.Dispose()
+                     ' Reopened in the same session, the dialog shows what was saved, and its OK keeps it.
+                     frm = New FormOption With {.frmForm1 = f1}
+                     frm.Show()
+                     Assert.True(frm.CheckBoxX_PageView.Checked)
+                     Assert.Equal("DOM", frm.TextBoxX_WindowsDomain.Text)
+                     frm.Button1.PerformClick()
                      frm.Dispose()
                      f1.Dispose()
 
@@ -48,7 +62,7 @@ Public Class OptionTests
                                           repeat = GetType(Form1).GetMethod("GetSwitchButton_Repeate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
                                           Dim o As New FormOption With {.frmForm1 = f}
                                           o.Show()
-                                          shown = String.Join("|", o.TextBoxDropDown_WorkPath.Text, o.TextBox_Proxy_Port.Text, o.ColorPickerButton_Line.SelectedColor.ToArgb() And &HFFFFFF, o.ComboBoxEx_PrintMode.SelectedIndex, o.TextBoxX_configserver.Text, o.SwitchButton_Repeate.Value, o.CheckBoxX_SyncScroll.Checked)
+                                          shown = String.Join("|", o.TextBoxDropDown_WorkPath.Text, o.TextBox_Proxy_Port.Text, o.ColorPickerButton_Line.SelectedColor.ToArgb() And &HFFFFFF, o.ComboBoxEx_PrintMode.SelectedIndex, o.TextBoxX_configserver.Text, o.SwitchButton_Repeate.Value, o.CheckBoxX_SyncScroll.Checked, o.TextBoxDropDown_ImgTool.Text, o.CheckBoxX_PageView.Checked, o.TextBoxX_WindowsDomain.Text)
                                           o.Close()
                                           f.Close()
                                       End Sub, Function(f) Not f.LabelItem_pagelabel.Visible)
@@ -67,7 +81,7 @@ Public Class OptionTests
             Assert.False(main.g_SyncScroll)
             Assert.True(main.g_nonename)
             Assert.True(repeat)
-            Assert.Equal(dir & "\|3128|" & &H80FF & "|2|" & ServerUrl & "|True|False", shown)
+            Assert.Equal(dir & "\|3128|" & &H80FF & "|2|" & ServerUrl & "|True|False|" & tool & "|True|DOM", shown)
         Finally
             Registry.CurrentUser.DeleteSubKeyTree(Key, False)
             If old IsNot Nothing Then
