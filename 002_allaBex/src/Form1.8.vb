@@ -138,6 +138,7 @@ Partial Public Class Form1
                 web.frmForm1 = Me
                 web.WebBrowser1.Navigate(startpage_url)
                 web.Text = My.Resources.TITLE_STARTPAGE
+                TabStrip1.Tabs.Add(New DevComponents.DotNetBar.SuperTabItem With {.Text = web.Text})
                 web.Show()
                 web.Height = Me.ClientSize.Height - 82 - MetroStatusBar1.Height
                 web.Width = Me.ClientSize.Width - 4

@@ -263,6 +263,7 @@ Partial Public Class Form1
         g_title = g_titles(index)
         preview_click = False
         Me.ButtonItem_New_Click(Nothing, Nothing)
+        TabStrip1.SelectedTabIndex = TabStrip1.Tabs.Count - 1
         course_data.WriteLine(g_filename + "," + CStr(g_pdffiles(index)) + "," + g_title)
 
         course_data.Close()

@@ -371,14 +371,23 @@ Public Class LoginTests
         Assert.Equal(2, pages)
     End Sub
 
-    ' Job 16: a configured start page opens in a window of its own before the documents (Mono's WebBrowser has no
-    ' engine: the page itself stays blank).
+    ' Job 16: a configured start page opens in a window of its own before the documents, on the first tab (Mono's
+    ' WebBrowser has no engine: the page itself stays blank); the course opens on its default document, and the start
+    ' page's tab shows it again.
     <Fact>
     Public Sub StartPageOpens()
-        Dim start As Form = Nothing
-        InMeeting("C100", Sub(f) start = f.MdiChildren.FirstOrDefault(Function(c) TypeOf c Is FormWebBrowser), "startpage_url," & ServerUrl & "/start.html")
+        Dim start As Form = Nothing, tabs As String() = Nothing, first As String = Nothing, shown As Form = Nothing
+        InMeeting("C100", Sub(f)
+                              start = f.MdiChildren.FirstOrDefault(Function(c) TypeOf c Is FormWebBrowser)
+                              tabs = f.TabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray()
+                              first = f.ActiveMdiChild.Text
+                              f.TabStrip1.SelectedTabIndex = 0
+                              shown = f.ActiveMdiChild
+                          End Sub, "startpage_url," & ServerUrl & "/start.html")
         Assert.NotNull(start)
-        Assert.Equal(R.TITLE_STARTPAGE, start.Text)
+        Assert.Equal({R.TITLE_STARTPAGE, "Introduction"}, tabs)
+        Assert.Equal("Introduction", first)
+        Assert.Same(start, shown)
     End Sub
 
     ' Job 21: after joining, the status bar shows the meeting's elapsed time and cost (mode=cost), and Timer3 keeps them

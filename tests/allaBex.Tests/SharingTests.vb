@@ -429,6 +429,7 @@ Public Class SharingTests
                                           Click(f, f.MetroTabItem_Admin)
                                           f.ButtonItem_AddDoc.PerformClick()
                                           Assert.Equal({"intro.pdf", "handout.pdf"}, f.MdiChildren.OfType(Of FormDocument).Select(Function(x) x.PdfFileName).ToArray())
+                                          Assert.Equal(f.ActiveMdiChild.Text, f.TabStrip1.SelectedTab.Text) ' the new document's tab is the highlighted one
                                           Assert.Contains("control-add-document,r1,", Relayed())
                                       End Sub)
             Using c As New WebClient
