@@ -356,7 +356,7 @@ Namespace DevComponents.DotNetBar.Metro
                 Return Text
             End Get
             Set(value As String)
-                Text = value
+                Text = BaseItem.Plain(value)
             End Set
         End Property
         Public Property Sizable As Boolean

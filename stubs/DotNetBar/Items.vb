@@ -39,9 +39,13 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As String)
                 If OffThread(Sub() Text = value) Then Return
-                V.Text = value : _auto = False
+                V.Text = Plain(value) : _auto = False
             End Set
         End Property
+        ' DotNetBar shows text markup (<font size="+2">, <b>, <br/> ...) formatted; here it is shown as its plain text.
+        Friend Shared Function Plain(s As String) As String
+            Return If(s Is Nothing, s, System.Text.RegularExpressions.Regex.Replace(s, "</?(b|i|u|font|br|a|div|span|p|strike|sub|sup|expand|symbol)\b[^<>]*>", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase))
+        End Function
         Public Property Tooltip As String
             Get
                 Return V.ToolTipText

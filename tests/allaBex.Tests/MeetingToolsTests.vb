@@ -352,7 +352,7 @@ Public Class MeetingToolsTests
                                                                        q.TextBoxX_Select.Text = c
                                                                        q.ButtonX_Add.PerformClick()
                                                                    Next
-                                                                   state = q.ListBox_Select.Items.Count & "|" & warned
+                                                                   state = q.Text & "|" & q.ListBox_Select.Items.Count & "|" & warned
                                                                    q.ButtonX_Send.PerformClick()
                                                                    While q.ListBox_Select.Items.Count > 1
                                                                        q.ListBox_Select.SelectedIndex = 0
@@ -365,7 +365,7 @@ Public Class MeetingToolsTests
                                                                End Sub)
                                           Click(f, f.MetroTabItem_Admin)
                                           f.ButtonItem_QuizeWiz.PerformClick()
-                                          Assert.Equal("6|1|3|True", state)
+                                          Assert.Equal("Quiz|6|1|3|True", state) ' the title shows without its markup
                                           Assert.Null(Received(f, "pooling"))
                                       End Sub)
     End Sub
