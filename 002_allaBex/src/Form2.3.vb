@@ -31,7 +31,11 @@ Partial Public Class Form2
                 ' The extension is lowercased first, so ".JPG" and ".Png" match as well.
                 If Path.GetExtension(oFILE_PATH).ToLower = ".jpg" Or Path.GetExtension(oFILE_PATH).ToLower = ".png" Or Path.GetExtension(oFILE_PATH).ToLower = ".gif" Or Path.GetExtension(oFILE_PATH).ToLower = ".bmp" Then
                     Dim img As Image
-                    img = Image.FromFile(oFILE_PATH)
+                    ' Mono leaves a large 24-bit picture (a JPEG, or the PNG of a drawing from the paint program) blank
+                    ' white in a PictureBox, so a 32-bit copy is shown; the file is closed at once.
+                    Using picture As Image = Image.FromFile(oFILE_PATH)
+                        img = New Bitmap(picture)
+                    End Using
                     Dim frmForm3 As New Form3()
                     frmForm3.frmForm1 = frmForm1
                     frmForm3.Screen_NO = 0
@@ -40,8 +44,7 @@ Partial Public Class Form2
                     frmForm3.PictureBox1.Height = img.Height
                     frmForm3.Text = My.Resources.TITLE_FILEATT + " [" + TextBox_FileName.Text + "]"
                     ' ShowDialog blocks until Form3 closes. The image is then detached from the
-                    ' PictureBox before disposal, and disposing it releases the file lock that
-                    ' Image.FromFile holds.
+                    ' PictureBox before disposal.
                     frmForm3.ShowDialog(Me)
                     frmForm3.PictureBox1.Image = Nothing
                     frmForm3.Dispose()

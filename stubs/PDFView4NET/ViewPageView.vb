@@ -596,7 +596,9 @@ Namespace O2S.Components.PDFView4NET
                 Case 6
                     If small Then r.Size = New SizeF(150 * Sc(), 30 * Sc())
                     Dim f As New PDFFreeTextAnnotation()
-                    f.BorderColor = PageMap.Rgb(Color.Black) : f.TextColor = PageMap.Rgb(Color.Black) : f.BorderWidth = 1 : f.Font = New Graphics.Fonts.TrueTypeFont("Arial", 10)
+                    f.BorderColor = PageMap.Rgb(Color.Black) : f.TextColor = PageMap.Rgb(Color.Black) : f.BorderWidth = 1
+                    ' Arial as the machine has it (the family it falls back to where Arial is missing), as the installed font lists name it.
+                    f.Font = New Graphics.Fonts.TrueTypeFont(New Font("Arial", 10), True, True)
                     a = f
                 Case 7
                     r.Size = New SizeF(90 * Sc(), 30 * Sc())

@@ -71,8 +71,22 @@ Namespace O2S.Components.PDFView4NET
             Return If(rgb Is Nothing, def, rgb.ToColor())
         End Function
 
-        ' Draws one annotation as a plain shape.
+        ' Draws one annotation; one with an opacity (a fraction, or a percentage above 1) is drawn on a layer laid over
+        ' the page with that opacity.
         Friend Sub Draw(g As Drawing.Graphics, a As PDFAnnotation)
+            Dim mk = TryCast(a, PDFMarkupAnnotation), op = If(mk Is Nothing, 1, If(mk.Opacity > 1, mk.Opacity / 100, mk.Opacity))
+            Dim v = Rectangle.Ceiling(g.VisibleClipBounds)
+            If op >= 1 OrElse v.Width < 1 OrElse v.Height < 1 Then Shape(g, a) : Return
+            Using layer As New Bitmap(v.Width, v.Height), lg = Drawing.Graphics.FromImage(layer), ia As New Imaging.ImageAttributes()
+                lg.SmoothingMode = g.SmoothingMode : lg.TranslateTransform(-v.X, -v.Y)
+                Shape(lg, a)
+                ia.SetColorMatrix(New Imaging.ColorMatrix() With {.Matrix33 = CSng(Math.Max(op, 0))})
+                g.DrawImage(layer, v, 0, 0, v.Width, v.Height, GraphicsUnit.Pixel, ia)
+            End Using
+        End Sub
+
+        ' Draws one annotation as a plain shape.
+        Private Sub Shape(g As Drawing.Graphics, a As PDFAnnotation)
             Dim r = RectScr(a.PDFRectangle), c = Col(a.Color, Color.Black)
             If TypeOf a Is PDFSCAnnotation Then
                 Dim sc = DirectCast(a, PDFSCAnnotation), bw = CSng(Math.Max(sc.BorderWidth * S, 1))

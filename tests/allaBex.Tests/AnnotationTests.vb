@@ -278,15 +278,15 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 51: the text note tool places a note box; free text takes a dragged box, the typed text and Esc, and
-    ' becomes a text stamp that goes to the room.
+    ' Job 51: the text note tool places a note box (its properties show its font and take OK); free text takes a
+    ' dragged box, the typed text and Esc, and becomes a text stamp that goes to the room.
     <Fact>
     Public Sub TextNoteAndFreeText()
         InMeeting(Sub(f, d)
                       Dim spy As String = Listen()
                       f.ButtonItem_Text.PerformClick()
                       Drag(d, 100, 700, 250, 650)
-                      Assert.IsType(Of PDFFreeTextAnnotation)(Last(d))
+                      Dim note = Assert.IsType(Of PDFFreeTextAnnotation)(Last(d))
                       f.ButtonItem_Freetext.PerformClick()
                       Drag(d, 100, 500, 250, 450)
                       Assert.NotNull(d.txtlbl)
@@ -297,10 +297,18 @@ Public Class AnnotationTests
                       Assert.Equal("hello", st.Contents)
                       Assert.Equal(100, st.PDFRectangle.LLX, 0)
                       Assert.Equal({"annotation-freetext", "annotation-freetext"}, Said(spy))
+                      Dim font As String = Nothing
+                      Answer(Of Form2)(Sub(p)
+                                           font = p.ComboBox_FontName.Text
+                                           p.ButtonX1.PerformClick()
+                                       End Sub)
+                      Mouse(d.PdfPageView1, "OnMouseDoubleClick", Pt(d, 175, 675))
+                      Assert.Equal(note.Font.Name, font)
                   End Sub)
     End Sub
 
-    ' Job 52: the stamp chosen in the list is placed where the page is clicked, with its picture, and goes to the room.
+    ' Job 52: the stamp chosen in the list is placed where the page is clicked, with its (visible) picture, and goes to
+    ' the room.
     <Fact>
     Public Sub StampFromTheList()
         InMeeting(Sub(f, d)
@@ -311,12 +319,14 @@ Public Class AnnotationTests
                       Drag(d, 100, 700, 100, 700)
                       Dim st = Assert.IsType(Of PDFStampAnnotation)(Last(d))
                       Assert.Equal("telnoNorStamp2", st.IconName)
-                      Assert.IsType(Of PDFImageAppearance)(st.Appearance)
+                      Dim im = DirectCast(Assert.IsType(Of PDFImageAppearance)(st.Appearance).Image, Bitmap)
+                      Assert.Equal(255, CInt(im.GetPixel(im.Width \ 2, im.Height \ 2).A))
                       Assert.Equal("annotation-stamp", Said(spy).Single())
                   End Sub)
     End Sub
 
-    ' Job 53: the pointer is shown where the page is clicked and sent to the room; choosing another tool takes it away.
+    ' Job 53: the pointer is shown (visible) where the page is clicked and sent to the room; choosing another tool
+    ' takes it away.
     <Fact>
     Public Sub PointerIsShownAndTakenAway()
         InMeeting(Sub(f, d)
@@ -325,6 +335,7 @@ Public Class AnnotationTests
                       Drag(d, 200, 600, 200, 600)
                       Assert.NotNull(d.pointerimg)
                       Assert.Equal(Pt(d, 200, 600).Y, d.pointerimg.Top)
+                      Assert.Equal(255, CInt(DirectCast(d.pointerimg.Image, Bitmap).GetPixel(10, 10).A))
                       f.ButtonItem_Rectangle.PerformClick()
                       Assert.Null(d.pointerimg)
                       Assert.Equal({"control-pointer-set", "control-pointer-reset"}, Said(spy))
@@ -387,13 +398,19 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 57: a drawing made in the paint program (here touch, which saves the picture unchanged) is attached to the
-    ' document and, clicked on the page, as an attachment that goes to the room and can be previewed.
+    ' Job 57: a drawing made in the paint program (here touch, which saves the picture, and a red square drawn into it
+    ' before it is attached) is attached to the document and, clicked on the page, as an attachment that goes to the
+    ' room and can be previewed (the square is seen on the screen).
     <Fact>
     Public Sub DrawingFromThePaintProgramIsAttached()
         InMeeting(Sub(f, d)
                       f.g_PaintPath = "touch"
                       Answer(Of Dialog2)(Sub(g)
+                                             Dim bmp = f.g_screencapturepath & g.TextBoxX1.Text
+                                             Using b As New Bitmap(New MemoryStream(File.ReadAllBytes(bmp)))
+                                                 Graphics.FromImage(b).FillRectangle(Brushes.Red, 100, 100, 200, 200)
+                                                 b.Save(bmp, Imaging.ImageFormat.Bmp)
+                                             End Using
                                              g.CheckBox_InFile.Checked = True
                                              g.CheckBox_InPage.Checked = True
                                              g.OK_Button.PerformClick()
@@ -405,24 +422,28 @@ Public Class AnnotationTests
                       Dim fa = Assert.IsType(Of PDFFileAttachmentAnnotation)(Last(d))
                       Assert.Equal(d.PdfDocument1.FileAttachments(0).Data, fa.Data)
                       Assert.Equal("annotation-fileattachment-s", Said(spy).Single())
-                      Dim shown As Size
+                      Dim shown As Size, seen As New Bitmap(1, 1)
                       Answer(Of Form3)(Sub(p)
                                            shown = p.PictureBox1.Image.Size
+                                           Pump(Function() False, 1)
+                                           Graphics.FromImage(seen).CopyFromScreen(p.PictureBox1.PointToScreen(New Point(200, 200)), Point.Empty, seen.Size)
                                            p.Close()
                                        End Sub)
                       Menu(d, 302, 298, d.ToolStripMenuItem_Preview)
                       Assert.Equal(New Size(800, 600), shown)
+                      Assert.Equal(Color.Red.ToArgb(), seen.GetPixel(0, 0).ToArgb())
                   End Sub)
     End Sub
 
-    ' Job 58: the paint tool lays a drawing area over the page; what is drawn there with the mouse becomes a stamp
-    ' at the same place on the page when the tool is closed, and goes to the room.
+    ' Job 58: the paint tool lays a drawing area over the page (all of the overlay); what is drawn there with the mouse
+    ' becomes a stamp at the same place on the page when the tool is closed, and goes to the room.
     <Fact>
     Public Sub PaintToolDrawingBecomesAStamp()
         InMeeting(Sub(f, d)
                       Press(f, "MetroTabItem_Tool")
                       f.ButtonItem_PaintTool.PerformClick()
                       Dim t = Application.OpenForms.OfType(Of FormTablet).Single()
+                      Assert.Same(t.PictureBox1, t.GetChildAtPoint(New Point(t.ClientSize.Width - 5, t.ClientSize.Height - 5)))
                       Mouse(t.PictureBox1, "OnMouseDown", New Point(50, 60))
                       Mouse(t.PictureBox1, "OnMouseMove", New Point(150, 160))
                       Mouse(t.PictureBox1, "OnMouseUp", New Point(150, 160))
@@ -437,7 +458,7 @@ Public Class AnnotationTests
     End Sub
 
     ' Job 59: double-clicking an annotation (or Properties in its menu) opens its properties; what is changed there
-    ' is applied and sent to the room.
+    ' (the line end named in the menu, the width, the opacity) is applied, drawn and sent to the room.
     <Fact>
     Public Sub PropertiesAreEditedAndSent()
         InMeeting(Sub(f, d)
@@ -446,13 +467,21 @@ Public Class AnnotationTests
                       Dim l = DirectCast(Last(d), PDFLineAnnotation)
                       Dim spy As String = Listen()
                       Answer(Of Form2)(Sub(p)
-                                           ClickItem(p.ButtonItem_Line_E02)
+                                           ClickItem(p.Button_LineEnd.SubItems.First(Function(i) i.Text = "Closed arrow"))
+                                           ClickItem(p.ButtonItem_Opacity20)
+                                           ClickItem(p.ButtonItem_ls_040)
                                            p.TextBox_Contents.Text = "see here"
                                            p.ButtonX1.PerformClick()
                                        End Sub)
                       Mouse(d.PdfPageView1, "OnMouseDoubleClick", Pt(d, 150, 675))
                       Assert.Equal(PDFLineEndingStyle.ClosedArrow, l.EndLineStyle)
                       Assert.Equal("see here", l.Contents)
+                      Assert.Equal(4, l.LineWidth)
+                      Using b As New Bitmap(d.PdfPageView1.Width, d.PdfPageView1.Height)
+                          d.PdfPageView1.DrawToBitmap(b, New Rectangle(Point.Empty, b.Size))
+                          Dim m = Pt(d, 150, 675)
+                          Assert.InRange(Enumerable.Range(-3, 7).Select(Function(k) b.GetPixel(m.X, m.Y + k)).Min(Function(c) Math.Min(c.R, Math.Min(c.G, c.B))), 190, 250)
+                      End Using
                       Dim seen As String = Nothing
                       Answer(Of Form2)(Sub(p)
                                            seen = p.TextBox_Contents.Text
