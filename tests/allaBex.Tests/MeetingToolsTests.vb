@@ -98,7 +98,7 @@ Public Class MeetingToolsTests
     ' Clicks the tool strip item that shows a DotNetBar item, as a user's click does.
     Private Shared Sub Click(root As Control, item As DevComponents.DotNetBar.BaseItem)
         Dim strips = {root}.Concat(Controls(root)).OfType(Of ToolStrip)()
-        Items(strips.SelectMany(Function(s) s.Items.Cast(Of ToolStripItem))).First(Function(i) i.Name = item.Name).PerformClick()
+        Items(strips.SelectMany(Function(s) s.Items.Cast(Of ToolStripItem))).First(Function(i) i.Name = item.Name AndAlso i.Text = item.Text).PerformClick()
     End Sub
 
     Private Shared Function Controls(c As Control) As IEnumerable(Of Control)
