@@ -64,9 +64,9 @@ Public Class FormCommentList
     Private Sub ListViewEx_Annotation_RetrieveVirtualItem(ByVal sender As Object, ByVal e As System.Windows.Forms.RetrieveVirtualItemEventArgs) Handles ListViewEx_Annotation.RetrieveVirtualItem
 
         Dim frmDoc As FormDocument = frmForm1.GetFormDocument()
-        If frmDoc Is Nothing Then Return
-
+        ' With no document active (the minutes) the row is left blank; the list needs an item for each row.
         e.Item = New ListViewItem
+        If frmDoc Is Nothing Then Return
 
         Dim lvsub1 As New ListViewItem.ListViewSubItem
         e.Item.SubItems.Add(lvsub1)

@@ -224,7 +224,7 @@ Public Class MeetingToolsTests
     End Sub
 
     ' Job 72: a comment that arrives from the room shows in the open comment list; the filter hides what does not
-    ' match, and picking a row selects the comment in the document.
+    ' match, and picking a row selects the comment in the document. With the minutes active its rows are blank.
     <Fact>
     Public Sub CommentListShowsFiltersAndJumpsToComments()
         InCourse("alice", "alice1", Sub(f)
@@ -242,6 +242,9 @@ Public Class MeetingToolsTests
                                         l.TextBoxX_Fillter.Text = "sum"
                                         l.ListViewEx_Annotation.Items(0).Selected = True
                                         Assert.Same(doc.PdfDocument1.Pages(1).Annotations(0), doc.selected_annotation)
+                                        Click(f, f.MetroTabItem_Admin)
+                                        f.ButtonItem_Minutes.PerformClick()
+                                        Assert.Equal("", l.ListViewEx_Annotation.Items(0).Text)
                                         l.Close()
                                     End Sub)
     End Sub
