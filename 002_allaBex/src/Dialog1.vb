@@ -316,6 +316,7 @@ Public Class Dialog1
 
             End If
             frmForm1.g_iesSucess = True
+            frmForm1.g_iesPassword = TextBox_Password_New.Text
             frmForm1.g_messagefirst = False
             Me.DialogResult = Windows.Forms.DialogResult.OK
             ' The dialog result is set and the form is closed here, so False is returned. That

@@ -190,28 +190,32 @@ Public Class LoginTests
         Assert.Equal("Tanaka Sensei", main.g_username)
     End Sub
 
-    ' Job 6: bob's password has expired: the server's message asks for a new one, the dialog shows the new-password
-    ' fields, and the new password is stored by the server (it logs bob in from then on).
+    ' Job 6: bob's password has expired: the server's message asks for a new one, Dialog1 shows the new-password
+    ' fields, and the new password is stored by the server (it logs bob in from then on) and used by the program (the
+    ' course dialog's room filter comes from restroom.php with it).
     <Fact>
     Public Sub ExpiredPasswordIsChangedAtLogin()
-        WriteConfig()
-        Dim asked As String = Nothing, fields As Boolean, result As DialogResult, reply As String
+        WriteConfig("OpenCourse,1", "startpage_url,")
+        Dim asked As String = Nothing, fields As Boolean, result As DialogResult, reply As String, rooms As String() = Nothing
         Try
             Run(Sub()
                     PickServer(0)
-                    Answer(Of DialogLogin)(Sub(d)
-                                               d.TextBox_LoginID.Text = "bob"
-                                               d.TextBox_Password.Text = "bob1"
-                                               d.Button1.PerformClick()
-                                               asked = d.Label_Message.Text
-                                               fields = d.TextBox_Password_New.Visible AndAlso d.TextBox_Password_New2.Visible
-                                               d.TextBox_Password_New.Text = "bob2"
-                                               d.TextBox_Password_New2.Text = "bob2"
-                                               d.Button1.PerformClick()
-                                               result = d.DialogResult
-                                           End Sub)
-                    Answer(Of FormServerList)(Sub(d) d.Close())
-                End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
+                    Answer(Of Dialog1)(Sub(d)
+                                           d.TextBox_LoginID.Text = "bob"
+                                           d.TextBox_Password.Text = "bob1"
+                                           d.OK_Button.PerformClick()
+                                           asked = d.Label_Message.Text
+                                           fields = d.TextBox_Password_New.Visible AndAlso d.TextBox_Password_New2.Visible
+                                           d.TextBox_Password_New.Text = "bob2"
+                                           d.TextBox_Password_New2.Text = "bob2"
+                                           d.OK_Button.PerformClick()
+                                           result = d.DialogResult
+                                       End Sub)
+                    Answer(Of DialogCourse)(Sub(d)
+                                                rooms = d.ComboBoxEx_Room.Items.Cast(Of Object).Skip(1).Select(Function(i) i.ToString()).ToArray()
+                                                d.ButtonX1.PerformClick()
+                                            End Sub)
+                End Sub, Function(f) rooms IsNot Nothing AndAlso f.ButtonItem_httpstatus.Visible)
             reply = Rest("auth", "<LoginID>bob</LoginID><Password>bob2</Password>")
         Finally
             File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "users.txt")) ' servers started later in this run (same HOME) start with bob1 again
@@ -221,6 +225,7 @@ Public Class LoginTests
         Assert.Equal(DialogResult.OK, result)
         Assert.Contains("<UserID>u2</UserID>", reply)
         Assert.DoesNotContain("RequireChangePassword", reply)
+        Assert.Equal({"Room 1", "Meeting room 2"}, rooms)
     End Sub
 
     ' Job 7: with a course server that is not auto-configured, Dialog1 offers a guest entry: a name only, no server
