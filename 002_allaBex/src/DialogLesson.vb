@@ -41,7 +41,7 @@ Public Class DialogLesson
         Close()
     End Sub
 
-    Private Sub SuperTabStrip1_TabIndexChanged(sender As Object, e As EventArgs) Handles SuperTabStrip1.TabIndexChanged
+    Private Sub SuperTabStrip1_SelectedTabChanged(sender As Object, e As EventArgs) Handles SuperTabStrip1.SelectedTabChanged
         ' frmForm1 is set by the caller after construction, so tab events before that do nothing.
         If frmForm1 Is Nothing = True Then Return
 
@@ -56,8 +56,8 @@ Public Class DialogLesson
         ListViewEx1.Items.Clear()
         ImageList1.Images.Clear()
 
-        ' Only the first tbl_cnt entries are read; zero leaves the list empty.
-        For cnt As Integer = 0 To tbl_cnt - 1
+        ' The entries are at 1..tbl_cnt (index 0 stays unused); zero leaves the list empty.
+        For cnt As Integer = 1 To tbl_cnt
             ' The dates are compared as text, which orders correctly only while every value uses
             ' the zero-padded yyyy/MM/dd form.
             If (SuperTabStrip1.SelectedTab.Text = tbl_category(cnt)) And (tbl_coursedate(cnt) <= Now.ToString("yyyy/MM/dd")) And (tbl_coursedateend(cnt) >= Now.ToString("yyyy/MM/dd")) Then
@@ -77,7 +77,7 @@ Public Class DialogLesson
                 item_new.Font = New Font(Me.Font.FontFamily, 10)
                 ' The double-click handler reads this Tag directly as the index into the tbl_
                 ' arrays.
-                item_new.Tag = cnt + 1
+                item_new.Tag = cnt
                 ListViewEx1.Items.Add(item_new)
             End If
         Next

@@ -300,7 +300,6 @@ Partial Public Class Form1
                     End If
 
                     Dim frm2 As DialogLesson = New DialogLesson
-                    frm2.frmForm1 = Me
 
                     ' Bounds 0..5000. tbl_cnt is increased before each store, so entries live at
                     ' 1..5000 and index 0 stays unused.
@@ -370,7 +369,7 @@ Partial Public Class Form1
                                 frm2.ImageList1.Images.Add(System.Drawing.Image.FromStream(st2))
                                 Dim lvi As New ListViewItem
                                 lvi.Text = g_coursename
-                                lvi.ImageIndex = frm2.tbl_cnt - 1
+                                lvi.ImageIndex = frm2.ImageList1.Images.Count - 1
 
                                 lvi.Font = New Font(frm2.Font.FontFamily, 10)
                                 ' Tag is the 1-based tbl_ index of this course.
@@ -393,6 +392,7 @@ Partial Public Class Form1
                     ' The list above was filled only for the category of Tabs(0), so the first tab
                     ' is selected to match it.
                     frm2.SuperTabStrip1.SelectedTabIndex = 0
+                    frm2.frmForm1 = Me
                     frm2.program_flag = False
                     If frm2.ShowDialog(Me) = System.Windows.Forms.DialogResult.Cancel Then
                         Return False

@@ -304,25 +304,35 @@ Public Class LoginTests
     End Sub
 
     ' Job 9 (lesson): DialogLesson shows the lessons running today of the first category with their thumbnails from
-    ' getImage.php; a double-click opens the lesson.
+    ' getImage.php; a click on another category's tab shows that category's (none today), a click back the first
+    ' ones again; a double-click opens the lesson.
     <Fact>
     Public Sub LessonListShowsThumbnailsAndOpensTheLesson()
         WriteConfig("OpenCourse,1", "startpage_url,")
-        Dim lessons As String() = Nothing, tabs As String() = Nothing, thumb As Drawing.Size
+        Dim lessons, tabs, other, back As String(), pics As Integer(), thumb As Drawing.Size
+        Dim shown = Function(d As DialogLesson) d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
         Dim main = Run(Sub()
                            PickServer(1)
                            Login1("alice", "alice1")
                            Answer(Of DialogLesson)(Sub(d)
-                                                       lessons = d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                                                       lessons = shown(d)
                                                        tabs = d.SuperTabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray()
-                                                       thumb = d.ImageList1.Images(d.ListViewEx1.Items(0).ImageIndex).Size
+                                                       pics = d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray()
+                                                       thumb = d.ImageList1.Images(0).Size
+                                                       d.SuperTabStrip1.SelectedTabIndex = 1
+                                                       other = shown(d)
+                                                       d.SuperTabStrip1.SelectedTabIndex = 0
+                                                       back = shown(d)
                                                        d.ListViewEx1.Items(0).Selected = True
                                                        Raise(d.ListViewEx1, "DoubleClick")
                                                    End Sub)
                        End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
         Assert.Equal({"Algebra basics"}, lessons)
         Assert.Equal({"Math", "Meeting"}, tabs)
+        Assert.Equal({0}, pics)
         Assert.False(thumb.IsEmpty)
+        Assert.Empty(other)
+        Assert.Equal(lessons, back)
         Assert.Equal("C100", main.g_courseid)
         Assert.Equal("r1", main.my_room)
     End Sub
