@@ -27,6 +27,7 @@ Public Class FormPostMsg
         Call SaveMessage()
         Me.DataGridViewX1.Rows(0).Selected = True
         If frmForm1.viewer_admin Then
+            Me.ContextMenuStrip = Me.ContextMenuStrip1
             ' Admin traffic is appended to one log per day, encoded in code page 932.
             Dim Log As New StreamWriter(frmForm1.g_ekitpath & "messagedata_" & Now.ToString("yyyyMMdd") & ".log", True, System.Text.Encoding.GetEncoding(932))
             Log.WriteLine(msgtime & " " & My.Resources.TEXT_RECV & " " & ipaddr & " " & username & " " & msg)

@@ -439,14 +439,15 @@ Public Class SharingTests
         End Try
     End Sub
 
-    ' Job 77: a message posted to the presenter shows in the message window with its sender; the presenter's reply
-    ' (DialogSendMsg) goes to that sender.
+    ' Job 77: a message posted to the presenter shows in the message window with its sender and the Reply menu; the
+    ' presenter's reply (DialogSendMsg) goes to that sender.
     <Fact>
     Public Sub ReadsPostedMessagesAndReplies()
         Dim row As String = Nothing, sent As String() = Nothing
         InRoom("teacher", "C100", Sub(f)
                                       Post("control-to-msg,t1," & B64("May I ask?") & "," & B64("Alice Sato") & ",u1,", "t1", "u1")
                                       Assert.True(Seen(Function() Opened(Of FormPostMsg)() IsNot Nothing AndAlso Opened(Of FormPostMsg)().DataGridViewX1.RowCount > 0))
+                                      Assert.Same(Opened(Of FormPostMsg)().ContextMenuStrip1, Opened(Of FormPostMsg)().ContextMenuStrip)
                                       Dim g = Opened(Of FormPostMsg)().DataGridViewX1
                                       row = g.Rows(0).Cells(1).Value & "|" & g.Rows(0).Cells(2).Value & "|" & g.Rows(0).Cells(1).Tag
                                       Answer(Of DialogSendMsg)(Sub(m)
@@ -455,7 +456,7 @@ Public Class SharingTests
                                                                End Sub)
                                       Opened(Of FormPostMsg)().ToolStripMenuItem_Replay.PerformClick()
                                       sent = Relayed("u1")
-                                  End Sub, config:=Auto("viewer_admin,1"))
+                                  End Sub, Sub(f) f.g_ekitpath = Directory.CreateDirectory("kit").FullName & "/", Auto("viewer_admin,1")) ' no earlier messages
         Assert.Equal("Alice Sato|May I ask?|u1", row)
         Assert.Equal({"control-to-msg,u1," & B64("Yes, go ahead") & "," & B64("Tanaka Sensei") & ",t1,"}, sent)
     End Sub
