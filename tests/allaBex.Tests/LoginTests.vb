@@ -190,28 +190,32 @@ Public Class LoginTests
         Assert.Equal("Tanaka Sensei", main.g_username)
     End Sub
 
-    ' Job 6: bob's password has expired: the server's message asks for a new one, the dialog shows the new-password
-    ' fields, and the new password is stored by the server (it logs bob in from then on).
+    ' Job 6: bob's password has expired: the server's message asks for a new one, Dialog1 shows the new-password
+    ' fields, and the new password is stored by the server (it logs bob in from then on) and used by the program (the
+    ' course dialog's room filter comes from restroom.php with it).
     <Fact>
     Public Sub ExpiredPasswordIsChangedAtLogin()
-        WriteConfig()
-        Dim asked As String = Nothing, fields As Boolean, result As DialogResult, reply As String
+        WriteConfig("OpenCourse,1", "startpage_url,")
+        Dim asked As String = Nothing, fields As Boolean, result As DialogResult, reply As String, rooms As String() = Nothing
         Try
             Run(Sub()
                     PickServer(0)
-                    Answer(Of DialogLogin)(Sub(d)
-                                               d.TextBox_LoginID.Text = "bob"
-                                               d.TextBox_Password.Text = "bob1"
-                                               d.Button1.PerformClick()
-                                               asked = d.Label_Message.Text
-                                               fields = d.TextBox_Password_New.Visible AndAlso d.TextBox_Password_New2.Visible
-                                               d.TextBox_Password_New.Text = "bob2"
-                                               d.TextBox_Password_New2.Text = "bob2"
-                                               d.Button1.PerformClick()
-                                               result = d.DialogResult
-                                           End Sub)
-                    Answer(Of FormServerList)(Sub(d) d.Close())
-                End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
+                    Answer(Of Dialog1)(Sub(d)
+                                           d.TextBox_LoginID.Text = "bob"
+                                           d.TextBox_Password.Text = "bob1"
+                                           d.OK_Button.PerformClick()
+                                           asked = d.Label_Message.Text
+                                           fields = d.TextBox_Password_New.Visible AndAlso d.TextBox_Password_New2.Visible
+                                           d.TextBox_Password_New.Text = "bob2"
+                                           d.TextBox_Password_New2.Text = "bob2"
+                                           d.OK_Button.PerformClick()
+                                           result = d.DialogResult
+                                       End Sub)
+                    Answer(Of DialogCourse)(Sub(d)
+                                                rooms = d.ComboBoxEx_Room.Items.Cast(Of Object).Skip(1).Select(Function(i) i.ToString()).ToArray()
+                                                d.ButtonX1.PerformClick()
+                                            End Sub)
+                End Sub, Function(f) rooms IsNot Nothing AndAlso f.ButtonItem_httpstatus.Visible)
             reply = Rest("auth", "<LoginID>bob</LoginID><Password>bob2</Password>")
         Finally
             File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "users.txt")) ' servers started later in this run (same HOME) start with bob1 again
@@ -221,6 +225,7 @@ Public Class LoginTests
         Assert.Equal(DialogResult.OK, result)
         Assert.Contains("<UserID>u2</UserID>", reply)
         Assert.DoesNotContain("RequireChangePassword", reply)
+        Assert.Equal({"Room 1", "Meeting room 2"}, rooms)
     End Sub
 
     ' Job 7: with a course server that is not auto-configured, Dialog1 offers a guest entry: a name only, no server
@@ -299,25 +304,35 @@ Public Class LoginTests
     End Sub
 
     ' Job 9 (lesson): DialogLesson shows the lessons running today of the first category with their thumbnails from
-    ' getImage.php; a double-click opens the lesson.
+    ' getImage.php; a click on another category's tab shows that category's (none today), a click back the first
+    ' ones again; a double-click opens the lesson.
     <Fact>
     Public Sub LessonListShowsThumbnailsAndOpensTheLesson()
         WriteConfig("OpenCourse,1", "startpage_url,")
-        Dim lessons As String() = Nothing, tabs As String() = Nothing, thumb As Drawing.Size
+        Dim lessons, tabs, other, back As String(), pics As Integer(), thumb As Drawing.Size
+        Dim shown = Function(d As DialogLesson) d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
         Dim main = Run(Sub()
                            PickServer(1)
                            Login1("alice", "alice1")
                            Answer(Of DialogLesson)(Sub(d)
-                                                       lessons = d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                                                       lessons = shown(d)
                                                        tabs = d.SuperTabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray()
-                                                       thumb = d.ImageList1.Images(d.ListViewEx1.Items(0).ImageIndex).Size
+                                                       pics = d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray()
+                                                       thumb = d.ImageList1.Images(0).Size
+                                                       d.SuperTabStrip1.SelectedTabIndex = 1
+                                                       other = shown(d)
+                                                       d.SuperTabStrip1.SelectedTabIndex = 0
+                                                       back = shown(d)
                                                        d.ListViewEx1.Items(0).Selected = True
                                                        Raise(d.ListViewEx1, "DoubleClick")
                                                    End Sub)
                        End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
         Assert.Equal({"Algebra basics"}, lessons)
         Assert.Equal({"Math", "Meeting"}, tabs)
+        Assert.Equal({0}, pics)
         Assert.False(thumb.IsEmpty)
+        Assert.Empty(other)
+        Assert.Equal(lessons, back)
         Assert.Equal("C100", main.g_courseid)
         Assert.Equal("r1", main.my_room)
     End Sub
