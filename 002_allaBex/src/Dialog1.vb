@@ -220,7 +220,7 @@ Public Class Dialog1
             End If
 
             ' In customer-course-only mode the personal code "PER" cannot be chosen.
-            If frmForm1.g_CustCourseOnly = True Then
+            If frmForm1.g_CustCourseOnly = True And ComboBox_CustCD.Visible = True Then
                 '個人モードは不可
                 If node_CustCD.Item(ComboBox_CustCD.SelectedIndex).InnerText = "PER" Then
                     MessageBox.Show(My.Resources.MSG_LIMITPERS, frmForm1.oTitle, _
@@ -232,10 +232,17 @@ Public Class Dialog1
             If ComboBox_CustCD.Visible = True Then
                 frmForm1.g_iesCustCD = node_CustCD.Item(ComboBox_CustCD.SelectedIndex).InnerText
                 frmForm1.g_iesUserID = node.Item(ComboBox_CustCD.SelectedIndex).InnerText
+                If frmForm1.g_username = Environment.UserName Or (Not frmForm1.g_username = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText) Then
+                    frmForm1.g_username = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText
+                End If
+                frmForm1.g_iesUserName = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText
             End If
 
             ' Set up the data to be posted.
             Dim postUrl As String = frmForm1.server_URL & "?mode=password"
+            If frmForm1.g_servertype = 2 Then
+                postUrl = frmForm1.server_URL & "/RestViewer.php?mode=password"
+            End If
             Dim req As WebClient = New WebClient
             ' False uses the proxy configured in Form1, and True uses the system default proxy.
             If frmForm1.g_ProxySetting = False Then

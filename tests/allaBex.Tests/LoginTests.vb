@@ -192,7 +192,8 @@ Public Class LoginTests
 
     ' Job 6: bob's password has expired: the server's message asks for a new one, Dialog1 shows the new-password
     ' fields, and the new password is stored by the server (it logs bob in from then on) and used by the program (the
-    ' course dialog's room filter comes from restroom.php with it).
+    ' course dialog's room filter comes from restroom.php with it). The courses are limited to the user's customer
+    ' (CustCourseOnly), which leaves bob's single account as it is.
     <Fact>
     Public Sub ExpiredPasswordIsChangedAtLogin()
         WriteConfig("OpenCourse,1", "startpage_url,")
@@ -201,6 +202,7 @@ Public Class LoginTests
             Run(Sub()
                     PickServer(0)
                     Answer(Of Dialog1)(Sub(d)
+                                           d.frmForm1.g_CustCourseOnly = True
                                            d.TextBox_LoginID.Text = "bob"
                                            d.TextBox_Password.Text = "bob1"
                                            d.OK_Button.PerformClick()
