@@ -118,7 +118,7 @@ Public Class DialogLogin
                 Exit Sub
             End If
             'パーソナルでコース再生で解除の指定があればパーソナルの権限を阻止する
-            If frmForm1.g_CustCourseOnly AndAlso node_CustCD.Item(ComboBox_CustCD.SelectedIndex).InnerText = "PER" Then
+            If frmForm1.g_CustCourseOnly AndAlso ComboBox_CustCD.Visible AndAlso node_CustCD.Item(ComboBox_CustCD.SelectedIndex).InnerText = "PER" Then
 
                 Call MessageBox.Show(My.Resources.Resources.MSG_LIMITPERS, frmForm1.oTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -132,9 +132,16 @@ Public Class DialogLogin
             If ComboBox_CustCD.Visible Then
                 frmForm1.g_iesCustCD = node_CustCD.Item(ComboBox_CustCD.SelectedIndex).InnerText
                 frmForm1.g_iesUserID = node.Item(ComboBox_CustCD.SelectedIndex).InnerText
+                If frmForm1.g_username = Environment.UserName Or Not frmForm1.g_username = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText Then
+                    frmForm1.g_username = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText
+                End If
+                frmForm1.g_iesUserName = node_UserName.Item(ComboBox_CustCD.SelectedIndex).InnerText
             End If
 
             Dim URI2 As String = frmForm1.server_URL & "?mode=password"
+            If frmForm1.g_servertype = 2 Then
+                URI2 = frmForm1.server_URL & "/RestViewer.php?mode=password"
+            End If
 
             Dim webClient2 As System.Net.WebClient = New System.Net.WebClient
             ' False uses the application's own proxy; True uses the system default proxy.
