@@ -201,6 +201,7 @@ Public Class DialogNote
           data = data + "</U>"
           bUnderline = False
         End If
+        st = FontStyle.Regular
         cfont = RichTextBox1.SelectionColor
         data = data + "<Font Color=" + Chr(34) + "#"
         ' Each channel is written as two uppercase hex digits. For example, R=10 becomes "0A".
@@ -443,6 +444,7 @@ Public Class DialogNote
       Exit Sub
     End If
     Dim ff As Font = RichTextBox1.SelectionFont
+    If ff Is Nothing Then Exit Sub
     Dim fs As Drawing.Font
     Dim fy As FontStyle
     ' The button's Checked state decides whether the style is added or removed. The selection's
@@ -464,6 +466,7 @@ Public Class DialogNote
       Exit Sub
     End If
     Dim ff As Font = RichTextBox1.SelectionFont
+    If ff Is Nothing Then Exit Sub
     Dim fs As Drawing.Font
     Dim fy As FontStyle
     If (Button_Italic.Checked = True) Then
@@ -482,6 +485,7 @@ Public Class DialogNote
       Exit Sub
     End If
     Dim ff As Font = RichTextBox1.SelectionFont
+    If ff Is Nothing Then Exit Sub
     Dim fs As Drawing.Font
     Dim fy As FontStyle
     If (Button_Underline.Checked = True) Then
@@ -497,6 +501,7 @@ Public Class DialogNote
 
   Private Sub Button_Strike_Click(sender As System.Object, e As System.EventArgs) Handles Button_Strike.Click
     Dim ff As Font = RichTextBox1.SelectionFont
+    If ff Is Nothing Then Exit Sub
     Dim fs As Drawing.Font
     Dim fy As FontStyle
     If (Button_Strike.Checked = True) Then
