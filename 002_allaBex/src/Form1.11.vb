@@ -137,8 +137,9 @@ Partial Public Class Form1
                             End If
                         Else
                             Dim fileopen_flag As Boolean = False
-                            For Each openForm As FormDocument In Me.MdiChildren
-                                If Path.GetFileName(openForm.FileName) = filename Then
+                            For Each openChild As System.Windows.Forms.Form In Me.MdiChildren
+                                Dim openForm As FormDocument = TryCast(openChild, FormDocument)
+                                If openForm IsNot Nothing AndAlso Path.GetFileName(openForm.FileName) = filename Then
                                     fileopen_flag = True
                                     openForm.Activate()
                                     Exit For
@@ -146,6 +147,8 @@ Partial Public Class Form1
                             Next
                             If fileopen_flag Then
                                 newForm.Hide()
+                                xtr.Close()
+                                Cursor.Current = Cursors.Default
                                 Return False
                             End If
                         End If
@@ -296,6 +299,7 @@ Partial Public Class Form1
                         Dim s As String = xtr.GetAttribute("QuadPoints")
                         Dim ws() As String = s.Split(","c)
 
+                        ReDim q(ws.Length - 1)
                         For i As Integer = 0 To ws.Length - 1
                             q(i) = CDbl(ws(i))
                         Next
@@ -463,6 +467,7 @@ Partial Public Class Form1
                         If iViewerFreeText.Color IsNot Nothing Then
                             Dim brush1 As SolidBrush = New SolidBrush(convertPDFRgbColorToColor(CType(iViewerFreeText.Color, PDFRgbColor)))
                             g.FillRectangle(brush1, 0, 0, width1, height1)
+                            brush1.Dispose()
                         End If
                         Dim f1 As Font = New Font(font1, font_size, FontStyle.Regular)
                         g.TextRenderingHint = TextRenderingHint.AntiAlias
@@ -475,6 +480,7 @@ Partial Public Class Form1
                             End If
                             Dim borderPen As Pen = New Pen(pen_color, CInt((iViewerFreeText.BorderWidth)))
                             g.DrawRectangle(borderPen, CInt(iViewerFreeText.BorderWidth), CInt(iViewerFreeText.BorderWidth), width1 - CInt(iViewerFreeText.BorderWidth * 2), height1 - CInt(iViewerFreeText.BorderWidth * 2))
+                            borderPen.Dispose()
                         End If
                         imageAppearance.Image = CType(freeTextImage, Bitmap)
                         stampAnnotation.Appearance = imageAppearance
@@ -488,6 +494,7 @@ Partial Public Class Form1
 
                         f1.Dispose()
                         f1 = Nothing
+                        textBrush.Dispose()
                         g.Dispose()
                         g = Nothing
                         freeTextImage.Dispose()
@@ -652,6 +659,7 @@ Partial Public Class Form1
                         Dim s As String = xtr.GetAttribute("QuadPoints")
                         Dim ws() As String = s.Split(","c)
 
+                        ReDim q(ws.Length - 1)
                         For i As Integer = 0 To ws.Length - 1
                             q(i) = CDbl(ws(i))
                         Next
@@ -680,6 +688,7 @@ Partial Public Class Form1
                         Dim s As String = xtr.GetAttribute("QuadPoints")
                         Dim ws() As String = s.Split(","c)
 
+                        ReDim q(ws.Length - 1)
                         For i As Integer = 0 To ws.Length - 1
                             q(i) = CDbl(ws(i))
                         Next
