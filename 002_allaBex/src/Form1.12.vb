@@ -23,6 +23,7 @@ Partial Public Class Form1
             myReq.Credentials = New System.Net.NetworkCredential(userName, password)
 
             responseWait = True
+            responseError = Nothing
             responseData_filename = pdf_fileName
             responseData_pdffilename = IO.Path.GetFileName(base_pdf_name)
             Dim ar As IAsyncResult = myReq.BeginGetResponse(New AsyncCallback(AddressOf ResponseCallback), myReq)
@@ -31,6 +32,8 @@ Partial Public Class Form1
                 Threading.Thread.Sleep(200)
             Loop
             System.Windows.Forms.Application.DoEvents()
+            If TypeOf responseError Is WebException Then Throw responseError
+            If responseError IsNot Nothing Then Throw New WebException(responseError.Message, responseError)
 
             '解凍作業
             If pdf_fileName.IndexOf(".zip") > 0 Then
@@ -52,6 +55,7 @@ Partial Public Class Form1
                 End If
                 pdf_fileName = Path.ChangeExtension(pdf_fileName, ".tmp")
                 For Each targetfile As Xceed.FileSystem.AbstractFile In targetfiles
+                    If File.Exists(pdf_fileName) Then File.Delete(pdf_fileName)
                     Rename(System.IO.Path.GetDirectoryName(pdf_fileName) + "\" + System.IO.Path.GetFileName(targetfile.FullName), pdf_fileName)
                 Next
             ElseIf localcash <> "" Then
@@ -86,16 +90,18 @@ Partial Public Class Form1
         Dim buffer(255) As Byte
         Dim readSize As Integer
 
-        Do
-            readSize = cryptostream.Read(buffer, 0, buffer.Length)
-            If readSize > 0 Then
-                fsout.Write(buffer, 0, readSize)
-            End If
-        Loop While readSize > 0
-
-        cryptostream.Close()
-        fs.Close()
-        fsout.Close()
+        Try
+            Do
+                readSize = cryptostream.Read(buffer, 0, buffer.Length)
+                If readSize > 0 Then
+                    fsout.Write(buffer, 0, readSize)
+                End If
+            Loop While readSize > 0
+        Finally
+            fsout.Close()
+            cryptostream.Close()
+            fs.Close()
+        End Try
     End Sub
 
     Private Shared Function ResizeBytesArray(ByVal bytes() As Byte, ByVal newSize As Integer) As Byte()
@@ -201,6 +207,8 @@ Partial Public Class Form1
             postData.Add("xml", strBuff.ToString())
             Dim text As String = HTTPSend_PostData(server_getURL, postData, -1)
             If text Is Nothing OrElse text.Length < 20 Then
+                LabelItem_Status.Text = ""
+                Me.Cursor = System.Windows.Forms.Cursors.Default
                 Exit Sub
             End If
             If System.IO.File.Exists(xml_filename) Then
@@ -303,18 +311,32 @@ Partial Public Class Form1
         Return bookmark
     End Function
 
+    Private responseError As Exception
+
+    Private Sub SetStatusText(ByVal text As String)
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of String)(AddressOf SetStatusText), text)
+        Else
+            LabelItem_Status.Text = text
+        End If
+    End Sub
+
     Private Sub ResponseCallback(ar As IAsyncResult)
-        Dim request As HttpWebRequest = DirectCast(ar.AsyncState(), HttpWebRequest)
-        Dim myResp As HttpWebResponse = request.EndGetResponse(ar)
-        responseLength = myResp.ContentLength
-        responseSize = 0
-        responseLastModified = myResp.LastModified
-        Dim percent As Integer = CInt((responseSize / responseLength) * 100)
-        LabelItem_Status.Text = String.Format(My.Resources.MSG_PDF_DOWNLOAD1, responseData_pdffilename, percent)
-        Dim responseStream As System.IO.Stream = myResp.GetResponseStream()
-        requestData = New System.IO.MemoryStream()
-        bufferData = New Byte(102400) {}
-        Dim ar2 As IAsyncResult = responseStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf ReadCallback), responseStream)
+        Try
+            Dim request As HttpWebRequest = DirectCast(ar.AsyncState(), HttpWebRequest)
+            Dim myResp As HttpWebResponse = request.EndGetResponse(ar)
+            responseLength = myResp.ContentLength
+            responseSize = 0
+            responseLastModified = myResp.LastModified
+            SetStatusText(String.Format(My.Resources.MSG_PDF_DOWNLOAD1, responseData_pdffilename, 0))
+            Dim responseStream As System.IO.Stream = myResp.GetResponseStream()
+            requestData = New System.IO.MemoryStream()
+            bufferData = New Byte(102400) {}
+            Dim ar2 As IAsyncResult = responseStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf ReadCallback), responseStream)
+        Catch ex As Exception
+            responseError = ex
+            responseWait = False
+        End Try
     End Sub
 
     ' Read the response data from the web server
@@ -322,40 +344,45 @@ Partial Public Class Form1
     ' bytes.  However, this is grossly inefficient, so instead 102400 bytes are attempted
     ' each time the method is called.
     Private Sub ReadCallback(ar As IAsyncResult)
-        Dim responseStream As System.IO.Stream = DirectCast(ar.AsyncState(), System.IO.Stream)
+        Try
+            Dim responseStream As System.IO.Stream = DirectCast(ar.AsyncState(), System.IO.Stream)
 
-        ' readBytes contains the number of bytes actually read from the web server into the buffer
-        Dim readBytes As Integer = responseStream.EndRead(ar)
+            ' readBytes contains the number of bytes actually read from the web server into the buffer
+            Dim readBytes As Integer = responseStream.EndRead(ar)
 
-        ' If readBytes is greater than 0, some data has been received from the web server,
-        ' so copy it into requestData.
-        If readBytes > 0 Then
-            requestData.Write(bufferData, 0, readBytes)
-            responseSize += readBytes
-            ' Compute and display the percentage of data read so far
-            Dim percent As Integer = CInt((responseSize / responseLength) * 100)
-            LabelItem_Status.Text = String.Format(My.Resources.MSG_PDF_DOWNLOAD1, responseData_pdffilename, percent)
-            ' Continue reading the response
-            Dim ar2 As IAsyncResult = responseStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf ReadCallback), responseStream)
-            Return
-        End If
+            ' If readBytes is greater than 0, some data has been received from the web server,
+            ' so copy it into requestData.
+            If readBytes > 0 Then
+                requestData.Write(bufferData, 0, readBytes)
+                responseSize += readBytes
+                ' Compute and display the percentage of data read so far
+                Dim percent As Integer = If(responseLength > 0, CInt((responseSize / responseLength) * 100), 0)
+                SetStatusText(String.Format(My.Resources.MSG_PDF_DOWNLOAD1, responseData_pdffilename, percent))
+                ' Continue reading the response
+                Dim ar2 As IAsyncResult = responseStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf ReadCallback), responseStream)
+                Return
+            End If
 
-        ' If execution reaches here, the last of the response data was retrieved.
-        ' We close the stream, and save and display the data.
-        responseStream.Close()
+            ' If execution reaches here, the last of the response data was retrieved.
+            ' We close the stream, and save and display the data.
+            responseStream.Close()
 
-        ' Save the response to a file
-        Dim newFile As System.IO.FileStream = New System.IO.FileStream(responseData_filename, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-        requestData.WriteTo(newFile)
-        newFile.Close()
-        requestData.Close()
-        requestData.Dispose()
-        requestData = Nothing
+            ' Save the response to a file
+            Dim newFile As System.IO.FileStream = New System.IO.FileStream(responseData_filename, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            requestData.WriteTo(newFile)
+            newFile.Close()
+            requestData.Close()
+            requestData.Dispose()
+            requestData = Nothing
 
-        bufferData = Nothing
-        LabelItem_Status.Text = String.Format(My.Resources.MSG_PDF_DOWNLOAD2, responseData_pdffilename)
-        GC.Collect()
-        responseWait = False
+            bufferData = Nothing
+            SetStatusText(String.Format(My.Resources.MSG_PDF_DOWNLOAD2, responseData_pdffilename))
+            GC.Collect()
+            responseWait = False
+        Catch ex As Exception
+            responseError = ex
+            responseWait = False
+        End Try
     End Sub
 
     '既存のTab名と同じかのチェック

@@ -387,6 +387,34 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
+    ' Job 12: a document that the course lists and the server no longer has ends the opening with the server's answer
+    ' (instead of waiting for it for ever), and the program closes as on any failed download.
+    <Fact>
+    Public Sub MissingCourseDocumentIsReported()
+        Dim listing = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "docs", "C100.xml"), told As String = Nothing
+        Directory.CreateDirectory(Path.GetDirectoryName(listing))
+        File.WriteAllText(listing, "<telnoNor_Course id=""C100"" name=""Algebra basics""><telnoNor_eKit file=""gone.pdf"" name=""Gone"" default=""true""/></telnoNor_Course>")
+        Try
+            Session({}, Served("OpenCourse,1", "startpage_url,"),
+                    Sub()
+                        Meeting("C100")
+                        Answer(Of Form)(Sub(m)
+                                            told = MsgText(m)
+                                            m.DialogResult = DialogResult.OK
+                                        End Sub, Function(m) If(MsgText(m), "").StartsWith(String.Format(R.MSG_ERR_EKITSERVER1, "", "").Trim()))
+                    End Sub,
+                    Sub(f)
+                        Assert.False(f.Visible)
+                        ' Form1_Shown goes on to join the room after the close (where the program's process ends); the event
+                        ' stream that it starts is stopped, as it would hold a connection that the next tests need.
+                        f.GetType().GetMethod("sseStop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                    End Sub)
+        Finally
+            File.Delete(listing)
+        End Try
+        Assert.Equal(String.Format(R.MSG_ERR_EKITSERVER1, HttpStatusCode.NotFound, "Not Found"), told)
+    End Sub
+
     ' Job 31: a related document picked from the server's course list with documents is downloaded and opened beside
     ' the meeting's own.
     <Fact>
