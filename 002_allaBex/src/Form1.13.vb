@@ -400,10 +400,11 @@ Partial Public Class Form1
                         ' and nothing is written. Otherwise the local .xml next to the PDF is
                         ' overwritten in UTF-8, not appended to.
                         If buf.Length > 5 Then
-                            Dim sw As New StreamWriter(pcmtfile, False, System.Text.Encoding.UTF8)
-                            sw.Write(buf)
-                            sw.Flush()
-                            sw.Close()
+                            Using sw As New StreamWriter(pcmtfile, False, System.Text.Encoding.UTF8)
+                                sw.Write(buf)
+                                sw.Flush()
+                                sw.Close()
+                            End Using
                             Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " XMLのファイル書き込み " & cmtfile)
                             Application.DoEvents()
                             ' If restoring fails, the document window is closed and the method
@@ -419,6 +420,10 @@ Partial Public Class Form1
                     End If
 
                 Catch ex As WebException
+
+                Catch ex As IOException
+
+                Catch ex As UnauthorizedAccessException
 
                 End Try
 
@@ -509,7 +514,7 @@ Partial Public Class Form1
                 xml_filename = Me.OpenFileDialog1.FileName
                 Dim flg As Boolean = False
                 Try
-                    Dim xmlr As New XmlTextReader(xml_filename)
+                    Using xmlr As New XmlTextReader(xml_filename)
                     xmlr.XmlResolver = Nothing
                     ' A file is accepted once an telnoNorView_Page or telnoNorView_Minutes element is
                     ' found. A file holding only telnoNorView_View is rejected. Read errors are
@@ -531,6 +536,7 @@ Partial Public Class Form1
                         End If
                     Loop
                     xmlr.Close()
+                    End Using
                 Catch ex As Exception
 
                 End Try
