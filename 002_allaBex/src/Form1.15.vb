@@ -50,8 +50,12 @@ Partial Public Class Form1
         data2.Add("CourseID", g_courseid)
         data2.Add("FileName", pdf_filename)
         data.Add("xml", MakeRestXML(data2))
-        Dim bResult As Byte() = wc.UploadValues(URL, data)
-        wc.Dispose()
+        Dim bResult As Byte() = Nothing
+        Try
+            bResult = wc.UploadValues(URL, data)
+        Finally
+            wc.Dispose()
+        End Try
         Dim sResult As String = System.Text.Encoding.UTF8.GetString(bResult)
 
         ' XMLへ読み込み
