@@ -110,10 +110,12 @@ Partial Public Class Form1
                 Dim compare_x As Double
                 Dim compare_y As Double
 
-                ' Implicit String-to-Double conversion uses the current culture and throws
-                ' InvalidCastException when the field is not numeric.
-                compare_x = arr_val(2)
-                compare_y = arr_val(3)
+                ' Fields 2 and 3 are parsed with the invariant culture. Non-numeric text marks the
+                ' message as invalid.
+                If Not Double.TryParse(arr_val(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, compare_x) OrElse Not Double.TryParse(arr_val(3), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, compare_y) Then
+                    LabelItem_Status.Text = My.Resources.STATUS_REMOTE_INVALID + str_val(0)
+                    Return
+                End If
 
                 If annotation.Type = CInt(arr_val(1)) Then
                     If annotation.Type = PDFAnnotationType.Ellipse Then
@@ -357,10 +359,12 @@ Partial Public Class Form1
                 Dim compare_x As Double
                 Dim compare_y As Double
 
-                ' Fields 2 and 3 hold the old lower-left corner. Implicit conversion is
-                ' culture-dependent and throws on non-numeric text.
-                compare_x = arr_val(2)
-                compare_y = arr_val(3)
+                ' Fields 2 and 3 hold the old lower-left corner. They are parsed with the
+                ' invariant culture, and non-numeric text marks the message as invalid.
+                If Not Double.TryParse(arr_val(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, compare_x) OrElse Not Double.TryParse(arr_val(3), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, compare_y) Then
+                    LabelItem_Status.Text = My.Resources.STATUS_REMOTE_INVALID + str_val(0)
+                    Return
+                End If
 
                 ' Unlike a move, the position match applies to every type, Line included, and is
                 ' checked before the author. Only the first match is resized.
