@@ -70,9 +70,12 @@ Partial Public Class Form1
                 LabelItem_Status.Text = My.Resources.Resources.STATUS_REMOTE_INVALID & str_val(0)
                 Return
             End If
-            Dim responseArray As Byte() = wClient.DownloadData(requestUri)
-            annotation_file = Encoding.UTF8.GetString(responseArray)
-            wClient.Dispose()
+            Try
+                Dim responseArray As Byte() = wClient.DownloadData(requestUri)
+                annotation_file = Encoding.UTF8.GetString(responseArray)
+            Finally
+                wClient.Dispose()
+            End Try
 
             Dim str_vals() As String = annotation_file.Split(",")
             Process_Annotation_Brush(newForm, str_vals)
