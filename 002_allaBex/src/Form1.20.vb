@@ -409,15 +409,17 @@ Partial Public Class Form1
         strikeout.Flags = vals(3)
         strikeout.ModifiedDate = vals(4)
         strikeout.Opacity = vals(5)
-        ' Unlike highlight, the quad field is always split and QuadPoints is always set.
-        Dim temp As String() = vals(6).Split(";"c)
+        ' As with highlight, an empty quad field leaves QuadPoints unset.
         Dim i As Integer = 0
-        While i < temp.Length AndAlso i < quad.Length
-            quad(i) = temp(i)
-            i += 1
-        End While
+        If Not vals(6) = "" Then
+            Dim temp As String() = vals(6).Split(";"c)
+            While i < temp.Length AndAlso i < quad.Length
+                quad(i) = temp(i)
+                i += 1
+            End While
 
-        strikeout.QuadPoints = quad
+            strikeout.QuadPoints = quad
+        End If
         strikeout.Rotation = vals(7)
         strikeout.Subject = Common.DecodeBase64(vals(8))
         strikeout.PDFRectangle = Common.convertStringRECT(vals, 9)
