@@ -86,7 +86,7 @@ Partial Class Form1
 
         Dim annotation As PDFUnderlineAnnotation = New PDFUnderlineAnnotation()
         Dim ind1 As Integer
-        Dim coordinates(8) As Double
+        Dim coordinates(7) As Double
 
         newForm = change_ActiveDocuemnt(str_values(16))
 
