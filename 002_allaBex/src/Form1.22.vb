@@ -241,7 +241,7 @@ Partial Public Class Form1
         If str_Split.Length > 24 Then
             newForm.ha_annotation_indexid.Add(str_Split(24), annotStamp.ID)
         ElseIf str_Split.Length > 21 Then
-            newForm.ha_annotation_indexid.Add(str_Split(21), annotStamp.ID)
+            newForm.ha_annotation_indexid.Add(annotStamp.ID, annotStamp.ID)
         Else
             newForm.ha_annotation_indexid.Add(annotStamp.ID, annotStamp.ID)
         End If
@@ -264,6 +264,7 @@ Partial Public Class Form1
         If newItem.Color IsNot Nothing Then
             Dim brushBG As SolidBrush = New SolidBrush(Common.convertPDFRgbColorToColor(newItem.Color))
             galTemp.FillRectangle(brushBG, 0, 0, imageWidth, imageHeight)
+            brushBG.Dispose()
         End If
         Dim rectText As Rectangle = New Rectangle()
         rectText.X = CInt(newItem.BorderWidth)
@@ -284,9 +285,13 @@ Partial Public Class Form1
             End If
             Dim penBorder As Pen = New Pen(penColor, CInt(newItem.BorderWidth))
             galTemp.DrawRectangle(penBorder, CInt(newItem.BorderWidth), CInt(newItem.BorderWidth), imageWidth - (CInt(newItem.BorderWidth) * 2), imageHeight - (CInt(newItem.BorderWidth) * 2))
+            penBorder.Dispose()
         End If
+        galTemp.Dispose()
+        brush.Dispose()
+        newFont.Dispose()
 
-        appearance.Image = image
+        appearance.Image = New Bitmap(image)
         annotStamp.Appearance = appearance
         annotStamp.IconName = "FreeText"
         annotStamp.Rotation = CType(rotationMode, PDFRotationMode)
@@ -401,6 +406,7 @@ Partial Public Class Form1
             If annotFreeTextData.Color IsNot Nothing Then
                 Dim brushBG As SolidBrush = New SolidBrush(Common.convertPDFRgbColorToColor(annotFreeTextData.Color))
                 galTemp.FillRectangle(brushBG, 0, 0, imageWidth, imageHeight)
+                brushBG.Dispose()
             End If
             Dim rectText As Rectangle = New Rectangle()
             rectText.X = CInt(annotFreeTextData.BorderWidth)
@@ -421,7 +427,11 @@ Partial Public Class Form1
                 End If
                 Dim penBorder As Pen = New Pen(penColor, CInt(annotFreeTextData.BorderWidth))
                 galTemp.DrawRectangle(penBorder, CInt(annotFreeTextData.BorderWidth), CInt(annotFreeTextData.BorderWidth), imageWidth - (CInt(annotFreeTextData.BorderWidth) * 2), imageHeight - (CInt(annotFreeTextData.BorderWidth) * 2))
+                penBorder.Dispose()
             End If
+            galTemp.Dispose()
+            brush.Dispose()
+            newFont.Dispose()
 
             appearance.Image = image
             annotStamp.Appearance = appearance
@@ -429,7 +439,7 @@ Partial Public Class Form1
             annotStamp.Rotation = CType(rotationMode, PDFRotationMode)
             newForm.PdfPageView1.EndContentUpdate()
 
-            newForm.ha_annotation(annotStamp) = annotFreeTextData
+            newForm.ha_annotation(annotStamp.ID) = annotFreeTextData
 
             Document_Change(True, newForm)
             newForm.admin_annotation = True
