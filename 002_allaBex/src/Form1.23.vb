@@ -85,9 +85,12 @@ Partial Public Class Form1
 
         Dim responseData As Byte()
         Dim vals As New System.Collections.Specialized.NameValueCollection()
-        responseData = wc.DownloadData(str_data)
-        annotate.Data = responseData
-        wc.Dispose()
+        Try
+            responseData = wc.DownloadData(str_data)
+            annotate.Data = responseData
+        Finally
+            wc.Dispose()
+        End Try
 
         If System.IO.File.Exists(g_screencapturepath & System.IO.Path.GetFileName(annotate.FileName)) Then
             System.IO.File.Delete(g_screencapturepath & System.IO.Path.GetFileName(annotate.FileName))
@@ -96,9 +99,13 @@ Partial Public Class Form1
         Dim filest As System.IO.FileStream
         Dim binw As System.IO.BinaryWriter
         filest = New System.IO.FileStream(g_screencapturepath & System.IO.Path.GetFileName(annotate.FileName), System.IO.FileMode.Create, System.IO.FileAccess.Write)
-        binw = New BinaryWriter(filest)
-        binw.Write(responseData, 0, responseData.Length)
-        binw.Close()
+        Try
+            binw = New BinaryWriter(filest)
+            binw.Write(responseData, 0, responseData.Length)
+            binw.Close()
+        Finally
+            filest.Close()
+        End Try
 
         If splitString.Length > 21 Then
             If newForm.ha_annotation_indexid.ContainsKey(splitString(21)) = True Then
@@ -160,6 +167,7 @@ Partial Public Class Form1
 
         If Not annotate_foundcomment Is Nothing Then
             newForm.PdfPageView1.BeginContentUpdate()
+            Try
             If splitString(5) <> "" Then
                 annotate_foundcomment.Color = ColorToRGB(splitString(5))
             End If
@@ -180,12 +188,18 @@ Partial Public Class Form1
             Dim filest As System.IO.FileStream
             Dim binw As System.IO.BinaryWriter
             filest = New System.IO.FileStream(g_screencapturepath & System.IO.Path.GetFileName(annotate_foundcomment.FileName), System.IO.FileMode.Create, System.IO.FileAccess.Write)
-            binw = New BinaryWriter(filest)
-            binw.Write(data, 0, data.Length)
-            binw.Close()
+            Try
+                binw = New BinaryWriter(filest)
+                binw.Write(data, 0, data.Length)
+                binw.Close()
+            Finally
+                filest.Close()
+            End Try
 
             annotate_foundcomment.ModifiedDate = Now()
-            newForm.PdfPageView1.EndContentUpdate()
+            Finally
+                newForm.PdfPageView1.EndContentUpdate()
+            End Try
 
             Document_Change(True, newForm)
             newForm.admin_annotation = True
