@@ -229,7 +229,7 @@ Partial Public Class Form1
                         ' or CInt throws and ends the cleanup.
                         If localcash <> "" Then
                             Dim UpdateDate As Date = File.GetLastWriteTime(cashfile(i))
-                            Dim Res As Long = DateDiff(DateInterval.Day, Now, UpdateDate)
+                            Dim Res As Long = DateDiff(DateInterval.Day, UpdateDate, Now)
                             If Res > CInt(localcash) Then
                                 File.Delete(cashfile(i))
                             End If
@@ -241,7 +241,7 @@ Partial Public Class Form1
                     For i As Integer = 0 To zipcashfile.Length - 1
                         If localcash <> "" Then
                             Dim UpdateDate As Date = File.GetLastWriteTime(zipcashfile(i))
-                            Dim Res As Long = DateDiff(DateInterval.Day, Now, UpdateDate)
+                            Dim Res As Long = DateDiff(DateInterval.Day, UpdateDate, Now)
                             If Res > CInt(localcash) Then
                                 File.Delete(zipcashfile(i))
                             End If
@@ -521,6 +521,9 @@ Partial Public Class Form1
         frmdocument.PdfPageView1.Focus()
     End Sub
 
+    Private textToolCursorIcon As Icon
+    Private textToolCursor As Cursor
+
     Private Sub ButtonItem_Text_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonItem_Text.Click
         Dim frmdocument = Me.GetFormDocument
         If frmdocument Is Nothing Then
@@ -530,7 +533,11 @@ Partial Public Class Form1
         Me.ButtonItem_Text.Checked = True
         ' g_workmode is not set for text, so it stays Default.
         frmdocument.PdfPageView1.WorkMode = UserInteractiveWorkMode.MoveFreeTextAnnotation
-        frmdocument.PdfPageView1.Cursor = New Cursor(My.Resources.Icon2.Handle)
+        If textToolCursor Is Nothing Then
+            textToolCursorIcon = My.Resources.Icon2
+            textToolCursor = New Cursor(textToolCursorIcon.Handle)
+        End If
+        frmdocument.PdfPageView1.Cursor = textToolCursor
         frmdocument.PdfPageView1.Focus()
         LabelItem_Status.Text = My.Resources.STATUS_WORKTEXT
     End Sub
