@@ -23,7 +23,7 @@ Partial Public Class Form1
     Private Sub Panel_LineColor_Click(sender As Object, e As EventArgs) Handles Panel_LineColor.Click
         Dim pos As POINTAPI
         GetCursorPos(pos)
-        Dim colorPopup As New FormColorPicker()
+        Using colorPopup As New FormColorPicker()
         colorPopup.Top = Me.MetroShell1.Height + 10
         ' Centres the popup on the cursor. For example, x=600 with a width of 200 gives Left=500.
         colorPopup.Left = CInt(pos.x - colorPopup.Width / 2)
@@ -47,6 +47,7 @@ Partial Public Class Form1
             Me.ButtonItem_Line.Image = createIconLine(Panel_LineColor.Style.BackColor1.Color, linewidth)
             Me.ButtonItem_ArrowLine.Image = createIconArrowLine(Panel_LineColor.Style.BackColor1.Color, linewidth)
         End If
+        End Using
         ' This runs even when the dialog is cancelled, so the view's defaults always match the
         ' panel's current colour.
         Dim newForm As FormDocument = GetFormDocument()
