@@ -103,6 +103,7 @@ Partial Public Class Form1
                 paperkind = Drawing.Printing.PaperKind.A5
             End If
         Else
+            PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape = False
             If h > 842 Then
                 paperkind = Drawing.Printing.PaperKind.A3
             End If
@@ -159,8 +160,11 @@ Partial Public Class Form1
             If PrintDialog1.PrinterSettings.PrintToFile = True Then
                 SaveFileDialog1.Title = My.Resources.TITLE_SAVE_FILE
                 SaveFileDialog1.Filter = My.Resources.OPENDIALOG2_FILLTER
-                SaveFileDialog1.ShowDialog(Me)
-                If SaveFileDialog1.FileName = "" Then
+                If SaveFileDialog1.ShowDialog(Me) <> DialogResult.OK OrElse SaveFileDialog1.FileName = "" Then
+                    If sender IsNot Nothing Then
+                        pdfFile.Dispose()
+                        pdfFile = Nothing
+                    End If
                     Exit Sub
                 End If
                 PrintDocument1.PrinterSettings.PrintFileName = SaveFileDialog1.FileName
@@ -173,7 +177,13 @@ Partial Public Class Form1
             ' Printing all pages needs a confirmation, and No cancels the whole job.
             If PrintDocument1.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages Then
                 Dim res As MsgBoxResult = MsgBox(My.Resources.MSG_PRINT_ALL, MsgBoxStyle.YesNo, oTitle)
-                If res = MsgBoxResult.No Then Exit Sub
+                If res = MsgBoxResult.No Then
+                    If sender IsNot Nothing Then
+                        pdfFile.Dispose()
+                        pdfFile = Nothing
+                    End If
+                    Exit Sub
+                End If
             End If
             document.Cursor = Cursors.WaitCursor
 
@@ -322,8 +332,11 @@ Partial Public Class Form1
     ''' <remarks></remarks>
     Private Sub PrintDocument1_BeginPrint(sender As Object, e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
         ' BeginPrint runs for both printing and preview, so each run starts again from the first
-        ' page.
+        ' page of the range.
         currentPage = 0
+        If PrintDocument1.PrinterSettings.PrintRange = PrintRange.SomePages Then
+            currentPage = PrintDocument1.PrinterSettings.FromPage - 1
+        End If
         Application.DoEvents()
     End Sub
 
@@ -393,7 +406,7 @@ Partial Public Class Form1
                     End If
                     ' Line breaks are reduced to a single LF so each one counts as one character
                     ' when stepping through the text.
-                    If i = 0 Then
+                    If tt2.Contains(vbCr) Then
                         tt2 = tt2.Replace(vbCrLf, vbLf)
                         tt2 = tt2.Replace(vbCr, vbLf)
                     End If
@@ -427,6 +440,11 @@ Partial Public Class Form1
                             ' last character is then dropped and, since i is not advanced, it
                             ' starts the next line.
                             If sizef > e.PageBounds.Width - pageSize.Width - 20 Then
+                                ' A lone character that does not fit is still printed on its own line.
+                                If tt.Length = 1 Then
+                                    i = i + 1
+                                    Exit While
+                                End If
                                 tt = tt.Substring(0, tt.Length - 1)
                                 Exit While
                             End If
@@ -464,7 +482,7 @@ Partial Public Class Form1
                         i = printDocuemnt_PrintPostion
                     End If
 
-                    If i = 0 Then
+                    If tt2.Contains(vbCr) Then
                         tt2 = tt2.Replace(vbCrLf, vbLf)
                         tt2 = tt2.Replace(vbCr, vbLf)
                     End If
@@ -704,6 +722,10 @@ Partial Public Class Form1
         ' Get the active form document.
         Dim document As FormDocument = GetFormDocument()
         If document Is Nothing Then
+            If g_serverversion >= 3 Then
+                ButtonItem_httpstatus.Enabled = False
+                sseStart()
+            End If
             Exit Sub
         End If
         ' PageNumber counts from 0. For example, with 10 pages, Left is disabled on page 0 and
