@@ -242,8 +242,8 @@ Partial Public Class Form1
         Trace.WriteLine("file=" & FormDocument.Tag)
         If Not FormDocument.PdfDocument1 Is Nothing Then
             ' An empty FilePath means the document has not been loaded yet, so it loads on first
-            ' tab switch. A wrong password shows a message. Any other failure is ignored and the
-            ' tab stays empty.
+            ' tab switch. A wrong password shows a message. Any other failure shows its message
+            ' and the switch is not broadcast.
             If ((FormDocument.PdfDocument1.FilePath Is Nothing) Or FormDocument.PdfDocument1.FilePath = "") Then
                 Try
                     FormDocument.PdfDocument1.FilePath = FormDocument.doc_filename
@@ -251,7 +251,8 @@ Partial Public Class Form1
                     MsgBox(My.Resources.MSG_PASSWORD, , oTitle)
                     Exit Try
                 Catch ex As Exception
-                    Exit Try
+                    MsgBox(ex.Message, , oTitle)
+                    Exit Sub
                 End Try
             End If
 
