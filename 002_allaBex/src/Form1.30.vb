@@ -39,10 +39,10 @@ Partial Public Class Form1
         If g_iesSucess = False Then
             Dim frmD As DialogLogin = newLoginForm()
             Dim res As DialogResult = frmD.ShowDialog(Me)
+            frmD.Dispose()
             If res = DialogResult.Cancel Then
                 Return
             End If
-            frmD.Dispose()
             If g_iesSucess = False Then
                 Return
             End If
@@ -191,6 +191,7 @@ Partial Public Class Form1
                             If Not Directory.Exists(g_ekitpath + g_courseid) Then
                                 Directory.CreateDirectory(g_ekitpath + g_courseid)
                             End If
+                            Dim extracted As Boolean = False
                             Try
                                 parameters01.Add("xml", Sw.ToString)
                                 Dim responseBytes As Byte() = client.UploadValues(urlpost, parameters01)
@@ -214,12 +215,20 @@ Partial Public Class Form1
                                     zipRoot.CopyFilesTo(m_events, "Extracting", destFolder, True, True, New NameFilter("*.*"))
 
                                     System.IO.File.Delete(g_ekitpath + g_courseid + ".zip")
+                                    extracted = True
 
                                 End If
                             Catch WebEx As WebException
                                 MsgBox(WebEx.Message, vbOKOnly, oTitle)
+                            Finally
+                                client.Dispose()
                             End Try
                             System.Windows.Forms.Application.DoEvents()
+                            If extracted = False Then
+                                frmSL.Dispose()
+                                Me.Cursor = Cursors.Default
+                                Return
+                            End If
 
                             Dim reader2 As XmlTextReader
                             reader2 = New XmlTextReader(g_ekitpath + g_courseid + "\" + g_courseid + ".xml")
@@ -295,6 +304,10 @@ Partial Public Class Form1
                                         xmlReader2.ReadAttributeValue()
                                         If g_coursefile <> "" And xmlReader2.GetAttribute("file") <> g_coursefile Then
                                             Continue Do
+                                        End If
+                                        If my_i + old_i >= default_array_zip.Length Then
+                                            ReDim Preserve default_index(my_i + old_i + 100)
+                                            ReDim Preserve default_array_zip(my_i + old_i + 100)
                                         End If
                                         g_pdffiles.Add(xmlReader2.GetAttribute("file"))
                                         g_titles.Add(xmlReader2.GetAttribute("name"))
@@ -392,6 +405,7 @@ Partial Public Class Form1
                                     System.Diagnostics.Trace.WriteLine(System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") + " 関連参照のPDFのダウンロード開始 " + filename2)
                                     If Download_PDF(sXml, filename2, cashPath) = False Then
                                         Me.Close()
+                                        Exit For
                                     End If
                                     System.Diagnostics.Trace.WriteLine(System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") + " 関連参照のPDFのダウンロード終了 " + filename2)
                                 Else
@@ -411,6 +425,7 @@ Partial Public Class Form1
 
                     End If
                 End If
+                frmSL.Dispose()
             Else
                 If array_Message.Count > 0 Then
                     Dim message As String = CType(array_Message(0), String)
@@ -418,6 +433,7 @@ Partial Public Class Form1
                 End If
             End If
         Catch ex As WebException
+            MsgBox(ex.Message, vbOKOnly, oTitle)
         End Try
         Me.Cursor = Cursors.Default
     End Sub
