@@ -191,7 +191,7 @@ Partial Public Class Form1
                         ' here.
                         Dim fs As New FileStream(g_screencapturepath & ap2.IconName & ".png", FileMode.Open, FileAccess.Read, FileShare.Read)
                         Dim zipData As Byte()
-                        zipData = New Byte(CInt(fs.Length)) {}
+                        zipData = New Byte(CInt(fs.Length) - 1) {}
                         fs.Read(zipData, 0, zipData.Length)
                         fs.Close()
                         ' The compressed image is one extra field after the ID, so in the paint
