@@ -578,11 +578,13 @@ Partial Public Class Form1
                 frtxtAnn.Color = Common.convertColorToPDFRgbColor(frm2.ColorPicker_Color.SelectedColor)
                 ' The index selected in ComboBox_FontName is used to read ComboBox_FontUS.
                 ' fontnameList and fontnameList_us must therefore hold the same fonts in the same
-                ' order, and a font must be selected when OK is pressed.
-                Dim fontnameus As String = CStr(frm2.ComboBox_FontUS.Items(frm2.ComboBox_FontName.SelectedIndex))
-                Dim fnt As New System.Drawing.Font(fontnameus, CInt(frm2.ComboBox_FontSize.Text), FontStyle.Regular)
-                Dim tFontacro As New O2S.Components.PDFView4NET.Graphics.Fonts.TrueTypeFont(fnt, True, True)
-                frtxtAnn.Font = tFontacro
+                ' order. The font is replaced only when one is selected when OK is pressed.
+                If frm2.ComboBox_FontName.SelectedIndex > -1 Then
+                    Dim fontnameus As String = CStr(frm2.ComboBox_FontUS.Items(frm2.ComboBox_FontName.SelectedIndex))
+                    Dim fnt As New System.Drawing.Font(fontnameus, CInt(frm2.ComboBox_FontSize.Text), FontStyle.Regular)
+                    Dim tFontacro As New O2S.Components.PDFView4NET.Graphics.Fonts.TrueTypeFont(fnt, True, True)
+                    frtxtAnn.Font = tFontacro
+                End If
                 frtxtAnn.TextColor = Common.convertColorToPDFRgbColor(frm2.ColorPicker_FontColor.SelectedColor)
                 frtxtAnn.BorderColor = Common.convertColorToPDFRgbColor(frm2.ColorPicker_BorderColor.SelectedColor)
                 frtxtAnn.ModifiedDate = Now
@@ -649,6 +651,7 @@ Partial Public Class Form1
                 Dim vid_path As String = newForm.ha_annotation(stmpAnn.ID)
                 frm.PlayVideo(vid_path)
                 ' Video stamps end here without showing the property dialog.
+                frm2.Dispose()
                 Exit Sub
             ElseIf stmpAnn.IconName = "FreeText" Then
                 frm2.Type = O2S.Components.PDFView4NET.Annotations.PDFAnnotationType.FreeText
@@ -792,6 +795,7 @@ Partial Public Class Form1
                     If frm2.ColorPicker_Color.SelectedColor <> Color.Empty Then
                         Dim rectsolid As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(frm2.ColorPicker_Color.SelectedColor)
                         image_g.FillRectangle(rectsolid, 0, 0, imgWidth, imgHeight)
+                        rectsolid.Dispose()
                     End If
                     ' The size text is converted implicitly to Integer, so "10.5" becomes 10.
                     Dim fontsize As Integer = frm2.ComboBox_FontSize.Text
@@ -815,6 +819,7 @@ Partial Public Class Form1
                         End If
                         Dim borderPen As System.Drawing.Pen = New System.Drawing.Pen(botderColor, CInt(frm2.TextBox_BorderWidth.Text))
                         image_g.DrawRectangle(borderPen, CInt(frm2.TextBox_BorderWidth.Text), CInt(frm2.TextBox_BorderWidth.Text), imgWidth - CInt(frm2.TextBox_BorderWidth.Text) * 2, imgHeight - CInt(frm2.TextBox_BorderWidth.Text) * 2)
+                        borderPen.Dispose()
                     End If
 
                     imageApp.Image = CType(bmp, System.Drawing.Bitmap)
@@ -849,6 +854,7 @@ Partial Public Class Form1
                     bmp.Dispose()
                     image_g.Dispose()
                     drawFont.Dispose()
+                    fontsolid.Dispose()
                     bmp = Nothing
                     image_g = Nothing
                     drawFont = Nothing
@@ -1201,7 +1207,7 @@ Partial Public Class Form1
                     End If
                 Next
                 If Not frmCommentList Is Nothing Then frmCommentList.ListViewEx_Annotation.Refresh()
-                If sync Then
+                If sync AndAlso Not linkAnn.Action Is Nothing Then
                     Dim message As String = ""
                     message = setMessageString(message, common.EncodeBase64(linkAnn.Author))
                     message = message + common.convertRECT2String(linkAnn.PDFRectangle)
@@ -1233,6 +1239,7 @@ Partial Public Class Form1
             fileattAnn.Author = g_iesUserName
             ' The attachment branch uses a Form2 instance of its own, so frmForm1 is set again
             ' here.
+            frm2.Dispose()
             frm2 = New Form2
             frm2.Type = O2S.Components.PDFView4NET.Annotations.PDFAnnotationType.FileAttachment
             frm2.frmForm1 = Me
@@ -1299,7 +1306,7 @@ Partial Public Class Form1
                 If System.IO.Path.GetDirectoryName(fname).Length = 0 Then
                     fname = g_screencapturepath & fname
                 Else
-                    If Not System.IO.Path.GetDirectoryName(fname).ToLower() = g_screencapturepath Then
+                    If Not String.Equals(System.IO.Path.GetFullPath(fname), System.IO.Path.GetFullPath(g_screencapturepath & System.IO.Path.GetFileName(fname)), StringComparison.OrdinalIgnoreCase) Then
                         System.IO.File.Copy(fname, g_screencapturepath & System.IO.Path.GetFileName(fname), True)
                     End If
                 End If
@@ -1318,6 +1325,7 @@ Partial Public Class Form1
                 ' Only the file name, without its folder, is stored on the annotation.
                 fileattAnn.FileName = System.IO.Path.GetFileName(fname)
                 newForm.PdfPageView1.EndContentUpdate()
+                Document_Change(True, newForm)
                 Dim idxAnnot As Integer
                 For idxAnnot = 0 To newForm.all_annotation_cnt(newForm.PdfPageView1.PageNumber)
                     If newForm.all_annotation(newForm.PdfPageView1.PageNumber, idxAnnot).ID = fileattAnn.ID Then
