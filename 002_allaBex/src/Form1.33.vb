@@ -55,16 +55,16 @@ Partial Public Class Form1
         If e.Annotation.Type = PDFAnnotationType.PDFInkAnnotationType Then
             Dim ia As PDFInkAnnotation
 
-            Dim x As Integer
-            Dim y As Integer
+            Dim x As Double
+            Dim y As Double
             Dim q As Integer
             Dim r As Integer
             Dim g As Double()
             ia = e.Annotation
-            ' This is the distance the rectangle moved, rounded by CInt. A stored LLX of 100 and a
-            ' new LLX of 112.6 give x = 113, so every X in the strokes grows by 113.
-            x = CInt(ia.PDFRectangle.LLX - newForm.all_annotation(currentPage, index_j).LLX)
-            y = CInt(ia.PDFRectangle.LLY - newForm.all_annotation(currentPage, index_j).LLY)
+            ' This is the exact distance the rectangle moved. A stored LLX of 100 and a new LLX
+            ' of 112.6 give x = 12.6, so every X in the strokes grows by 12.6.
+            x = ia.PDFRectangle.LLX - newForm.all_annotation(currentPage, index_j).LLX
+            y = ia.PDFRectangle.LLY - newForm.all_annotation(currentPage, index_j).LLY
 
             ' Each point array alternates X and Y, so even indexes take the X offset and odd
             ' indexes take the Y offset.
@@ -389,10 +389,15 @@ Partial Public Class Form1
                 e.Annotation.PDFRectangle.Width = 90
                 e.Annotation.PDFRectangle.Height = 30
 
-                ' Paging forward and back shows the page again, so the stamp is drawn at its reset
+                ' Paging away and back shows the page again, so the stamp is drawn at its reset
                 ' size before it is reselected.
-                newForm.PdfPageView1.GoToNextPage()
-                newForm.PdfPageView1.GoToPrevPage()
+                If newForm.PdfPageView1.PageNumber < newForm.PdfDocument1.PageCount - 1 Then
+                    newForm.PdfPageView1.GoToNextPage()
+                    newForm.PdfPageView1.GoToPrevPage()
+                Else
+                    newForm.PdfPageView1.GoToPrevPage()
+                    newForm.PdfPageView1.GoToNextPage()
+                End If
 
                 newForm.PdfPageView1.SelectAnnotation(e.Annotation)
 
@@ -427,8 +432,11 @@ Partial Public Class Form1
                 If newForm.PdfDocument1.SecurityManager.AllowModifyDocument = False Then
 
                     If la.Author = "" Then
-                        ' For a locked link, only the size is restored here; the corners keep
-                        ' their resized values.
+                        ' For a locked link, the stored corners and size are restored here.
+                        la.PDFRectangle.LLX = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).LLX
+                        la.PDFRectangle.LLY = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).LLY
+                        la.PDFRectangle.URX = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).URX
+                        la.PDFRectangle.URY = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).URY
                         la.PDFRectangle.Width = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).Width
                         la.PDFRectangle.Height = newForm.all_annotation(newForm.PdfPageView1.PageNumber, index_i).Height
 
@@ -504,6 +512,7 @@ Partial Public Class Form1
                     rectColor = New SolidBrush(Common.convertPDFRgbColorToColor(pdfutn.Color))
 
                     grfx.FillRectangle(rectColor, 0, 0, width, height)
+                    rectColor.Dispose()
                 End If
 
                 grfx.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
@@ -521,7 +530,12 @@ Partial Public Class Form1
 
                     ' The frame uses the same inset as the text area, so text and border line up.
                     grfx.DrawRectangle(linePen, CInt(pdfutn.BorderWidth), CInt(pdfutn.BorderWidth), width - CInt(pdfutn.BorderWidth) * 2, height - CInt(pdfutn.BorderWidth) * 2)
+                    linePen.Dispose()
                 End If
+
+                grfx.Dispose()
+                mbrush.Dispose()
+                mfont.Dispose()
 
                 ia.Image = image
 
