@@ -169,14 +169,14 @@ Partial Public Class Form1
                 ' "--" marks the last part.
                 postData = ControlChars.CrLf & "--" & boundary & "--" & ControlChars.CrLf
                 Dim boundaryBytes As Byte() = textEncoding.GetBytes(postData)
-                Dim inputFile As New FileStream(strFilenames, FileMode.Open, FileAccess.Read)
+                Using inputFile As New FileStream(strFilenames, FileMode.Open, FileAccess.Read)
                 ' ContentLength must equal the exact byte total of header, file and closing
                 ' boundary. HttpWebRequest rejects a body that is longer or shorter than declared.
                 ' The lengths are taken from the encoded byte arrays, not the strings, because a
                 ' UTF-8 file name can take more bytes than characters.
                 request.ContentLength = postHeaderBytes.Length + boundaryBytes.Length + inputFile.Length
 
-                Dim requestStream As Stream = request.GetRequestStream()
+                Using requestStream As Stream = request.GetRequestStream()
                 requestStream.Write(postHeaderBytes, 0, postHeaderBytes.Length)
 
                 ' VB array bounds are inclusive, so this buffer holds 4097 bytes, and each Read
@@ -198,6 +198,7 @@ Partial Public Class Form1
                 inputFile.Close()
                 requestStream.Write(boundaryBytes, 0, boundaryBytes.Length)
                 requestStream.Close()
+                End Using
                 Dim [response] As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
                 Dim s As Stream = [response].GetResponseStream()
                 Dim reader As StreamReader = New StreamReader(s, textEncoding)
@@ -213,8 +214,13 @@ Partial Public Class Form1
                     Exit Sub
                 End If
                 reader.Close()
+                End Using
             Catch ex As Exception
                 MsgBox(My.Resources.MSG_PDFDailog_MSG19 & ex.Message, MsgBoxStyle.OkOnly, oTitle)
+                Me.Cursor = Cursors.Default
+                CircularProgress1.Visible = False
+                CircularProgress1.IsRunning = False
+                Exit Sub
             End Try
 
             AddtionalDocument_Load()
