@@ -228,10 +228,14 @@ Partial Public Class Form1
         regkey = Registry.CurrentUser.OpenSubKey("Software\System Technology i\telnoNor Viewer", False)
         If regkey IsNot Nothing Then
 
-            ' A missing value defaults to "0", which converts to False; a stored 1 gives True.
-            Dim SwitchButton_Repeate_b As Boolean = regkey.GetValue("SwitchButton_Repeate", "0")
-            Trace.WriteLine("SwitchButton_Repeate_b = " & SwitchButton_Repeate_b)
-            Return SwitchButton_Repeate_b
+            Try
+                ' A missing value defaults to "0", which converts to False; a stored 1 gives True.
+                Dim SwitchButton_Repeate_b As Boolean = regkey.GetValue("SwitchButton_Repeate", "0")
+                Trace.WriteLine("SwitchButton_Repeate_b = " & SwitchButton_Repeate_b)
+                Return SwitchButton_Repeate_b
+            Finally
+                regkey.Close()
+            End Try
         Else
             ' With no key the repeat setting is off.
             Return False    'Default
