@@ -216,8 +216,11 @@ Partial Public Class Form1
             ' url is concatenated as given, so it must end with a path separator.
             request = WebRequest.Create(url & "version.xml")
             response = request.GetResponse
+            Using response
             responseStream = response.GetResponseStream
+            Using responseStream
             xmlReader = XmlReader.Create(responseStream)
+            Using xmlReader
 
             While xmlReader.Read
                 If xmlReader.NodeType = XmlNodeType.Element Then
@@ -239,6 +242,9 @@ Partial Public Class Form1
             End While
             responseStream.Close()
             xmlReader.Close()
+            End Using
+            End Using
+            End Using
 
             ' One message at most, after the whole list is read, even if several entries match.
             If flag Then
