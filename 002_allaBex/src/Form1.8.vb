@@ -39,6 +39,7 @@ Partial Public Class Form1
         ReDim fzip(100)
         Dim i As Integer = 0
         Dim default_page_i As Integer = -1
+        Dim writer As System.IO.StreamWriter = Nothing
 
         Try
             Dim userfolder As String
@@ -168,7 +169,7 @@ Partial Public Class Form1
 
                     Do While fread.Peek() > -1
                         strline = fread.ReadLine()
-                        ss = strline.Split(",")
+                        ss = strline.Split(New Char() {","c}, 3)
                         g_tempfiles.Add(ss(0))
                         g_pdffiles.Add(ss(1))
                         g_filename = ss(0)
@@ -418,7 +419,7 @@ Partial Public Class Form1
             If g_viewertype = ViewerType.Course Or g_viewertype = ViewerType.Course_Easy Then
                 ButtonItem_QuizeWiz2.Visible = False
             End If
-            Dim writer As New System.IO.StreamWriter(temppath & userfolder & "\" & "course.tmp", False, System.Text.Encoding.UTF8)
+            writer = New System.IO.StreamWriter(temppath & userfolder & "\" & "course.tmp", False, System.Text.Encoding.UTF8)
             For j As Integer = 0 To g_pdffiles.Count - 1
                 Dim strfilename As String
                 Dim strfilename2 As String
@@ -515,8 +516,9 @@ Partial Public Class Form1
                                 End If
 
                             End If
-                        Catch
-
+                        Catch ex As Exception
+                            Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " PDFのサーバチェック失敗 " & strfilename & " " & ex.Message)
+                            If Not System.IO.File.Exists(g_localpdf & "\" & g_pdffiles(j)) Then Throw
                         Finally
                             If (Not myResponse Is Nothing) Then
                                 myResponse.Close()
@@ -928,6 +930,12 @@ Partial Public Class Form1
                 MsgBox(String.Format(My.Resources.MSG_ERR_EKITSERVER1, response2.StatusCode, response2.StatusDescription), MsgBoxStyle.OkOnly, oTitle)
             Else
                 MsgBox(My.Resources.MSG_ERR_EKITSERVER1 & " err:" & ex.Status & " msg:" & ex.Message, MsgBoxStyle.OkOnly, oTitle)
+            End If
+            Download_Contents_Execute = False
+            Return False
+        Finally
+            If writer IsNot Nothing Then
+                writer.Close()
             End If
         End Try
 

@@ -471,7 +471,7 @@ Partial Public Class Form1
                     Dim colData() As String
                     While course_reader.Peek > -1
                         eachLine = course_reader.ReadLine
-                        colData = eachLine.Split(","c)
+                        colData = eachLine.Split(New Char() {","c}, 3)
 
                         g_tempfiles.Add(colData(0))
                         g_pdffiles.Add(colData(1))
