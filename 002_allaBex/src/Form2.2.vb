@@ -298,9 +298,13 @@ Partial Public Class Form2
             ' A bare name such as "cap1.png" has no directory part and is looked up in the capture
             ' folder. No separator is inserted, so g_screencapturepath must already end with one
             ' for the joined path to be valid.
-            If IO.Path.GetDirectoryName(file_path).Length = 0 Then
-                file_path = frmForm1.g_screencapturepath & file_path
-            End If
+            Try
+                If String.IsNullOrEmpty(IO.Path.GetDirectoryName(file_path)) Then
+                    file_path = frmForm1.g_screencapturepath & file_path
+                End If
+            Catch ex As ArgumentException
+                file_path = ""
+            End Try
 
             ' Existence is checked on the resolved path, so a bare name is looked for in the
             ' capture folder rather than the working directory.
