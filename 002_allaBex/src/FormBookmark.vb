@@ -45,17 +45,17 @@ Public Class FormBookmark
         Dim i_bookmark As Integer = 0
 
         For Each mainMenuItem As TreeNode In PdfBookmarksView1.Nodes
-            ' Every node's Tag must be a PDFBookmark whose action is a go-to action, because
-            ' DirectCast throws for any other type.
-            Dim pdfBookmark As PDFBookmark = DirectCast(mainMenuItem.Tag, PDFBookmark)
-            Dim goToAction As Actions.PDFGoToAction = DirectCast(pdfBookmark.Action, Actions.PDFGoToAction)
-            Dim destination As PDFPageDestination = goToAction.Destination
+            ' A top-level node whose Tag is not a PDFBookmark with a go-to action keeps page -1 and
+            ' a link count of zero. The lower levels use DirectCast, which throws for any other type.
+            Dim pdfBookmark As PDFBookmark = TryCast(mainMenuItem.Tag, PDFBookmark)
+            Dim goToAction As Actions.PDFGoToAction = If(pdfBookmark Is Nothing, Nothing, TryCast(pdfBookmark.Action, Actions.PDFGoToAction))
+            Dim destination As PDFPageDestination = If(goToAction Is Nothing, Nothing, goToAction.Destination)
             Dim i As Integer = 0
             ' The page stays -1, and the title stays unset, when the destination matches no page
             ' in the document.
             oFORM.bookmark_info(i_bookmark).page = -1
             For i = 0 To frmForm1.getPDFDocument.Pages.Count - 1
-                If ((Not (destination) Is Nothing) And destination.Page.Equals(frmForm1.getPDFDocument.Pages(i))) Then
+                If ((Not (destination) Is Nothing) AndAlso (Not destination.Page Is Nothing) AndAlso destination.Page.Equals(frmForm1.getPDFDocument.Pages(i))) Then
                     oFORM.bookmark_info(i_bookmark).page = i
                     oFORM.bookmark_info(i_bookmark).title = pdfBookmark.Title
                     Exit For
@@ -68,7 +68,7 @@ Public Class FormBookmark
             ' The counter rises for every annotation on the destination page, link or not. The
             ' exception is link annotations with an empty Author while the document's security
             ' forbids modification; those are skipped.
-            For i_ANNO = 0 To destination.Page.Annotations.Count - 1
+            For i_ANNO = 0 To If(destination Is Nothing OrElse destination.Page Is Nothing, -1, destination.Page.Annotations.Count - 1)
                 If destination.Page.Annotations(i_ANNO).Type = Annotations.PDFAnnotationType.Link Then
                     linkAnnotation = DirectCast(destination.Page.Annotations(i_ANNO), PDFLinkAnnotation)
                     If Not frmForm1.getPDFDocument().SecurityManager Is Nothing Then
