@@ -79,7 +79,7 @@ Public Class FormCommentList
         ColumnHeader_Subject.Width = ListViewEx_Annotation.Width - ColumnHeader_Icon.Width - ColumnHeader_PageNo.Width - 18
 
         Dim cnt As Integer
-        ' These arrays have indexes 0 to 1000, so they hold at most 1001 matching annotations.
+        ' These arrays start with indexes 0 to 1000 and grow when more annotations match.
         Dim pageno(1000) As Integer
         Dim idx(1000) As Integer
 
@@ -90,6 +90,10 @@ Public Class FormCommentList
                     ' substring search of Contents.
                     If TextBoxX_Fillter.Text = "" OrElse frmDoc.all_annotation(i, j).Contents.IndexOf(TextBoxX_Fillter.Text) >= 0 Then
                         If Not frmDoc.all_annotation(i, j).orginal Then
+                            If cnt > UBound(pageno) Then
+                                ReDim Preserve pageno(cnt * 2)
+                                ReDim Preserve idx(cnt * 2)
+                            End If
                             pageno(cnt) = i
                             idx(cnt) = j
                             cnt = cnt + 1
