@@ -237,7 +237,7 @@ Public Class FormDocument
             PdfPageView1.DefaultEllipseAnnotationBorderColor = ColorTranslator.FromHtml("#" + frmForm1.g_Default_Ellipse_Color)
         End If
         If frmForm1.g_Default_Ellipse_BackColor <> "-1" Then
-            PdfPageView1.DefaultRectangleAnnotationInteriorColor = ColorTranslator.FromHtml("#" + frmForm1.g_Default_Ellipse_BackColor)
+            PdfPageView1.DefaultEllipseAnnotationInteriorColor = ColorTranslator.FromHtml("#" + frmForm1.g_Default_Ellipse_BackColor)
         End If
         PdfPageView1.DefaultEllipseAnnotationBorderWidth = frmForm1.g_Default_Ellipse_Width
 
@@ -303,12 +303,12 @@ Public Class FormDocument
             node.SelectedImageIndex = 3
         End If
 
-        If bookmark_info(idx).page > -1 And notes_text(bookmark_info(idx).page) <> "" Then
+        If bookmark_info(idx).page > -1 AndAlso notes_text(bookmark_info(idx).page) <> "" Then
             node.ImageIndex = 6
             node.SelectedImageIndex = 7
 
         End If
-        If annotation_count > 0 And bookmark_info(idx).page > -1 And notes_text(bookmark_info(idx).page) <> "" Then
+        If annotation_count > 0 And bookmark_info(idx).page > -1 AndAlso notes_text(bookmark_info(idx).page) <> "" Then
             node.ImageIndex = 4
             node.SelectedImageIndex = 5
 
@@ -464,6 +464,7 @@ Public Class FormDocument
                         e_height = 1
                         ' e_g draws the live preview directly on the page view, and GID_PAN reuses
                         ' it for the rest of this stroke.
+                        If Not e_g Is Nothing Then e_g.Dispose()
                         e_g = PdfPageView1.CreateGraphics()
                         e_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                         e_line = New ArrayList
@@ -475,6 +476,7 @@ Public Class FormDocument
                         e_line.Add(p1)
                     End If
                     If frmForm1.g_workmode = UserInteractiveWorkMode.AddHyperlink Then
+                        If Not e_g Is Nothing Then e_g.Dispose()
                         e_g = PdfPageView1.CreateGraphics()
                         e_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                         Dim r As New Rectangle()
@@ -494,6 +496,7 @@ Public Class FormDocument
                     End If
 
                     If frmForm1.g_workmode = UserInteractiveWorkMode.Circle Then
+                        If Not e_g Is Nothing Then e_g.Dispose()
                         e_g = PdfPageView1.CreateGraphics()
                         e_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                         Dim r As New Rectangle()
@@ -506,9 +509,11 @@ Public Class FormDocument
 
                         Dim myPen As New Pen(PdfPageView1.DefaultEllipseAnnotationBorderColor, 2)
                         e_g.DrawEllipse(myPen, r)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
                     If frmForm1.g_workmode = UserInteractiveWorkMode.Square Then
+                        If Not e_g Is Nothing Then e_g.Dispose()
                         e_g = PdfPageView1.CreateGraphics()
                         e_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                         Dim r As New Rectangle()
@@ -520,9 +525,11 @@ Public Class FormDocument
                         e_y = r.Y
                         Dim myPen As New Pen(frmForm1.Panel_LineColor.Style.BackColor1.Color, 2)
                         e_g.DrawRectangle(myPen, r.X, r.Y, r.Width, r.Height)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
                     If frmForm1.g_workmode = UserInteractiveWorkMode.Line Then
+                        If Not e_g Is Nothing Then e_g.Dispose()
                         e_g = PdfPageView1.CreateGraphics()
                         e_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                         Dim r As New Rectangle()
@@ -534,6 +541,7 @@ Public Class FormDocument
                         e_y = r.Y
                         Dim myPen As New Pen(PdfPageView1.DefaultInkAnnotationColor, 2)
                         e_g.DrawLine(myPen, r.X, r.Y, r.X + r.Width, r.Y + r.Height)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
 
@@ -553,8 +561,8 @@ Public Class FormDocument
                         txtlbl.Text = ""
                         txtlbl.Visible = True
                         txtlbl.Parent = PdfPageView1
-                        txtlbl.Left = p.X
-                        txtlbl.Top = p.Y
+                        txtlbl.Left = p.X - page_left
+                        txtlbl.Top = p.Y - page_top
                         ' The box starts at zero size and is stretched by GID_PAN while lbl_flag
                         ' is set.
                         txtlbl.Width = 0
@@ -865,8 +873,8 @@ Public Class FormDocument
                     End If
 
                     If frmForm1.g_workmode = UserInteractiveWorkMode.EditText Then
-                        txtlbl.Width = p.X - txtlbl.Left
-                        txtlbl.Height = p.Y - txtlbl.Top
+                        txtlbl.Width = p.X - page_left - txtlbl.Left
+                        txtlbl.Height = p.Y - page_top - txtlbl.Top
 
                         lbl_flag = False
                         ' A tap without dragging leaves a zero-size box. The box is removed
@@ -878,6 +886,7 @@ Public Class FormDocument
                             PdfPageView1.Controls.Remove(txtlbl)
                             txtlbl.Dispose()
                             txtlbl = Nothing
+                            MyBase.WndProc(m)
                             Exit Sub
                         Else
                             PdfPageView1.Cursor = Cursors.Default
@@ -901,9 +910,9 @@ Public Class FormDocument
 
                 Else
                     ' diffc compares the current finger distance with the one from the previous
-                    ' message, because _dwArguments is refreshed below on every step. org_zoom
-                    ' keeps the zoom from the start. Example: a pinch starting at zoom 100 with
-                    ' distance 200 sets zoom 110 at distance 220, then 100 × 231 / 220 = 105 at
+                    ' message, because _dwArguments is refreshed below on every step, and org_zoom
+                    ' follows the zoom step by step. Example: a pinch starting at zoom 100 with
+                    ' distance 200 sets zoom 110 at distance 220, then 110 × 231 / 220 = 115.5 at
                     ' distance 231.
                     Dim diffc = CDbl(gi.ullArguments) / _dwArguments
                     Trace.WriteLine(Date.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " GID_ZOOM pos=" & p.X & ":" & p.Y & "///" & diffc & " zoom=" & PdfPageView1.Zoom)
@@ -919,6 +928,7 @@ Public Class FormDocument
                     End If
                     e_x = p.X
                     e_y = p.Y
+                    org_zoom = org_zoom * diffc
                     _dwArguments = CInt(gi.ullArguments)
                 End If
 
@@ -926,7 +936,7 @@ Public Class FormDocument
             If gi.dwID = Common.GID_PAN Then
 
                 Dim p1 As Point = PointToClient(New Point(gi.ptsLocation.x, gi.ptsLocation.y))
-                System.Windows.Forms.Cursor.Position = New Point(p1.X, p1.Y + 70)
+                System.Windows.Forms.Cursor.Position = PointToScreen(New Point(p1.X, p1.Y + 70))
 
                 Trace.WriteLine(Date.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " GID_PAN pos=" & p1.X & ":" & p1.Y & " flags=" & gi.dwFlags)
                 If gi.hwndTarget = PdfPageView1.Handle Then
@@ -1015,14 +1025,15 @@ Public Class FormDocument
 
                             startp = point1
                         Next
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
 
                     If frmForm1.g_workmode = UserInteractiveWorkMode.EditText Then
 
                         If lbl_flag Then
-                            txtlbl.Width = p1.X - txtlbl.Left
-                            txtlbl.Height = p1.Y - txtlbl.Top
+                            txtlbl.Width = p1.X - page_left - txtlbl.Left
+                            txtlbl.Height = p1.Y - page_top - txtlbl.Top
                         End If
                     End If
                     If frmForm1.g_workmode = UserInteractiveWorkMode.AddHyperlink Then
@@ -1061,6 +1072,7 @@ Public Class FormDocument
 
                         Dim myPen As New Pen(PdfPageView1.DefaultEllipseAnnotationBorderColor, 2)
                         e_g.DrawEllipse(myPen, r)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
                     ' This mode does not create lbl, so lbl must already be assigned before a pan
@@ -1096,6 +1108,7 @@ Public Class FormDocument
 
                         Dim myPen As New Pen(frmForm1.Panel_LineColor.Style.BackColor1.Color, 2)
                         e_g.DrawRectangle(myPen, r.X, r.Y, r.Width, r.Height)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
                     If frmForm1.g_workmode = UserInteractiveWorkMode.Line Then
@@ -1112,14 +1125,15 @@ Public Class FormDocument
                         PdfPageView1.Cursor = Cursors.Cross
                         Dim myPen As New Pen(PdfPageView1.DefaultInkAnnotationColor, 2)
                         e_g.DrawLine(myPen, r.X, r.Y, r.X + r.Width, r.Y + r.Height)
+                        myPen.Dispose()
                         PdfPageView1.Invalidate()
                     End If
 
                 End If
 
-                ' Only GID_PAN closes the gesture info handle, passes the message to the base
-                ' procedure and reports it as handled with Result 1. The other gesture ids end
-                ' without calling MyBase.WndProc.
+                ' GID_PAN closes the gesture info handle, passes the message to the base
+                ' procedure and reports it as handled with Result 1. The other gesture ids are
+                ' passed to MyBase.WndProc further below.
                 Common.CloseGestureInfoHandle(lParam)
                 MyBase.WndProc(m)
                 m.Result = New IntPtr(1)
@@ -1151,6 +1165,9 @@ Public Class FormDocument
                     Trace.WriteLine("ARG_SCROLL_RIGHT")
                 End If
 
+            End If
+            If gi.dwID <> Common.GID_PAN Then
+                MyBase.WndProc(m)
             End If
         Else
             MyBase.WndProc(m)
@@ -1222,7 +1239,7 @@ Public Class FormDocument
             notes_modifiedDate(PdfPageView1.PageNumber) = Now.ToString("yyyy/MM/dd HH:mm:ss")
 
         End If
-        If e.Link.Action.Type = PDFActionType.LaunchAction Then
+        If e.Link.Action.Type = PDFActionType.LaunchAction AndAlso TypeOf e.Link.Action Is PDFUriAction Then
             Dim pdfuriAction As PDFUriAction = CType(e.Link.Action, PDFUriAction)
             ' Launch targets that are not web addresses are treated as document names and switched
             ' to. The presenter with Sync on sends the same switch as "control-tab".
@@ -1328,7 +1345,7 @@ Public Class FormDocument
         frmForm1.TextBoxItem_currpage.Text = PdfPageView1.PageNumber + 1
         If frmForm1.g_thumbnail Then
             PdfPageThumbnailView1.SelectedPages = Nothing
-            Dim ac As Integer() = New Integer(1) {}
+            Dim ac As Integer() = New Integer(0) {}
             ac(0) = PdfPageView1.PageNumber
             PdfPageThumbnailView1.SelectedPages = ac
         End If
@@ -1410,6 +1427,10 @@ Public Class FormDocument
             Exit Sub
         End If
         If PdfPageView1.WorkMode = UserInteractiveWorkMode.Normal Then
+            If selected_annotation Is Nothing Then
+                e.Cancel = True
+                Exit Sub
+            End If
             If selected_annotation.Type = PDFAnnotationType.Text Then
                 Me.ToolStripMenuItem_Edit.Visible = True
             Else
@@ -1463,7 +1484,7 @@ Public Class FormDocument
             If frmForm1.viewer_admin Then
                 Me.ToolStripMenuItem_SendTo.Visible = True
                 Me.ToolStripMenuItem1.Visible = True
-                If frmForm1.ipaduse Then
+                If frmForm1.ipaduse AndAlso Not selected_annotation Is Nothing Then
                     If selected_annotation.Type = PDFAnnotationType.RichMedia Then
                         Me.ToolStripMenuItem_SendTo.Visible = False
                         Me.ToolStripMenuItem1.Visible = False
@@ -1477,7 +1498,7 @@ Public Class FormDocument
                         Me.ToolStripMenuItem1.Visible = False
                     End If
                 End If
-                If selected_annotation.Type = PDFAnnotationType.Stamp Then
+                If Not selected_annotation Is Nothing AndAlso selected_annotation.Type = PDFAnnotationType.Stamp Then
                     Dim stampAnnotation As PDFStampAnnotation = CType(selected_annotation, PDFStampAnnotation)
                     If stampAnnotation.IconName = "VideoFile" Then
                         Me.ToolStripMenuItem_SendTo.Visible = False
@@ -1681,12 +1702,12 @@ Public Class FormDocument
                 Dim add_ary As Byte() = enc.GetBytes(formData)
                 formData = vbCrLf & "--" & boundary & "--" & vbCrLf
                 Dim last_ary As Byte() = enc.GetBytes(formData)
-                Dim fs As New System.IO.FileStream(strfile, IO.FileMode.Open, IO.FileAccess.Read)
+                Using fs As New System.IO.FileStream(strfile, IO.FileMode.Open, IO.FileAccess.Read)
                 ' ContentLength must equal exactly the bytes written below: the part headers, the
                 ' file and the closing boundary.
                 req.ContentLength = add_ary.Length + last_ary.Length + fs.Length
 
-                Dim reqStrm As System.IO.Stream = req.GetRequestStream()
+                Using reqStrm As System.IO.Stream = req.GetRequestStream()
                 reqStrm.Write(add_ary, 0, add_ary.Length)
                 ' VB upper bounds are inclusive, so the buffer holds 4097 bytes.
                 Dim buffer As Byte() = New Byte(4096) {}
@@ -1704,8 +1725,10 @@ Public Class FormDocument
                 fs.Close()
                 reqStrm.Write(last_ary, 0, last_ary.Length)
                 reqStrm.Close()
+                End Using
+                End Using
 
-                Dim hres As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
+                Using hres As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
                 Dim resStrm As System.IO.Stream = hres.GetResponseStream()
                 Dim sr As New System.IO.StreamReader(resStrm, enc)
                 Dim msg1 As String = sr.ReadToEnd()
@@ -1714,6 +1737,7 @@ Public Class FormDocument
                     Exit Sub
 
                 End If
+                End Using
             Catch ex As Exception
                 ' Any failure in the upload shows the error and returns without broadcasting.
                 MsgBox(My.Resources.MSG_FILEATT_SEND_ERR & ex.Message, MsgBoxStyle.OkOnly, frmForm1.oTitle)

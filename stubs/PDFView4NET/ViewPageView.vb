@@ -43,6 +43,7 @@ Namespace O2S.Components.PDFView4NET
         Public Property DefaultRectangleAnnotationBorderWidth As Double = 1
         Public Property DefaultEllipseAnnotationBorderColor As Color = Color.Red
         Public Property DefaultEllipseAnnotationBorderWidth As Double = 1
+        Public Property DefaultEllipseAnnotationInteriorColor As Color = Color.Empty
         Public Property DefaultInkAnnotationColor As Color = Color.Red
         Public Property DefaultInkAnnotationWidth As Double = 1
         Public Property DefaultHighlightAnnotationColor As Color = Color.Yellow
@@ -567,6 +568,7 @@ Namespace O2S.Components.PDFView4NET
                     Else
                         sc = New PDFEllipseAnnotation()
                         sc.Color = PageMap.Rgb(DefaultEllipseAnnotationBorderColor) : sc.BorderWidth = DefaultEllipseAnnotationBorderWidth
+                        If Not DefaultEllipseAnnotationInteriorColor.IsEmpty Then sc.InteriorColor = PageMap.Rgb(DefaultEllipseAnnotationInteriorColor)
                     End If
                     a = sc
                 Case 3
