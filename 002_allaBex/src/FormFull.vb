@@ -224,7 +224,7 @@ Public Class FormFull
         ' Answered here without passing to the base handler.
         If m.Msg = &H2CC Then
             Dim vkey As Integer = GET_X_LPARAM(m.LParam)
-            Dim vkey2 As Integer = GET_X_LPARAM(m.LParam)
+            Dim vkey2 As Integer = GET_Y_LPARAM(m.LParam)
             If (vkey < 10) And (vkey2 < 10) Then
                 m.Result = &H10000
             Else
@@ -316,7 +316,7 @@ Public Class FormFull
                 Else
                     Dim t As Double
                     ' Ratio of the latest finger distance to the previous one, applied to the zoom
-                    ' saved at the start. E.g. 220 / 200 = 1.1 with a start zoom of 100 gives 110.
+                    ' reached at the previous step. E.g. 220 / 200 = 1.1 with a start zoom of 100 gives 110.
                     t = gd.ullArguments / _dwArguments
                     System.Diagnostics.Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " GID_ZOOM pos=" & pnt.X & ":" & pnt.Y & "///" & t & " zoom=" & Me.PdfPageView1.Zoom)
                     ' Results of 30 or less are ignored, which keeps the zoom above 30.
@@ -330,6 +330,7 @@ Public Class FormFull
                     e_x = pnt.X
                     e_y = pnt.Y
                     ' The next step is measured against this one.
+                    org_zoom = org_zoom * t
                     _dwArguments = gd.ullArguments
                 End If
             End If
@@ -338,7 +339,7 @@ Public Class FormFull
             '
             If gd.dwID = Common.GID_PAN Then
                 Dim pnt As Point = Me.PointToClient(New Point(CType(gd.ptsLocation.x, Int32), CType(gd.ptsLocation.y, Int32)))
-                Cursor.Position = New Point(pnt.X, pnt.Y + 70)
+                Cursor.Position = New Point(CType(gd.ptsLocation.x, Int32), CType(gd.ptsLocation.y, Int32) + 70)
                 System.Diagnostics.Trace.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & " GID_PAN pos=" & pnt.X & ":" & pnt.Y & " flags=" & gd.dwFlags)
                 If gd.hwndTarget = Me.PdfPageView1.Handle Then
                     If frmForm1.g_workmode = O2S.Components.PDFView4NET.UserInteractiveWorkMode.Select Then
@@ -403,6 +404,7 @@ Public Class FormFull
             If gd.dwID = Common.GID_PRESSANDTAP Then
                 System.Diagnostics.Trace.WriteLine("GID_PRESSANDTAP ")
             End If
+            MyBase.WndProc(m)
         Else
             MyBase.WndProc(m)
             Exit Sub
