@@ -30,7 +30,11 @@ Public Class FormHistory
         rec_cnt = 0
 
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(frmForm1.g_ekitpath & "history.log", System.Text.Encoding.GetEncoding("shift_jis"))
+        Try
         While (sr.Peek() >= 0)
+            If rec_cnt > UBound(rec_line) Then
+                ReDim Preserve rec_line(rec_cnt * 2)
+            End If
             rec_line(rec_cnt) = sr.ReadLine()
             Dim st As String() = rec_line(rec_cnt).Split(",")
             If st.Length >= 7 Then
@@ -72,7 +76,9 @@ Public Class FormHistory
                 rec_cnt = rec_cnt + 1
             End If
         End While
+        Finally
         sr.Close()
+        End Try
     End Sub
 
     Private Sub ButtonX_Clear_Click(sender As Object, e As EventArgs) Handles ButtonX_Clear.Click
