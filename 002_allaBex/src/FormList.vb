@@ -68,6 +68,9 @@ Public Class FormList
             Trace.WriteLine(Date.Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & "err:" & ex.StackTrace)
             Dim sRet As MsgBoxResult
             sRet = MsgBox(String.Format(My.Resources.MSG_SENDERROR, ex.Message), MsgBoxStyle.RetryCancel, frmForm1.oTitle)
+            If sRet = MsgBoxResult.Retry Then
+                LoadData()
+            End If
         End Try
     End Sub
 
