@@ -16,7 +16,7 @@ Partial Public Class FormMinutes
 
         ' 在 InitializeComponent() 呼叫之後加入任何初始設定
     End Sub
-    Public useritem(100) As DevComponents.DotNetBar.Controls.CheckBoxX
+    Public useritem(1000) As DevComponents.DotNetBar.Controls.CheckBoxX
     Public useritem_email(1000) As String
 
     Public mdata_title(1000) As String
@@ -160,6 +160,7 @@ Partial Public Class FormMinutes
                 End If
 
             Catch ex As WebException
+                MessageBox.Show(ex.Message)
             End Try
         Else
             useritem_cnt = 0
