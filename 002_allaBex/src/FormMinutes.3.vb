@@ -8,7 +8,7 @@ Partial Public Class FormMinutes
         Dim node1 As New DevComponents.AdvTree.Node
 
         'XmlTextReaderオブジェクトの作成
-        Dim reader As New XmlTextReader(xml_filename)
+        Using reader As New XmlTextReader(xml_filename)
         ' With no resolver, no external DTDs or entities are fetched while reading.
         reader.XmlResolver = Nothing
 
@@ -146,6 +146,7 @@ Partial Public Class FormMinutes
             End If
 
         End While
+        End Using
     End Sub
     ''' <summary>
     ''' Strips the markup tags the body may contain and turns each &lt;BR&gt; into a line feed; all
@@ -255,10 +256,10 @@ Partial Public Class FormMinutes
         '取得 e.Node
         '元のドラッグ items()
         'ドロップする場所 e.NewParentNode
-        If e.NewParentNode.Level >= 2 Then e.Cancel = True
+        If e.NewParentNode IsNot Nothing AndAlso e.NewParentNode.Level >= 2 Then e.Cancel = True
         ' Keeps the tree shallow: nothing may go under a node at level 2 or deeper, and a node
         ' that has children is refused under any parent below the top level.
-        If e.Node.Nodes.Count > 0 AndAlso e.NewParentNode.Level >= 1 Then e.Cancel = True
+        If e.Node.Nodes.Count > 0 AndAlso e.NewParentNode IsNot Nothing AndAlso e.NewParentNode.Level >= 1 Then e.Cancel = True
     End Sub
 
 
