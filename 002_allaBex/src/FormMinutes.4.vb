@@ -108,6 +108,7 @@ Partial Public Class FormMinutes
                 e.Cancel = True
                 Exit Sub
             ElseIf btn = MsgBoxResult.No Then
+                frmForm1.ButtonItem_Minutes.Checked = False
                 Exit Sub
             Else
                 Me.Activate()
@@ -121,10 +122,12 @@ Partial Public Class FormMinutes
         frmForm1.ButtonItem_Save.Enabled = flag
         frmForm1.ButtonItem_QuickSave.Enabled = flag
         If flag = False Then
-            For Each f As Form In Me.MdiChildren
+            For Each f As Form In frmForm1.MdiChildren
                 If f.Name = "FormDocument" Then
                     Dim f2 As FormDocument = CType(f, FormDocument)
                     If f2.DocumentChange = True Then
+                        frmForm1.ButtonItem_Save.Enabled = True
+                        frmForm1.ButtonItem_QuickSave.Enabled = True
                         Exit For
                     End If
                 End If
