@@ -67,8 +67,8 @@ Partial Public Class FormMinutes
             ' Each tree node's Tag is an index into the parallel mdata_ arrays, so every one of
             ' those arrays must hold an entry at that index.
             ix = node.Tag
-            ' The page break is checked only before each item's heading. The lines that follow
-            ' within the same item are drawn without a further check.
+            ' The page break is checked before each item's heading and before each line of
+            ' its text.
             PDFPageControl(pdfDoc, pdfPage, yy)
             pdfPage.Canvas.DrawText("[" + mdata_type(ix) + "]" + mdata_title(ix), oFont_12, Nothing, solidBrush, xx, yy)
             yy = yy + 14
@@ -95,6 +95,7 @@ Partial Public Class FormMinutes
                 ' Each line is measured at a 600-unit wrap width, so a wrapped line moves yy down
                 ' by several rows rather than one.
                 ssf = gg.MeasureString(htmlconv(strary(st)), oFont12, 600, sf)
+                PDFPageControl(pdfDoc, pdfPage, yy)
                 pdfPage.Canvas.DrawHTMLText(strary(st), oFont_12, Nothing, solidBrush, xx, yy)
                 ' yy is an Integer, so the Single height is rounded here. A height of 27.6 adds
                 ' 28.
@@ -128,6 +129,7 @@ Partial Public Class FormMinutes
                 strary2 = mdata_text(ix2).Replace("<BR>", vbLf).Split(vbLf)
                 For st = 0 To strary2.Length - 1
                     ssf2 = gg.MeasureString(htmlconv(strary2(st)), oFont12, 600, sf)
+                    PDFPageControl(pdfDoc, pdfPage, yy)
                     pdfPage.Canvas.DrawHTMLText(strary2(st), oFont_12, Nothing, solidBrush, xx, yy)
                     yy = yy + ssf2.Height
                 Next
@@ -157,6 +159,7 @@ Partial Public Class FormMinutes
                     strary4 = mdata_text(ix4).Replace("<BR>", vbLf).Split(vbLf)
                     For st = 0 To strary4.Length - 1
                         ssf4 = gg.MeasureString(htmlconv(strary4(st)), oFont12, 600, sf)
+                        PDFPageControl(pdfDoc, pdfPage, yy)
                         pdfPage.Canvas.DrawHTMLText(strary4(st), oFont_12, Nothing, solidBrush, xx, yy)
                         yy = yy + ssf4.Height
                     Next
@@ -164,6 +167,7 @@ Partial Public Class FormMinutes
 
             Next
         Next
+        gg.Dispose()
 
 
         ' The path is a plain concatenation, so g_ekitpath must already end with a separator. Any
@@ -242,7 +246,7 @@ Partial Public Class FormMinutes
 
             Dim bdy_bin() As Byte = _
                 encoding.GetBytes(field_func)
-            Dim wfs_data As New System.IO.FileStream(strpdffile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Using wfs_data As New System.IO.FileStream(strpdffile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             ' This must equal the exact number of bytes written below: the UTF-8 header bytes, the
             ' file bytes and the trailer bytes. For example, 600 + 20000 + 16 = 20616.
@@ -273,6 +277,7 @@ Partial Public Class FormMinutes
 
             reqStream.Write(bdy_bin, 0, bdy_bin.Length)
             reqStream.Close()
+            End Using
 
             Dim res As System.Net.HttpWebResponse = _
                 CType(req.GetResponse(), System.Net.HttpWebResponse)
