@@ -16,14 +16,14 @@ Public Class FormPostMsg
         Dim msgtime As String
 
         ' Now is turned into text in the current culture's format; Column4 holds that text, so
-        ' sorting compares the strings.
+        ' sorting parses it back to a date before comparing.
         msgtime = Now
         Me.DataGridViewX1.Rows.Add("*", username, msg, msgtime)
         ' The user id rides on the name cell's Tag and the sender IP on the button cell's Tag;
         ' SaveMessage and the reply read them from there.
         Me.DataGridViewX1.Rows(Me.DataGridViewX1.Rows.Count - 1).Cells(1).Tag = userid
         Me.DataGridViewX1.Rows(Me.DataGridViewX1.Rows.Count - 1).Cells(0).Tag = ipaddr
-        Me.DataGridViewX1.Sort(Column4, System.ComponentModel.ListSortDirection.Descending)
+        Me.DataGridViewX1.Sort(New MsgTimeComparer())
         Call SaveMessage()
         Me.DataGridViewX1.Rows(0).Selected = True
         If frmForm1.viewer_admin Then
@@ -129,7 +129,7 @@ Public Class FormPostMsg
             End If
         End While
         reader.Close()
-        Me.DataGridViewX1.Sort(Column4, System.ComponentModel.ListSortDirection.Descending)
+        Me.DataGridViewX1.Sort(New MsgTimeComparer())
         ' With zero rows the menu is left unchanged here; the Shown handler removes it.
         If Me.DataGridViewX1.RowCount > 0 Then
             If frmForm1.viewer_admin Then
@@ -143,6 +143,16 @@ Public Class FormPostMsg
 
     Private Sub FormPostMsg_Resize(sender As Object, e As EventArgs) Handles Me.Resize
     End Sub
+    ' Orders rows newest first by the time in Column4; text that is not a date sorts last.
+    Private Class MsgTimeComparer
+        Implements System.Collections.IComparer
+        Public Function Compare(x As Object, y As Object) As Integer Implements System.Collections.IComparer.Compare
+            Dim tx, ty As Date
+            Date.TryParse(CStr(CType(x, DataGridViewRow).Cells(3).Value), tx)
+            Date.TryParse(CStr(CType(y, DataGridViewRow).Cells(3).Value), ty)
+            Return Date.Compare(ty, tx)
+        End Function
+    End Class
     ''' <summary>
     ''' Only admins get the reply/delete menu, and only while there are messages.
     ''' </summary>

@@ -440,8 +440,8 @@ Public Class SharingTests
         End Try
     End Sub
 
-    ' Job 77: a message posted to the presenter shows in the message window with its sender and the Reply menu; the
-    ' presenter's reply (DialogSendMsg) goes to that sender.
+    ' Job 77: a message posted to the presenter shows in the message window with its sender and the Reply menu, first
+    ' (newest) above the one kept from last December; the presenter's reply (DialogSendMsg) goes to that sender.
     <Fact>
     Public Sub ReadsPostedMessagesAndReplies()
         Dim row As String = Nothing, sent As String() = Nothing
@@ -457,7 +457,10 @@ Public Class SharingTests
                                                                End Sub)
                                       Opened(Of FormPostMsg)().ToolStripMenuItem_Replay.PerformClick()
                                       sent = Relayed("u1")
-                                  End Sub, Sub(f) f.g_ekitpath = Directory.CreateDirectory("kit").FullName & "/", Auto("viewer_admin,1")) ' no earlier messages
+                                  End Sub, Sub(f)
+                                               f.g_ekitpath = Directory.CreateDirectory("kit").FullName & "/"
+                                               File.WriteAllText(f.g_ekitpath & "messagedata.dat", String.Join(Chr(1), B64("Bob Suzuki"), B64("Earlier"), "u2", B64(CStr(New Date(Now.Year - 1, 12, 31, 10, 0, 0))), "") & vbCrLf)
+                                           End Sub, Auto("viewer_admin,1"))
         Assert.Equal("Alice Sato|May I ask?|u1", row)
         Assert.Equal({"control-to-msg,u1," & B64("Yes, go ahead") & "," & B64("Tanaka Sensei") & ",t1,"}, sent)
     End Sub
