@@ -261,9 +261,9 @@ Public Class FormQGraph
         myPane.XAxis.MajorGrid.IsVisible = False
 
         myPane.XAxis.Scale.Min = 0
-        ' The X axis is fixed at 0 to 6, so the bars sit at x = 1 to 6. More than six choices
-        ' would also need a larger Max.
-        myPane.XAxis.Scale.Max = 6
+        ' The X axis is fixed at 0 to 7, so the bars sit at x = 1 to 6 with room on each side.
+        ' More than six choices would also need a larger Max.
+        myPane.XAxis.Scale.Max = 7
         myPane.YAxis.Scale.Min = 0
         myPane.YAxis.Scale.MaxAuto = True
         myPane.XAxis.Title.IsVisible = False
@@ -348,7 +348,13 @@ Public Class FormQGraph
 
             ' Encoding.Default is the system ANSI code page, so characters outside it are replaced
             ' when written.
-            Dim fsr As New StreamWriter(SaveFileDialog1.FileName, False, Encoding.Default)
+            Dim fsr As StreamWriter = Nothing
+            Try
+                fsr = New StreamWriter(SaveFileDialog1.FileName, False, Encoding.Default)
+            Catch ex As IOException
+                MessageBox.Show(Me, ex.Message)
+                Return
+            End Try
             Dim i As Integer
             Dim user_time As String
             Dim user_select As String
@@ -388,7 +394,7 @@ Public Class FormQGraph
                 user_time = ListViewEx1.Items.Item(i).SubItems(2).Text
                 user_name = ListViewEx1.Items.Item(i).SubItems(0).Text
                 user_select = ListViewEx1.Items.Item(i).SubItems(3).Text
-                fsr.WriteLine(user_name & "," & user_answer & "," & user_time & "," & user_select)
+                fsr.WriteLine(CsvField(user_name) & "," & CsvField(user_answer) & "," & CsvField(user_time) & "," & CsvField(user_select))
 
             Next i
 
@@ -398,4 +404,11 @@ Public Class FormQGraph
             save_flag = True
         End If
     End Sub
+
+    Private Function CsvField(ByVal s As String) As String
+        If s.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & s.Replace("""", """""") & """"
+        End If
+        Return s
+    End Function
 End Class
