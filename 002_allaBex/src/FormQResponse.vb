@@ -183,10 +183,12 @@ Public Class FormQResponse
         timecount = timecount + 1
         ' The label counts down the remaining time. For example, timelimit 90 and timecount 15
         ' leave 75 seconds, shown as "1:15".
-        minute = System.Math.Truncate((timelimit - timecount) / 60)
-        sec = (timelimit - timecount) - 60 * minute
+        If timelimit > -1 Then
+            minute = System.Math.Truncate((timelimit - timecount) / 60)
+            sec = (timelimit - timecount) - 60 * minute
 
-        LabelX_Timer.Text = minute & ":" & String.Format("{0,2:00}", sec)
+            LabelX_Timer.Text = minute & ":" & String.Format("{0,2:00}", sec)
+        End If
 
         ' A timelimit of -1 disables auto-submit. Otherwise the submit fires on the first tick
         ' past the limit, so a limit of 60 submits at the 61st second.
