@@ -55,6 +55,7 @@ Public Class FormTablet
     Private m_pkTime As UInt32 = 0
     Private m_pkTimeLast As UInt32 = 0
     Private m_pen As System.Drawing.Pen
+    Private m_inPacketHandler As Boolean = False
 
 
     Private mExpKeysMask As UInt32 = 0
@@ -84,9 +85,11 @@ Public Class FormTablet
                 m_pen = New System.Drawing.Pen(frmForm1.Panel_LineColor.Style.BackColor1.Color)
                 m_lastPoint = System.Drawing.Point.Empty
                 m_logContext = OpenQueryDigitizerContext()
-                m_wtData = New CWintabData(m_logContext)
-                m_wtData.SetWTPacketEventHandler(AddressOf MyWTPacketEventHandler)
-                wtOpen = True
+                If (m_logContext IsNot Nothing) Then
+                    m_wtData = New CWintabData(m_logContext)
+                    m_wtData.SetWTPacketEventHandler(AddressOf MyWTPacketEventHandler)
+                    wtOpen = True
+                End If
             End If
         Else
             If (wtOpen) Then
@@ -139,7 +142,8 @@ Public Class FormTablet
                 Dim start_pos As UInt32
                 ' Every control on the default tablet is overridden to report to this context
                 ' under the name "EK: n", so presses arrive as packets.
-                For start_pos = 0 To cTabletDevices
+                If cTabletDevices > 0 Then
+                For start_pos = 0 To cTabletDevices - 1UI
                     CWintabExtensions.ControlPropertyGet(logContext.hCtx, EWTXExtensionTag.WTX_EXPKEYS2, mTabletIndexDefault, start_pos, 0, EWTExtensionTabletProperty.TABLET_PROPERTY_FUNCCOUNT, cExpKeys)
                     Dim cMasks As UInt32 = 0
                     Dim bKeysAssigned As Boolean = False
@@ -151,7 +155,8 @@ Public Class FormTablet
                     Dim biTest1Value As UInt32 = 0
                     Dim biTest2Value As UInt32 = 0
                     Dim kIndex As UInt32
-                    For kIndex = 0 To cExpKeys
+                    If cExpKeys > 0 Then
+                    For kIndex = 0 To cExpKeys - 1UI
                         CWintabExtensions.ControlPropertyGet(logContext.hCtx, EWTXExtensionTag.WTX_EXPKEYS2, mTabletIndexDefault, start_pos, kIndex, EWTExtensionTabletProperty.TABLET_PROPERTY_AVAILABLE, cMasks)
                         bKeysAssigned = cMasks > 0
 
@@ -162,7 +167,9 @@ Public Class FormTablet
                         CWintabExtensions.ControlPropertySet(logContext.hCtx, EWTXExtensionTag.WTX_EXPKEYS2, mTabletIndexDefault, start_pos, kIndex, EWTExtensionTabletProperty.TABLET_PROPERTY_MIN, biTest1Value)
                         CWintabExtensions.ControlPropertySet(logContext.hCtx, EWTXExtensionTag.WTX_EXPKEYS2, mTabletIndexDefault, start_pos, kIndex, EWTExtensionTabletProperty.TABLET_PROPERTY_MAX, biTest2Value)
                     Next
+                    End If
                 Next
+                End If
             Else
                 MsgBox("WTX_EXPKEYS2 mask not found!")
             End If
@@ -195,8 +202,10 @@ Public Class FormTablet
             MsgBox("OpenQueryDigitizerContext: ERROR : " & Ex.ToString)
         End Try
 
-        ' The context is returned even if Open failed or an exception was shown. It is Nothing
-        ' only if no default context was obtained.
+        ' The context is returned only if Open succeeded. Otherwise the result is Nothing.
+        If (Not result) Then
+            Return (Nothing)
+        End If
         Return (logContext)
     End Function
     Public Sub MyWTPacketEventHandler(ByVal sender_I As Object, ByVal eventArgs_I As MessageReceivedEventArgs)
@@ -208,6 +217,10 @@ Public Class FormTablet
         If (m_wtData Is Nothing) Then
             Exit Sub
         End If
+        If m_inPacketHandler Then
+            Exit Sub
+        End If
+        m_inPacketHandler = True
         Try
             Dim messageWparam As UInteger
             messageWparam = CType(eventArgs_I.Message.WParam, Integer)
@@ -244,7 +257,7 @@ Public Class FormTablet
                 Dim str0 As String = "SCREEN: pkX: " & m_pkX & ", pkY:" & m_pkY & ", pressure: " & m_pressure
                 LabelX1.Text = str0
                 ' DoEvents lets the labels repaint. It can also dispatch queued packet messages,
-                ' so this handler may re-enter before it finishes.
+                ' which are skipped while this handler is still running.
                 System.Windows.Forms.Application.DoEvents()
 
                 Dim nMaxX As Integer
@@ -275,7 +288,9 @@ Public Class FormTablet
 
                         ' fast
                         gx.DrawRectangle(m_pen, pt.X, pt.Y, 1, 1)
-                        Graphics.FromImage(bmp).DrawRectangle(m_pen, pt.X, pt.Y, 1, 1)
+                        Using bg As Graphics = Graphics.FromImage(bmp)
+                            bg.DrawRectangle(m_pen, pt.X, pt.Y, 1, 1)
+                        End Using
                         modify_flag = True
 
                         LabelX3.Text = "DrawRectangle x=" & pt.X & " y=" & pt.Y & " w=" & m_pen.Width
@@ -284,7 +299,9 @@ Public Class FormTablet
 
                         ' slow
                         gx.DrawLine(m_pen, pt, m_lastPoint)
-                        Graphics.FromImage(bmp).DrawLine(m_pen, pt, m_lastPoint)
+                        Using bg As Graphics = Graphics.FromImage(bmp)
+                            bg.DrawLine(m_pen, pt, m_lastPoint)
+                        End Using
                         LabelX3.Text = "DrawLine x=" & pt.X & " y=" & pt.Y & " x2=" & m_lastPoint.X & " y2=" & m_lastPoint.Y & " w=" & m_pen.Width
                         modify_flag = True
 
@@ -303,6 +320,8 @@ Public Class FormTablet
 
         Catch ex As Exception
 
+        Finally
+            m_inPacketHandler = False
         End Try
     End Sub
 
@@ -410,7 +429,11 @@ Public Class FormTablet
 
             ' Draw string to screen.
             gx.DrawString(frmForm1.TextBoxItem_Text.Text, f, drawBrush, text_x, text_y)
-            Graphics.FromImage(bmp).DrawString(frmForm1.TextBoxItem_Text.Text, f, drawBrush, text_x, text_y)
+            Using bg As Graphics = Graphics.FromImage(bmp)
+                bg.DrawString(frmForm1.TextBoxItem_Text.Text, f, drawBrush, text_x, text_y)
+            End Using
+            f.Dispose()
+            drawBrush.Dispose()
             frmForm1.ButtonItem_Paint_Text.Checked = False
 
             modify_flag = True
@@ -441,7 +464,9 @@ Public Class FormTablet
                 ' Each move draws a segment from the previous mouse point, then makes the current
                 ' point the new start.
                 gx.DrawLine(MyPen, point_x, point_y, e.X, e.Y)
-                Graphics.FromImage(bmp).DrawLine(MyPen, point_x, point_y, e.X, e.Y)
+                Using bg As Graphics = Graphics.FromImage(bmp)
+                    bg.DrawLine(MyPen, point_x, point_y, e.X, e.Y)
+                End Using
                 point_x = e.X
                 point_y = e.Y
                 modify_flag = True
