@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports O2S.Components.PDFView4NET
 Imports O2S.Components.PDFView4NET.Annotations
 
-' Jobs 47-60, 23, 24, 27 and 64: annotating a course document with the mouse, and saving and loading annotations.
+' Annotating a course document with the mouse, and saving and loading annotations.
 Public Class AnnotationTests
     Private Shared starting As Boolean
 
@@ -170,7 +170,7 @@ Public Class AnnotationTests
         End Using
     End Function
 
-    ' Job 47: in edit mode an annotation is clicked to select it and dragged to move it (the room follows); the hand
+    ' In edit mode an annotation is clicked to select it and dragged to move it (the room follows); the hand
     ' pans the page.
     <Fact>
     Public Sub SelectMoveAndPan()
@@ -196,7 +196,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 47: in text selection mode the page text the mouse is dragged over is selected; Copy text in the menu that
+    ' In text selection mode the page text the mouse is dragged over is selected; Copy text in the menu that
     ' a right click opens copies it.
     <Fact>
     Public Sub SelectAndCopyText()
@@ -212,7 +212,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 48: each shape button draws its shape where the mouse is dragged, lines and shapes in the line colour; the
+    ' Each shape button draws its shape where the mouse is dragged, lines and shapes in the line colour; the
     ' arrow line ends in an arrow; each shape goes to the room.
     <Fact>
     Public Sub ShapesAreDrawnWithTheMouseAndSentToTheRoom()
@@ -239,7 +239,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 49: the pen draws the freehand stroke the mouse makes, in the line colour, and sends it to the room.
+    ' The pen draws the freehand stroke the mouse makes, in the line colour, and sends it to the room.
     <Fact>
     Public Sub PenDrawsFreehandInk()
         InMeeting(Sub(f, d)
@@ -254,7 +254,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 50: the brush paints a temporary stroke (not an annotation, and one started on an annotation leaves it where
+    ' The brush paints a temporary stroke (not an annotation, and one started on an annotation leaves it where
     ' it is) that goes to the room; All Delete clears it (even when the question about others' annotations is cancelled).
     <Fact>
     Public Sub BrushMarksAreSentAndCleared()
@@ -278,7 +278,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 51: the text note tool places a note box (its properties show its font and take OK); free text takes a
+    ' The text note tool places a note box (its properties show its font and take OK); free text takes a
     ' dragged box, the typed text and Esc, and becomes a text stamp that goes to the room.
     <Fact>
     Public Sub TextNoteAndFreeText()
@@ -307,7 +307,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 52: the stamp chosen in the list is placed where the page is clicked, with its (visible) picture, and goes to
+    ' The stamp chosen in the list is placed where the page is clicked, with its (visible) picture, and goes to
     ' the room.
     <Fact>
     Public Sub StampFromTheList()
@@ -325,7 +325,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 53: the pointer is shown (visible) where the page is clicked and sent to the room; choosing another tool
+    ' The pointer is shown (visible) where the page is clicked and sent to the room; choosing another tool
     ' takes it away.
     <Fact>
     Public Sub PointerIsShownAndTakenAway()
@@ -342,7 +342,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 54: colours picked for lines, fills (highlights) and text are what the next annotations use; icons show them.
+    ' Colours picked for lines, fills (highlights) and text are what the next annotations use; icons show them.
     <Fact>
     Public Sub ColoursPickedAreUsed()
         InMeeting(Sub(f, d)
@@ -362,7 +362,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 55: a clicked annotation is selected and Delete removes it, telling the room.
+    ' A clicked annotation is selected and Delete removes it, telling the room.
     <Fact>
     Public Sub DeleteTheSelectedAnnotation()
         InMeeting(Sub(f, d)
@@ -378,7 +378,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 56: All Delete removes my annotations on the page; asked about others' and answered No, it keeps theirs.
+    ' All Delete removes my annotations on the page; asked about others' and answered No, it keeps theirs.
     <Fact>
     Public Sub DeleteAllOfMine()
         InMeeting(Sub(f, d)
@@ -398,7 +398,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 57: a drawing made in the paint program (here touch, which saves the picture, and a red square drawn into it
+    ' A drawing made in the paint program (here touch, which saves the picture, and a red square drawn into it
     ' before it is attached) is attached to the document and, clicked on the page, as an attachment that goes to the
     ' room and can be previewed (the square is seen on the screen).
     <Fact>
@@ -435,7 +435,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 58: the paint tool lays a drawing area over the page (all of the overlay); what is drawn there with the mouse
+    ' The paint tool lays a drawing area over the page (all of the overlay); what is drawn there with the mouse
     ' becomes a stamp at the same place on the page when the tool is closed, and goes to the room.
     <Fact>
     Public Sub PaintToolDrawingBecomesAStamp()
@@ -457,7 +457,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 59: double-clicking an annotation (or Properties in its menu) opens its properties; what is changed there
+    ' Double-clicking an annotation (or Properties in its menu) opens its properties; what is changed there
     ' (the line end named in the menu, the width, the opacity) is applied, drawn and sent to the room.
     <Fact>
     Public Sub PropertiesAreEditedAndSent()
@@ -493,7 +493,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 60: with Sync off nothing is sent; Send in an annotation's menu sends it to the room.
+    ' With Sync off nothing is sent; Send in an annotation's menu sends it to the room.
     <Fact>
     Public Sub SendAnAnnotationAgain()
         InMeeting(Sub(f, d)
@@ -507,7 +507,7 @@ Public Class AnnotationTests
                   End Sub)
     End Sub
 
-    ' Job 23 in a meeting: Save stores the document's annotations and page notes on the server; when the course is
+    ' In a meeting: Save stores the document's annotations and page notes on the server; when the course is
     ' joined again they come back the same (user dave, a participant: no other test sees his saves or messages).
     <Fact>
     Public Sub SavedAnnotationsAndNotesComeBackFromTheServer()
@@ -538,7 +538,7 @@ Public Class AnnotationTests
                   End Sub, "dave", "dave1", False)
     End Sub
 
-    ' Jobs 23 and 27 without a course: Save asks which course the annotations belong to (training company choice,
+    ' Without a course: Save asks which course the annotations belong to (training company choice,
     ' then the course list) and stores them there; at the next start the saved annotation file is offered, and
     ' opening it opens the document again with them.
     <Fact>
@@ -572,7 +572,7 @@ Public Class AnnotationTests
         End Try
     End Sub
 
-    ' Job 24: with "save as a new PDF" on, Save also writes a copy of the PDF with its annotations, protected by an
+    ' With "save as a new PDF" on, Save also writes a copy of the PDF with its annotations, protected by an
     ' owner password and keeping the document's permissions.
     <Fact>
     Public Sub SaveAPdfCopy()
@@ -603,7 +603,7 @@ Public Class AnnotationTests
         End Try
     End Sub
 
-    ' Job 64: a participant (not the presenter) of course C200 opens the shared whiteboard page (it is already there when
+    ' A participant (not the presenter) of course C200 opens the shared whiteboard page (it is already there when
     ' one was saved before; called up again by the presenter, it is shown from any tab); what is drawn on it goes to the
     ' room, and once saved it comes back at the next join.
     <Fact>

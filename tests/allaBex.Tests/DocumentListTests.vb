@@ -240,7 +240,7 @@ Public Class DocumentListTests
         Next
     End Sub
 
-    ' Job 11: a course kit on CD opens a tab per document (the default one selected) after the guest confirms; the
+    ' A course kit on CD opens a tab per document (the default one selected) after the guest confirms; the
     ' documents are listed in the user's course.tmp for recovery.
     <Fact>
     Public Sub CourseKitFromCdOpensItsDocuments()
@@ -254,7 +254,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 15: a note typed in a CD kit document is autosaved; after a crash (the files it left behind) the next start
+    ' A note typed in a CD kit document is autosaved; after a crash (the files it left behind) the next start
     ' offers recovery and reopens the documents with the note.
     <Fact>
     Public Sub NoteOfACrashedSessionIsRecovered()
@@ -284,7 +284,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 15: a document added to the meeting (control-add-document from the presenter) joins the recovery list course.tmp
+    ' A document added to the meeting (control-add-document from the presenter) joins the recovery list course.tmp
     ' beside the meeting's own.
     <Fact>
     Public Sub AddedDocumentJoinsTheRecoveryList()
@@ -311,7 +311,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 12: the server's course list (a row per course date) picks a course, whose zip is downloaded, unpacked and
+    ' The server's course list (a row per course date) picks a course, whose zip is downloaded, unpacked and
     ' opened; another course kept in the kit folder does not stand in for it.
     <Fact>
     Public Sub CourseFromServerListIsDownloadedAndOpened()
@@ -331,7 +331,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 13: without a login the kits in the local kit folder are listed; the chosen one opens, a document with an
+    ' Without a login the kits in the local kit folder are listed; the chosen one opens, a document with an
     ' annotation file next to it with that file's notes.
     <Fact>
     Public Sub LocalKitOpensWithItsAnnotations()
@@ -350,7 +350,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 14: the user's annotation files on the server are listed by course; the chosen course's are fetched and opened
+    ' The user's annotation files on the server are listed by course; the chosen course's are fetched and opened
     ' on the documents in the kit folder.
     <Fact>
     Public Sub AnnotationsSavedOnTheServerAreOpened()
@@ -373,7 +373,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 30: reloading the meeting switches to another course, whose documents replace the old ones.
+    ' Reloading the meeting switches to another course, whose documents replace the old ones.
     <Fact>
     Public Sub ReloadSwitchesTheMeeting()
         Session({}, Served("OpenCourse,1", "startpage_url,"), Sub() Meeting("C200"),
@@ -387,7 +387,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 12: a document that the course lists and the server no longer has ends the opening with the server's answer
+    ' A document that the course lists and the server no longer has ends the opening with the server's answer
     ' (instead of waiting for it for ever), and the program closes as on any failed download.
     <Fact>
     Public Sub MissingCourseDocumentIsReported()
@@ -415,7 +415,7 @@ Public Class DocumentListTests
         Assert.Equal(String.Format(R.MSG_ERR_EKITSERVER1, HttpStatusCode.NotFound, "Not Found"), told)
     End Sub
 
-    ' Job 31: a related document picked from the server's course list with documents is downloaded and opened beside
+    ' A related document picked from the server's course list with documents is downloaded and opened beside
     ' the meeting's own.
     <Fact>
     Public Sub RelatedDocumentIsAdded()
@@ -457,7 +457,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 26: New opens a PDF picked in the open dialog in a tab of its own and puts it first in the Recent list.
+    ' New opens a PDF picked in the open dialog in a tab of its own and puts it first in the Recent list.
     <Fact>
     Public Sub NewOpensAPdfAndRecordsIt()
         Dim mine = Path.Combine(OwnFolder(), "mine.pdf")
@@ -474,7 +474,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 27: Open restores an annotation file picked in the open dialog onto its document in the kit folder.
+    ' Open restores an annotation file picked in the open dialog onto its document in the kit folder.
     <Fact>
     Public Sub OpenRestoresAnAnnotationFile()
         Dim xml = Path.Combine(OwnFolder(), "a.xml")
@@ -488,7 +488,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 28: a file of the Recent list (as the list is kept) is offered at start and opens in a tab named after it.
+    ' A file of the Recent list (as the list is kept) is offered at start and opens in a tab named after it.
     <Fact>
     Public Sub RecentFileReopens()
         Dim mine = Path.Combine(OwnFolder(), "recent.pdf")
@@ -501,7 +501,7 @@ Public Class DocumentListTests
                 End Sub)
     End Sub
 
-    ' Job 29: Close closes the active document and removes its tab.
+    ' Close closes the active document and removes its tab.
     <Fact>
     Public Sub CloseRemovesTheDocumentAndItsTab()
         Session({"CDPath", CdWithKit()}, CdConfig(), AddressOf AsGuest,

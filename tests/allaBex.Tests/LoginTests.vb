@@ -103,7 +103,7 @@ Public Class LoginTests
         Return Encoding.UTF8.GetString(s, CInt(from), s.Length - CInt(from))
     End Function
 
-    ' Job 2: the server list (autolist.php) names two servers; the one chosen in DialogServer configures the program
+    ' The server list (autolist.php) names two servers; the one chosen in DialogServer configures the program
     ' (its autoconfig.php): the second is the lesson server.
     <Fact>
     Public Sub ChosenOfSeveralServersConfiguresTheProgram()
@@ -118,7 +118,7 @@ Public Class LoginTests
         Assert.Equal(ServerUrl, main.server_URL)
     End Sub
 
-    ' Job 3: a version.xml that lists this program with another version makes the program say a new one is out.
+    ' A version.xml that lists this program with another version makes the program say a new one is out.
     <Fact>
     Public Sub NewVersionOnTheServerIsAnnounced()
         File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "docs")).FullName, "version.xml"),
@@ -136,7 +136,7 @@ Public Class LoginTests
         Assert.Equal(String.Format(R.MSG_INFO_NEWVERSION, R.TITLE), said)
     End Sub
 
-    ' Job 4: in course/meeting mode Dialog1 refuses a wrong password with the server's message and stays open; the right
+    ' In course/meeting mode Dialog1 refuses a wrong password with the server's message and stays open; the right
     ' one logs in, and the course list follows.
     <Fact>
     Public Sub Dialog1RefusesWrongPasswordThenLogsIn()
@@ -165,7 +165,7 @@ Public Class LoginTests
         Assert.Equal("Alice Sato", main.g_username)
     End Sub
 
-    ' Job 5: in document mode DialogLogin does the same: refuses a wrong password with the server's message, then logs in.
+    ' In document mode DialogLogin does the same: refuses a wrong password with the server's message, then logs in.
     <Fact>
     Public Sub DialogLoginRefusesWrongPasswordThenLogsIn()
         WriteConfig()
@@ -190,7 +190,7 @@ Public Class LoginTests
         Assert.Equal("Tanaka Sensei", main.g_username)
     End Sub
 
-    ' Job 6: bob's password has expired: the server's message asks for a new one, Dialog1 shows the new-password
+    ' Bob's password has expired: the server's message asks for a new one, Dialog1 shows the new-password
     ' fields, and the new password is stored by the server (it logs bob in from then on) and used by the program (the
     ' course dialog's room filter comes from restroom.php with it). The courses are limited to the user's customer
     ' (CustCourseOnly), which leaves bob's single account as it is.
@@ -230,7 +230,7 @@ Public Class LoginTests
         Assert.Equal({"Room 1", "Meeting room 2"}, rooms)
     End Sub
 
-    ' Job 7: with a course server that is not auto-configured, Dialog1 offers a guest entry: a name only, no server
+    ' With a course server that is not auto-configured, Dialog1 offers a guest entry: a name only, no server
     ' login and no server sync; the course's documents open for the guest.
     <Fact>
     Public Sub GuestGetsTheCourseWithoutLogin()
@@ -249,7 +249,7 @@ Public Class LoginTests
         Assert.Equal({"Agenda", "Notes"}, main.TabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray())
     End Sub
 
-    ' Job 8: the registration link of DialogLogin hands the configured registration page to the shell (xdg-open on
+    ' The registration link of DialogLogin hands the configured registration page to the shell (xdg-open on
     ' Linux, stood in for here by a script that notes what it is given).
     <Fact>
     Public Sub RegistrationLinkOpensTheRegistrationPage()
@@ -278,7 +278,7 @@ Public Class LoginTests
         Assert.Equal(ServerUrl & "/regist.html", File.ReadAllText(got).Trim())
     End Sub
 
-    ' Job 9 (course/meeting): DialogCourse lists today's and later courses and filters them by room and by date; the
+    ' Course/meeting mode: DialogCourse lists today's and later courses and filters them by room and by date; the
     ' course opened becomes the program's course and room.
     <Fact>
     Public Sub CourseListFiltersByRoomAndDate()
@@ -305,7 +305,7 @@ Public Class LoginTests
         Assert.Equal("r1", main.my_room)
     End Sub
 
-    ' Job 9 (lesson): DialogLesson shows the lessons running today of the first category with their thumbnails from
+    ' Lesson mode: DialogLesson shows the lessons running today of the first category with their thumbnails from
     ' getImage.php; a click on another category's tab shows that category's (none today), a click back the first
     ' ones again; a double-click opens the lesson.
     <Fact>
@@ -339,7 +339,7 @@ Public Class LoginTests
         Assert.Equal("r1", main.my_room)
     End Sub
 
-    ' Job 10: joining a meeting (isjoin, join, clientconfig.php) downloads its manifest and documents, a PDF and a zip
+    ' Joining a meeting (isjoin, join, clientconfig.php) downloads its manifest and documents, a PDF and a zip
     ' kit, and each opens in a tab of its own; the server counts the user in, and the course's settings apply (quiz=0).
     <Fact>
     Public Sub JoiningDownloadsTheDocumentsIntoTabs()
@@ -358,7 +358,7 @@ Public Class LoginTests
         Assert.False(start) ' startpage_url configured empty
     End Sub
 
-    ' Job 10's whiteboards: the annotation file of a whiteboard whose blank PDF is gone gets its pages made anew (as a
+    ' Whiteboards: the annotation file of a whiteboard whose blank PDF is gone gets its pages made anew (as a
     ' shared whiteboard's does) rather than a request to find the PDF.
     <Fact>
     Public Sub WhiteboardWithoutItsPdfIsMadeAnew()
@@ -388,7 +388,7 @@ Public Class LoginTests
         Assert.Equal(2, pages)
     End Sub
 
-    ' Job 16: a configured start page opens in a window of its own before the documents, on the first tab (Mono's
+    ' A configured start page opens in a window of its own before the documents, on the first tab (Mono's
     ' WebBrowser has no engine: the page itself stays blank); the course opens on its default document, and the start
     ' page's tab shows it again.
     <Fact>
@@ -407,7 +407,7 @@ Public Class LoginTests
         Assert.Same(start, shown)
     End Sub
 
-    ' Job 21: after joining, the status bar shows the meeting's elapsed time and cost (mode=cost), and Timer3 keeps them
+    ' After joining, the status bar shows the meeting's elapsed time and cost (mode=cost), and Timer3 keeps them
     ' current.
     <Fact>
     Public Sub ElapsedTimeAndCostAreShownAndKeptCurrent()
@@ -426,7 +426,7 @@ Public Class LoginTests
         Assert.True(running)
     End Sub
 
-    ' Job 22: closing the window leaves the meeting: the server hears mode=exit and the message relay mode=end, and the
+    ' Closing the window leaves the meeting: the server hears mode=exit and the message relay mode=end, and the
     ' downloaded documents and the recovery list course.tmp are removed.
     <Fact>
     Public Sub ClosingLeavesTheMeetingAndCleansUp()

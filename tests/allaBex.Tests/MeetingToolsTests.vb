@@ -146,7 +146,7 @@ Public Class MeetingToolsTests
         f.ButtonItem_QuizeWiz.PerformClick()
     End Sub
 
-    ' Job 68: the quiz goes to the room as a "pooling" message (question, choices, limit, where to answer), and the
+    ' The quiz goes to the room as a "pooling" message (question, choices, limit, where to answer), and the
     ' graph keeps when the limit runs out.
     <Fact>
     Public Sub QuizIsSentToTheRoomWithItsTimeLimit()
@@ -157,7 +157,7 @@ Public Class MeetingToolsTests
                                       End Sub)
     End Sub
 
-    ' Job 69: an answer from the room opens the result graph (a pie for one choice each) and its list; the CSV
+    ' An answer from the room opens the result graph (a pie for one choice each) and its list; the CSV
     ' holds the question, the choices and one line per answer.
     <Fact>
     Public Sub AnswersAreGraphedAndSavedAsCsv()
@@ -179,7 +179,7 @@ Public Class MeetingToolsTests
         File.Delete(csv)
     End Sub
 
-    ' Job 70: a quiz from the room opens FormQResponse; the choice goes back to the asker and into history.log.
+    ' A quiz from the room opens FormQResponse; the choice goes back to the asker and into history.log.
     <Fact>
     Public Sub QuizFromTheRoomIsAnsweredAndLogged()
         InCourse("alice", "alice1", Sub(f)
@@ -201,7 +201,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Job 71: the answer history lists history.log; marking an answer correct rewrites its line; Clear deletes the log.
+    ' The answer history lists history.log; marking an answer correct rewrites its line; Clear deletes the log.
     <Fact>
     Public Sub AnswerHistoryListsAndMarksAnswers()
         InCourse("alice", "alice1", Sub(f)
@@ -223,7 +223,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Job 72: a comment that arrives from the room shows in the open comment list; the filter hides what does not
+    ' A comment that arrives from the room shows in the open comment list; the filter hides what does not
     ' match, and picking a row selects the comment in the document. With the minutes active its rows are blank.
     <Fact>
     Public Sub CommentListShowsFiltersAndJumpsToComments()
@@ -274,7 +274,7 @@ Public Class MeetingToolsTests
         Answer(Of Form)(Sub(m) m.DialogResult = DialogResult.Yes, Function(m) m.GetType().Name = "MessageBoxForm")
     End Sub
 
-    ' Job 74: the minutes start from the course (title, room, members from the server); entries are added by type,
+    ' The minutes start from the course (title, room, members from the server); entries are added by type,
     ' a task under the selected topic.
     <Fact>
     Public Sub MinutesTakeTheCourseAndEntriesByType()
@@ -290,7 +290,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Jobs 25 and 75: the minutes' Save button writes <course>_Minutes.xml, entries nested as in the tree, and saves
+    ' The minutes' Save button writes <course>_Minutes.xml, entries nested as in the tree, and saves
     ' it on the server; saved minutes are then shared as a PDF document of the course.
     <Fact>
     Public Sub MinutesAreSavedThenSharedAsPdf()
@@ -322,7 +322,7 @@ Public Class MeetingToolsTests
         End Using
     End Sub
 
-    ' Job 76: the preview tab shows the minutes as HTML; Copy puts them on the clipboard as text.
+    ' The preview tab shows the minutes as HTML; Copy puts them on the clipboard as text.
     <Fact>
     Public Sub MinutesArePreviewedAndCopied()
         InCourse("alice", "alice1", Sub(f)
@@ -337,7 +337,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Job 68, rules: the wizard takes six choices at most, and will not send with a choice left in the entry box or
+    ' Rules: the wizard takes six choices at most, and will not send with a choice left in the entry box or
     ' with fewer than two choices; each refusal is a warning, and nothing goes to the room.
     <Fact>
     Public Sub QuizWizardRefusesIncompleteQuizzes()
@@ -373,7 +373,7 @@ Public Class MeetingToolsTests
                                       End Sub)
     End Sub
 
-    ' Job 69, several choices: each chosen number counts in a bar chart, the list shows the numbers as sent, and an
+    ' Several choices: each chosen number counts in a bar chart, the list shows the numbers as sent, and an
     ' answer that came after the time limit ("0") is marked overtime.
     <Fact>
     Public Sub SeveralChoicesAreCountedInBarsAndLateAnswersMarked()
@@ -389,7 +389,7 @@ Public Class MeetingToolsTests
                                       End Sub)
     End Sub
 
-    ' Job 70, time-out: a quiz left unanswered closes when its limit has run out and goes back as "0" (none, late).
+    ' Time-out: a quiz left unanswered closes when its limit has run out and goes back as "0" (none, late).
     <Fact>
     Public Sub QuizLeftUnansweredIsSentAtTheTimeLimit()
         InCourse("alice", "alice1", Sub(f)
@@ -400,7 +400,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Job 74, editing: double-clicking an entry opens it in DialogNote; text made bold there is kept with <B> tags,
+    ' Editing: double-clicking an entry opens it in DialogNote; text made bold there is kept with <B> tags,
     ' which the tree's cell leaves out.
     <Fact>
     Public Sub MinutesEntryIsEditedWithFormatting()
@@ -421,7 +421,7 @@ Public Class MeetingToolsTests
                                     End Sub)
     End Sub
 
-    ' Job 73: the participant list shows who is in the course, with the present ones marked.
+    ' The participant list shows who is in the course, with the present ones marked.
     <Fact>
     Public Sub ParticipantListShowsTheCourseMembers()
         InCourse("alice", "alice1", Sub(f)

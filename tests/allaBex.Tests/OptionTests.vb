@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 Public Class OptionTests
     Private Const Key As String = "Software\System Technology i\telnoNor Viewer"
 
-    ' Job: the options dialog saves on OK and the next start (Form1_Load) reads back what was chosen; the dialog shows it again.
+    ' The options dialog saves on OK and the next start (Form1_Load) reads back what was chosen; the dialog shows it again.
     <Fact>
     Public Sub OptionsSavedAreInForceAfterRestart()
         Dim k As RegistryKey = Registry.CurrentUser.OpenSubKey(Key, False)

@@ -128,7 +128,7 @@ Public Class SharingTests
         Return Application.OpenForms.OfType(Of T).FirstOrDefault()
     End Function
 
-    ' Job 17: with server version 3 the room's traffic comes as server-sent events: the presenter's page reaches the
+    ' With server version 3 the room's traffic comes as server-sent events: the presenter's page reaches the
     ' participant.
     <Fact>
     Public Sub ReceivesTheRoomsTrafficAsServerSentEvents()
@@ -138,7 +138,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 17: below server version 3 Timer2 polls the relay (mode=recv) for the room's traffic.
+    ' Below server version 3 Timer2 polls the relay (mode=recv) for the room's traffic.
     <Fact>
     Public Sub PollsTheRelayBelowVersion3()
         InRoom("alice", "C100", Sub(f)
@@ -149,7 +149,7 @@ Public Class SharingTests
                                 End Sub, Sub(f) GetType(Form1).GetField("g_serverversion", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, 2), ready:=Function(f) f.ButtonItem_httpstatus.Visible)
     End Sub
 
-    ' Job 17: with vnc_connect set (a class without message server), datagrams to the room's UDP port are followed; one
+    ' With vnc_connect set (a class without message server), datagrams to the room's UDP port are followed; one
     ' from another machine is sent here from another loopback address.
     <Fact>
     Public Sub ReceivesDatagramsOnTheRoomsPortWhenVncConnectIsSet()
@@ -165,7 +165,7 @@ Public Class SharingTests
                                 End Sub, config:=config, ready:=Function(f) f.TabStrip1.Tabs.Count > 0 AndAlso Not f.CircularProgress1.Visible)
     End Sub
 
-    ' Job 18: the participant follows the presenter's tab, zoom mode, page layouts and scrolling.
+    ' The participant follows the presenter's tab, zoom mode, page layouts and scrolling.
     <Fact>
     Public Sub FollowsThePresentersTabZoomLayoutAndScroll()
         InRoom("alice", "C200", Sub(f)
@@ -184,7 +184,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 18: the presenter's full screen and pointer are shown to the participant, and taken away again.
+    ' The presenter's full screen and pointer are shown to the participant, and taken away again.
     <Fact>
     Public Sub FollowsThePresenterIntoFullScreenWithThePointer()
         InRoom("alice", "C100", Sub(f)
@@ -200,7 +200,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 18: on the presenter's word the participant's own sync goes off (the server hears syncoff), a shared whiteboard
+    ' On the presenter's word the participant's own sync goes off (the server hears syncoff), a shared whiteboard
     ' page opens, and a document added to the meeting opens too.
     <Fact>
     Public Sub FollowsSyncOffTheSharedWhiteboardAndAnAddedDocument()
@@ -222,7 +222,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' A one-page PDF added to C100 through restupload.php, as the presenter's program adds it (job 67).
+    ' A one-page PDF added to C100 through restupload.php, as the presenter's program adds it.
     Private Shared Sub Upload(name As String)
         Dim pdf = Path.Combine(Directory.CreateDirectory("share").FullName, name)
         Dim d As New PdfSharp.Pdf.PdfDocument()
@@ -238,7 +238,7 @@ Public Class SharingTests
         End Using
     End Sub
 
-    ' Job 19: what a presenter's program sends of each annotation type it sends (also through uploads and a long ink
+    ' What a presenter's program sends of each annotation type it sends (also through uploads and a long ink
     ' stroke through a file), of changes made in the properties dialog and of a deletion reaches a participant's page.
     <Fact>
     Public Sub AnnotationsChangesAndDeletionsOfOthersArrive()
@@ -291,7 +291,7 @@ Public Class SharingTests
                                     Dim page = Function() f.GetFormDocument().PdfDocument1.Pages(0).Annotations
                                     Seen(Function() page().Count = made.Count - 1 AndAlso page().OfType(Of PDFTextMarkupAnnotation).All(Function(a) a.Contents = "changed"))
                                     got = page().ToArray()
-                                    ' Job 59: the video that came with a stamp is played from the capture folder on a double-click.
+                                    ' The video that came with a stamp is played from the capture folder on a double-click.
                                     Dim d = f.GetFormDocument()
                                     d.selected_annotation = got.OfType(Of PDFStampAnnotation).Single(Function(a) a.IconName = "VideoFile")
                                     f.AnnotationDoubleClick(Nothing, Nothing, d)
@@ -305,7 +305,7 @@ Public Class SharingTests
         Assert.Equal(made.Skip(1).Select(Function(a) a.PDFRectangle.LLX), got.Select(Function(a) a.PDFRectangle.LLX))
     End Sub
 
-    ' Job 20: the presenter's message pops up; the lock screen hides the documents (also with the start page open) until the
+    ' The presenter's message pops up; the lock screen hides the documents (also with the start page open) until the
     ' presenter lifts it; a shown image covers the screen until the presenter ends it.
     <Fact>
     Public Sub ShowsMessagesTheLockScreenAndShownImages()
@@ -329,7 +329,7 @@ Public Class SharingTests
                                 End Sub, config:=Auto("startpage_url," & ServerUrl & "/start.html"))
     End Sub
 
-    ' Job 61: the presenter switches sync on (the server hears syncon): pages go to the room; switched off (syncoff),
+    ' The presenter switches sync on (the server hears syncon): pages go to the room; switched off (syncoff),
     ' they no longer do.
     <Fact>
     Public Sub PresentsInSync()
@@ -347,7 +347,7 @@ Public Class SharingTests
         Assert.Equal("control-page,1,intro.pdf,r1,", sent.Last())
     End Sub
 
-    ' Job 62: while receiving is stopped the room's traffic is not followed; after resuming it is again.
+    ' While receiving is stopped the room's traffic is not followed; after resuming it is again.
     <Fact>
     Public Sub StopsAndResumesReceiving()
         InRoom("alice", "C100", Sub(f)
@@ -362,7 +362,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 63: reconnecting (confirmed) opens one new stream instead of the old one: each message is handled once, and the
+    ' Reconnecting (confirmed) opens one new stream instead of the old one: each message is handled once, and the
     ' program's own requests do not wait for a free connection.
     <Fact>
     Public Sub ReconnectsReceiving()
@@ -381,7 +381,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 65: the OA board button fetches the room's latest presenter action and follows it (here with receiving stopped).
+    ' The OA board button fetches the room's latest presenter action and follows it (here with receiving stopped).
     <Fact>
     Public Sub OaBoardFollowsTheRoomsLatestAction()
         InRoom("alice", "C100", Sub(f)
@@ -397,7 +397,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 66: with a group set, traffic for another group is passed over and traffic for mine (or all) is followed.
+    ' With a group set, traffic for another group is passed over and traffic for mine (or all) is followed.
     <Fact>
     Public Sub FollowsOnlyMyGroupsTraffic()
         InRoom("alice", "C100", Sub(f)
@@ -411,7 +411,7 @@ Public Class SharingTests
                                 End Sub)
     End Sub
 
-    ' Job 67: the presenter adds a PDF to the meeting: it is uploaded (restupload.php) into the course, opens in a tab of
+    ' The presenter adds a PDF to the meeting: it is uploaded (restupload.php) into the course, opens in a tab of
     ' its own, and on the presenter's yes the room is told to fetch it.
     <Fact>
     Public Sub AddsADocumentToTheMeeting()
@@ -440,7 +440,7 @@ Public Class SharingTests
         End Try
     End Sub
 
-    ' Job 77: a message posted to the presenter shows in the message window with its sender and the Reply menu, first
+    ' A message posted to the presenter shows in the message window with its sender and the Reply menu, first
     ' (newest) above the one kept from last December; the presenter's reply (DialogSendMsg) goes to that sender.
     <Fact>
     Public Sub ReadsPostedMessagesAndReplies()

@@ -1,5 +1,5 @@
 Public Class StartupTests
-    ' Job 1: the program starts as My.MyApplication starts it, seeds its settings from settings.sav, reads its config,
+    ' The program starts as My.MyApplication starts it, seeds its settings from settings.sav, reads its config,
     ' configures itself from the server, and Form1_Load and Form1_Shown run to their end (the login is cancelled).
     <Fact>
     Public Sub MyApplicationStartsForm1ThroughLoadAndShown()

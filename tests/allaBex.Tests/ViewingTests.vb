@@ -4,8 +4,8 @@ Imports System.Reflection
 Imports O2S.Components.PDFView4NET
 Imports PS = PdfSharp.Pdf
 
-' Viewing jobs (38-45, 78-80, 34-36) on documents opened in the program, as a user runs them. Job 46 (on-screen
-' keyboard) has none: its button shows only on a touch digitizer and starts Windows' TabTip.exe.
+' Viewing documents opened in the program, as a user does it. The on-screen keyboard has no test: its button shows
+' only on a touch digitizer and starts Windows' TabTip.exe.
 Public Class ViewingTests
 
 #Region "helpers"
@@ -130,7 +130,7 @@ Public Class ViewingTests
     End Function
 #End Region
 
-    ' Job 38: the Right and Left buttons, the page box (clamped to the last page) and Alt+arrow in the page view.
+    ' The Right and Left buttons, the page box (clamped to the last page) and Alt+arrow in the page view.
     <Fact>
     Public Sub PagesMoveWithButtonsPageBoxAndKeys()
         WithDocuments(Sub(f)
@@ -151,7 +151,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("pages.pdf", 3))
     End Sub
 
-    ' Job 39: the zoom slider; Fit width fills the view's width; Fit page shows the whole (wide) page; Two pages
+    ' The zoom slider; Fit width fills the view's width; Fit page shows the whole (wide) page; Two pages
     ' puts pages side by side at half the fit-width zoom.
     <Fact>
     Public Sub ZoomSliderAndPageLayouts()
@@ -173,7 +173,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("wide.pdf", 2, 960, 540))
     End Sub
 
-    ' Job 40: the Rotate switch turns the current page and each page moved to a quarter turn past its own
+    ' The Rotate switch turns the current page and each page moved to a quarter turn past its own
     ' rotation; switched off, the page gets its own rotation back.
     <Fact>
     Public Sub RotateSwitchTurnsPagesAndBack()
@@ -188,7 +188,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("rotated.pdf", 2, setup:=Sub(p) p.Pages(1).Rotate = 90))
     End Sub
 
-    ' Job 41: Full screen shows the current page whole on the screen; the arrow keys turn pages there and in the
+    ' Full screen shows the current page whole on the screen; the arrow keys turn pages there and in the
     ' document; Escape goes back.
     <Fact>
     Public Sub FullScreenShowsThePageAndEscapeReturns()
@@ -211,7 +211,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("slides.pdf", 3, 960, 540))
     End Sub
 
-    ' Job 42: a tab brings its document forward; the tab list lists the tabs and switches to the one chosen.
+    ' A tab brings its document forward; the tab list lists the tabs and switches to the one chosen.
     <Fact>
     Public Sub TabsAndTabListSwitchDocuments()
         WithDocuments(Sub(f)
@@ -230,7 +230,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("first.pdf", 1), MakePdf("second.pdf", 1))
     End Sub
 
-    ' Job 43: the bookmark window lists the outline; while it is open a note marks its bookmark's icon and the
+    ' The bookmark window lists the outline; while it is open a note marks its bookmark's icon and the
     ' current page's bookmark is highlighted; choosing one goes to its page and closes the window.
     <Fact>
     Public Sub BookmarksListMarkAndGoToPages()
@@ -261,7 +261,7 @@ Public Class ViewingTests
                       End Sub, pdf)
     End Sub
 
-    ' Job 44: the Notes button, shown in the status bar once a document is open, opens the note box; each page
+    ' The Notes button, shown in the status bar once a document is open, opens the note box; each page
     ' keeps its own note.
     <Fact>
     Public Sub NotesAreKeptPerPage()
@@ -280,7 +280,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("notes.pdf", 2))
     End Sub
 
-    ' Job 44, sending: the presenter in a course sends the page's note from the note box's menu; the room gets it,
+    ' Sending: the presenter in a course sends the page's note from the note box's menu; the room gets it,
     ' inline or, when too long for a message, uploaded.
     <Fact>
     Public Sub PresenterSendsThePageNoteToTheRoom()
@@ -315,7 +315,7 @@ Public Class ViewingTests
             End Sub)
     End Sub
 
-    ' Job 45: the window button minimizes the main window; pressed again it restores it. X minimizes, and Mono reads
+    ' The window button minimizes the main window; pressed again it restores it. X minimizes, and Mono reads
     ' the state back, only through a window manager that keeps _NET_WM_STATE: jwm manages the display meanwhile.
     <Fact>
     Public Sub WindowButtonMinimizesAndRestores()
@@ -338,7 +338,7 @@ Public Class ViewingTests
                       End Sub)
     End Sub
 
-    ' Job 34: Print (its menu item is hidden by Form1_Load; clicked as it is) takes the print dialog's OK and the
+    ' Print (its menu item is hidden by Form1_Load; clicked as it is) takes the print dialog's OK and the
     ' all-pages confirmation and prints every page. Mono prints through CUPS, so a printer must be set up; the pages
     ' are drawn to bitmaps through the document's print controller.
     <Fact>
@@ -365,7 +365,7 @@ Public Class ViewingTests
         End Function
     End Class
 
-    ' Job 35: Print preview (menu item hidden as Print's) shows every page of the document.
+    ' Print preview (menu item hidden as Print's) shows every page of the document.
     <Fact>
     Public Sub PreviewShowsEveryPage()
         Assert.True(PrinterSettings.InstalledPrinters.Count > 0, "no printer: tests/run must set up the CUPS printer")
@@ -381,7 +381,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("preview.pdf", 3))
     End Sub
 
-    ' Job 36: F1 in the main window asks the help viewer (Mono's MONO_HELP_VIEWER, here a recorder) for allaBex.chm
+    ' F1 in the main window asks the help viewer (Mono's MONO_HELP_VIEWER, here a recorder) for allaBex.chm
     ' beside the program.
     <Fact>
     Public Sub F1AsksForTheProgramsHelpFile()
@@ -397,7 +397,7 @@ Public Class ViewingTests
         Assert.Equal(AppDomain.CurrentDomain.BaseDirectory & "allaBex.chm", File.ReadAllText(log).Trim())
     End Sub
 
-    ' Job 78: Right and Backspace turn pages in the document; Ctrl+Alt+V tiles the document windows side by side.
+    ' Right and Backspace turn pages in the document; Ctrl+Alt+V tiles the document windows side by side.
     <Fact>
     Public Sub DocumentKeyboardShortcuts()
         WithDocuments(Sub(f)
@@ -413,7 +413,7 @@ Public Class ViewingTests
                       End Sub, MakePdf("keys1.pdf", 2), MakePdf("keys2.pdf", 2))
     End Sub
 
-    ' Job 79: a protected PDF asks for its password and opens with it; Cancel does not open it even when the
+    ' A protected PDF asks for its password and opens with it; Cancel does not open it even when the
     ' right password was typed.
     <Fact>
     Public Sub PasswordProtectedPdfOpensWithItsPasswordOnly()
@@ -437,7 +437,7 @@ Public Class ViewingTests
                       End Sub)
     End Sub
 
-    ' Job 80: with the Hand tool, a click on a link that launches another open document brings that document forward.
+    ' With the Hand tool, a click on a link that launches another open document brings that document forward.
     <Fact>
     Public Sub LinkToAnotherDocumentSwitchesToIt()
         Dim target = MakePdf("target.pdf", 1)
