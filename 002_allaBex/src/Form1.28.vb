@@ -126,6 +126,8 @@ Partial Public Class Form1
 
         Dim defprn As System.Drawing.Printing.PrinterSettings = New System.Drawing.Printing.PrinterSettings
 
+        ' pdfFile is released however the dialogs end (Finally), when this handler opened it.
+        Try
         If PrintDialog1.ShowDialog(Me) = DialogResult.OK Then
             PrintDocument1.PrinterSettings.MinimumPage = PrintDialog1.PrinterSettings.FromPage
             PrintDocument1.PrinterSettings.MaximumPage = PrintDialog1.PrinterSettings.ToPage
@@ -161,10 +163,6 @@ Partial Public Class Form1
                 SaveFileDialog1.Title = My.Resources.TITLE_SAVE_FILE
                 SaveFileDialog1.Filter = My.Resources.OPENDIALOG2_FILLTER
                 If SaveFileDialog1.ShowDialog(Me) <> DialogResult.OK OrElse SaveFileDialog1.FileName = "" Then
-                    If sender IsNot Nothing Then
-                        pdfFile.Dispose()
-                        pdfFile = Nothing
-                    End If
                     Exit Sub
                 End If
                 PrintDocument1.PrinterSettings.PrintFileName = SaveFileDialog1.FileName
@@ -177,13 +175,7 @@ Partial Public Class Form1
             ' Printing all pages needs a confirmation, and No cancels the whole job.
             If PrintDocument1.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages Then
                 Dim res As MsgBoxResult = MsgBox(My.Resources.MSG_PRINT_ALL, MsgBoxStyle.YesNo, oTitle)
-                If res = MsgBoxResult.No Then
-                    If sender IsNot Nothing Then
-                        pdfFile.Dispose()
-                        pdfFile = Nothing
-                    End If
-                    Exit Sub
-                End If
+                If res = MsgBoxResult.No Then Exit Sub
             End If
             document.Cursor = Cursors.WaitCursor
 
@@ -195,10 +187,12 @@ Partial Public Class Form1
 
             LabelItem_Status.Text = My.Resources.STATUS_PRINT
         End If
+        Finally
         If sender IsNot Nothing Then
             pdfFile.Dispose()
             pdfFile = Nothing
         End If
+        End Try
     End Sub
 
     ''' <summary>
