@@ -225,8 +225,8 @@ Partial Public Class Form1
 
                 Dim xmlDoc As New System.Xml.XmlDocument
 
-                ' An empty response shows an error and exits, and the form stays marked changed.
-                If res.Length = 0 Then
+                ' No response or an empty one shows an error and exits, and the form stays marked changed.
+                If res Is Nothing OrElse res.Length = 0 Then
                     MsgBox(My.Resources.MSG_ERR_SERVER1, MsgBoxStyle.OkOnly, oTitle)
                     Cursor.Current = Cursors.Default
                     Exit Sub
@@ -501,7 +501,7 @@ Partial Public Class Form1
                     ' orginal = False. A page whose annotations all have orginal = True and whose
                     ' note is empty is skipped.
                     If ff.all_annotation_cnt(i - 1) > 0 Then
-                        For j = 0 To ff.all_annotation_cnt(i - 1)
+                        For j = 0 To ff.all_annotation_cnt(i - 1) - 1
                             If ff.all_annotation(i - 1, j).orginal = False Then
                                 orginal = True
                                 Exit For
@@ -1311,7 +1311,7 @@ Partial Public Class Form1
             ' A PDF copy is offered only when g_NewPDFasSave is set and either no course is open
             ' or a meeting viewer runs with g_cashe.
             If (g_opencourse = False Or ((g_viewertype = ViewerType.Meeting Or g_viewertype = ViewerType.Meeting_Easy Or g_viewertype = ViewerType.Meeting_SuperEasy) And g_cashe = True)) And g_NewPDFasSave Then
-                If Not ff.PdfDocument1.SecurityManager Is Nothing AndAlso ff.PdfDocument1.SecurityManager.AllowInteractiveEdit Then
+                If Not ff.PdfDocument1.SecurityManager Is Nothing AndAlso Not ff.PdfDocument1.SecurityManager.AllowInteractiveEdit Then
                     MsgBox(My.Resources.MSG_PDF_SAVE_COMMENTERR, MsgBoxStyle.OkOnly, oTitle)
                 Else
                     SaveFileDialog1.Title = My.Resources.SAVEDIALOG1

@@ -280,7 +280,7 @@ Partial Public Class Form1
 
                 fd = Me.ActiveMdiChild
 
-                If (fd.Name = "FormDocument") Then
+                If (fd IsNot Nothing AndAlso fd.Name = "FormDocument") Then
                     form = Me.ActiveMdiChild
                     If (Not form Is Nothing) Then
                         If form.FileName.EndsWith("_whiteshare.pdf") Then

@@ -300,11 +300,11 @@ Partial Public Class Form1
                 LabelItem_Status.Text = My.Resources.Resources.STATUS_REMOTE_INVALID & str_val(0)
                 Return
             End If
-            change_PageNumber(newForm, values(10))
+            change_PageNumber(newForm, values(11))
             g_adminname = Common.DecodeBase64(values(0))
-            If values.Length > 11 Then
-                If newForm.ha_annotation_indexid.ContainsKey(values(11)) Then
-                    annot = newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid(values(11))))
+            If values.Length > 12 Then
+                If newForm.ha_annotation_indexid.ContainsKey(values(12)) Then
+                    annot = newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(CStr(newForm.ha_annotation_indexid(values(12))))
                 End If
             Else
                 annot = findAnnotation(newForm, CDbl(values(1)), CDbl(values(2)), CDbl(values(3)), CDbl(values(4)), O2S.Components.PDFView4NET.Annotations.PDFAnnotationType.Ink)

@@ -240,8 +240,8 @@ Partial Public Class Form1
 
         If str_Split.Length > 24 Then
             newForm.ha_annotation_indexid.Add(str_Split(24), annotStamp.ID)
-        ElseIf str_Split.Length > 21 Then
-            newForm.ha_annotation_indexid.Add(annotStamp.ID, annotStamp.ID)
+        ElseIf str_Split.Length > 22 Then
+            newForm.ha_annotation_indexid.Add(str_Split(22), annotStamp.ID)
         Else
             newForm.ha_annotation_indexid.Add(annotStamp.ID, annotStamp.ID)
         End If
@@ -349,10 +349,10 @@ Partial Public Class Form1
 
         g_adminname = Common.DecodeBase64(str_Split(0))
 
-        If str_Split.Length > 10 Then
+        If str_Split.Length > 15 Then
 
-            If newForm.ha_annotation_indexid.ContainsKey(str_Split(10)) = True Then
-                annotStamp = newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(newForm.ha_annotation_indexid.Item(str_Split(10)))
+            If newForm.ha_annotation_indexid.ContainsKey(str_Split(15)) = True Then
+                annotStamp = newForm.PdfDocument1.Pages(newForm.PdfPageView1.PageNumber).Annotations.FindByID(newForm.ha_annotation_indexid.Item(str_Split(15)))
             End If
         Else
             annotStamp = findAnnotation(newForm, str_Split(1), str_Split(2), str_Split(3), str_Split(4), PDFAnnotationType.Stamp)

@@ -16,6 +16,11 @@ Partial Public Class Form1
     ''' <remarks></remarks>
     Private Sub ButtonItem_Paint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_Paint.Click
         resetButtonItem()
+        ' The drawing is attached to the document that is active when the tool is started.
+        Dim Form = GetFormDocument()
+        If Form Is Nothing Then
+            Return
+        End If
 
         Dim filename As String
         ' The name carries a timestamp to the second, so two paint sessions started within the
@@ -73,8 +78,6 @@ Partial Public Class Form1
 
         ' Paint Save Success
         Dim DlgBox2 As Dialog2    'comment input dialog
-        ' The active MDI child must be a FormDocument, or DirectCast throws.
-        Dim Form = DirectCast(ActiveMdiChild, FormDocument)
         DlgBox2 = New Dialog2
 
         DlgBox2.TextBoxX1.Text = Path.ChangeExtension(filename, ".bmp")
@@ -598,8 +601,8 @@ Partial Public Class Form1
             sendBroadcastMessage("layout_twocolumnleft", Form.PdfFileName)
         End If
         ' The page box is one-based and PageNumber is zero-based, so "3" selects PageNumber 2.
-        ' This line throws if the box does not hold a number.
-        Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
+        ' An emptied box (it holds a number or nothing) leaves the page as it is.
+        If TextBoxItem_currpage.Text <> "" Then Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
     End Sub
 
     Private Sub ButtonItem_Layout1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_Layout1.Click
@@ -617,7 +620,7 @@ Partial Public Class Form1
         If viewer_admin And ButtonItem_Sync.Checked And e IsNot Nothing Then
             sendBroadcastMessage("layout_singlepage", Form.PdfFileName)
         End If
-        Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
+        If TextBoxItem_currpage.Text <> "" Then Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
         ' The zoom slider is synced to the new zoom; CInt rounds a fractional zoom to a whole
         ' percent.
         SliderItem_Zoom.Value = CInt(Form.PdfPageView1.Zoom)
@@ -639,7 +642,7 @@ Partial Public Class Form1
             ' The payload is the zoom mode, a comma, then the file name.
             sendBroadcastMessage("control-zoommode", PAGE_ZOOM & "," & Form.PdfFileName)
         End If
-        Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
+        If TextBoxItem_currpage.Text <> "" Then Form.PdfPageView1.PageNumber = CInt(TextBoxItem_currpage.Text) - 1
     End Sub
 
 

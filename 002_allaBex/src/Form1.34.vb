@@ -132,13 +132,13 @@ Partial Public Class Form1
             img = System.Drawing.Image.FromFile(pic_filename)
 
             ' BMP files are converted to PNG in the capture folder. The converted copy is then
-            ' loaded in place of the original.
+            ' loaded, and kept as the picture's file, in place of the original.
             If IO.Path.GetExtension(pic_filename).ToLower = ".bmp" Then
                 img.Save(g_screencapturepath + IO.Path.GetFileNameWithoutExtension(pic_filename) + ".png", System.Drawing.Imaging.ImageFormat.Png)
                 ' Image.FromFile keeps the file open until disposed, so the image is released
                 ' before it is reloaded.
                 img.Dispose()
-                pic_filename = IO.Path.ChangeExtension(pic_filename, ".png")
+                pic_filename = g_screencapturepath + IO.Path.GetFileNameWithoutExtension(pic_filename) + ".png"
                 img = System.Drawing.Image.FromFile(g_screencapturepath + IO.Path.GetFileName(pic_filename))
             Else
                 Dim new_extension As String = IO.Path.GetExtension(pic_filename).ToLower
@@ -147,7 +147,7 @@ Partial Public Class Form1
                 If IO.Path.GetExtension(pic_filename) <> new_extension Then
                     img.Save(g_screencapturepath + IO.Path.GetFileNameWithoutExtension(pic_filename) + new_extension)
                     img.Dispose()
-                    pic_filename = IO.Path.ChangeExtension(pic_filename, new_extension)
+                    pic_filename = g_screencapturepath + IO.Path.GetFileNameWithoutExtension(pic_filename) + new_extension
                     img = System.Drawing.Image.FromFile(g_screencapturepath + IO.Path.GetFileName(pic_filename))
                 End If
 
@@ -182,7 +182,7 @@ Partial Public Class Form1
             Dim annotationScreenLocation As New Rectangle(0, 0, 0, 0)
             annotationScreenLocation.Y = newForm.mouse_down_y
 
-            annotationScreenLocation.X = newForm.mouse_down_y
+            annotationScreenLocation.X = newForm.mouse_down_x
             annotationScreenLocation.Width = img.Width
             annotationScreenLocation.Height = img.Height
 
@@ -280,7 +280,7 @@ Partial Public Class Form1
             Dim annotationScreenLocation As New Rectangle(0, 0, 0, 0)
             annotationScreenLocation.Y = newForm.mouse_down_y
 
-            annotationScreenLocation.X = newForm.mouse_down_y
+            annotationScreenLocation.X = newForm.mouse_down_x
             ' Video stamps use a fixed 320x240 screen box, whatever the video's own size.
             annotationScreenLocation.Width = 320
             annotationScreenLocation.Height = 240

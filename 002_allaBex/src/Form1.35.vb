@@ -351,9 +351,9 @@ Partial Public Class Form1
 
             ' 各カテゴリの情報に分解 (|で区切られている)
             arrData = szResult.Split("|"c)
-            ' The reply is expected as "elapsed|cost". A reply without a "|" makes arrData(1)
-            ' throw, and the timer then stays off.
-            LabelItem_MeetingStatus.Text = My.Resources.TEXT_HAED_ELAPSE & arrData(0) & " " & My.Resources.TEXT_HEAD_COST & My.Resources.TEXT_CURENCY & arrData(1)
+            ' The reply is expected as "elapsed|cost". A reply without a "|" leaves the status
+            ' as it is, and the timer goes on.
+            If arrData.Length > 1 Then LabelItem_MeetingStatus.Text = My.Resources.TEXT_HAED_ELAPSE & arrData(0) & " " & My.Resources.TEXT_HEAD_COST & My.Resources.TEXT_CURENCY & arrData(1)
             Timer3.Enabled = True
 
         End If

@@ -320,13 +320,18 @@ Partial Public Class Form1
                                                 End If
                                             End If
                                         Catch ex As WebException
+                                            ' A failed download is reported, its empty course folder
+                                            ' removed, and the course is not opened (the handler below
+                                            ' takes the rethrown exception).
+                                            MsgBox(My.Resources.MSG_ERR_SERVER1, MsgBoxStyle.OkOnly, oTitle)
+                                            System.IO.Directory.Delete(g_ekitpath & g_courseid, True)
+                                            Throw
                                         End Try
                                     End If
 
                                     Windows.Forms.Application.DoEvents()
-                                    ' The manifest is read from <kit path><id>\<id>.xml. This
-                                    ' runs whether or not the download above succeeded,
-                                    ' including after a swallowed WebException.
+                                    ' The manifest is read from <kit path><id>\<id>.xml, after a
+                                    ' download that succeeded or none.
                                     Dim xmlrd As New XmlTextReader(g_ekitpath & g_courseid & "\" & g_courseid & ".xml")
                                     ' No resolver is set, so the local manifest cannot pull in
                                     ' external resources while it is read.

@@ -108,7 +108,7 @@ Partial Public Class Form1
                     If pdfname_inside AndAlso Not g_pdffiles.Contains(pdfname) Then
                         g_pdffiles.Add(pdfname)
                         g_titles.Add(pdftitle)
-                        zip_defaults_array(pdf_index) = pdfzip
+                        zip_defaults_array(g_pdffiles.Count - 1) = pdfzip
                     End If
                     pdf_index += 1
                 End If
@@ -154,7 +154,7 @@ Partial Public Class Form1
             If (IO.File.Exists(pdfCashFile)) Then
                 Dim diff As Integer
                 Dim CashCreationTime As DateTime = IO.File.GetLastWriteTime(pdfCashFile)
-                diff = DateDiff(DateInterval.Day, Now(), CashCreationTime)
+                diff = DateDiff(DateInterval.Day, CashCreationTime, Now())
                 If diff <= CInt(localcash) Then
                     nocash_flag = False
                     If Path.GetExtension(pdfCashFile) = ".cash" Then

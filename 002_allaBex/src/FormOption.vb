@@ -39,6 +39,26 @@ Partial Public Class FormOption
             End If
         End If
 
+        ' The folders entered must exist, before any setting is written.
+        If (System.IO.Directory.Exists(TextBoxDropDown_WorkPath.Text) = False) Then
+            MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
+            TabControl1.SelectedTab = TabItem1
+            TextBoxDropDown_WorkPath.Focus()
+            Return
+        End If
+        If (TextBoxDropDown_SavePath.Text <> "" AndAlso System.IO.Directory.Exists(TextBoxDropDown_SavePath.Text) = False) Then
+            MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
+            TabControl1.SelectedTab = TabItem1
+            TextBoxDropDown_SavePath.Focus()
+            Return
+        End If
+        If (TextBoxDropDown_ImgPath.Text <> "" AndAlso System.IO.Directory.Exists(TextBoxDropDown_ImgPath.Text) = False) Then
+            MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
+            TabControl1.SelectedTab = TabItem1
+            TextBoxDropDown_ImgPath.Focus()
+            Return
+        End If
+
         '
         '       プロキシ　設定
         '
@@ -158,21 +178,14 @@ Partial Public Class FormOption
             frmForm1.g_BackToWindowsStart = False
         End If
 
-        ' The folder checks run after many settings have already been written to the registry and
-        ' to frmForm1. A missing folder returns here with those earlier values kept.
+        ' The folders were checked above, before any setting was written.
         If (TextBoxDropDown_WorkPath.Text <> "") Then
             ' A trailing backslash is added so paths can be joined directly: "C:\Work" becomes
-            ' "C:\Work\". The frmForm1 field is assigned before the existence check.
+            ' "C:\Work\".
             If (TextBoxDropDown_WorkPath.Text.EndsWith("\") = False) Then
                 frmForm1.g_ekitpath = TextBoxDropDown_WorkPath.Text & "\"
             Else
                 frmForm1.g_ekitpath = TextBoxDropDown_WorkPath.Text
-            End If
-            If (System.IO.Directory.Exists(frmForm1.g_ekitpath) = False) Then
-                MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
-                TabControl1.SelectedTab = TabItem1
-                TextBoxDropDown_WorkPath.Focus()
-                Return
             End If
             regkeyV2.SetValue("eKitPath", frmForm1.g_ekitpath)
         End If
@@ -183,12 +196,6 @@ Partial Public Class FormOption
             Else
                 frmForm1.g_savepath = TextBoxDropDown_SavePath.Text
             End If
-            If (System.IO.Directory.Exists(frmForm1.g_savepath) = False) Then
-                MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
-                TabControl1.SelectedTab = TabItem1
-                TextBoxDropDown_SavePath.Focus()
-                Return
-            End If
             regkeyV2.SetValue("savePath", frmForm1.g_savepath)
         End If
 
@@ -198,12 +205,6 @@ Partial Public Class FormOption
                 frmForm1.g_screencapturepath = TextBoxDropDown_ImgPath.Text & IO.Path.DirectorySeparatorChar
             Else
                 frmForm1.g_screencapturepath = TextBoxDropDown_ImgPath.Text
-            End If
-            If (System.IO.Directory.Exists(frmForm1.g_screencapturepath) = False) Then
-                MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
-                TabControl1.SelectedTab = TabItem1
-                TextBoxDropDown_ImgPath.Focus()
-                Return
             End If
             regkeyV2.SetValue("ScreenCapturePath", frmForm1.g_screencapturepath)
         End If

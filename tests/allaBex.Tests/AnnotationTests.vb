@@ -150,8 +150,13 @@ Public Class AnnotationTests
     End Sub
 
     ' Opens the PDF as the program opens a course document (g_filename etc. and ButtonItem_New_Click).
-    Private Shared Function Open(f As Form1, pdf As String) As FormDocument
+    Private Shared Function Open(f As Form1, pdf As String, Optional protect As Action(Of PdfSharp.Pdf.Security.PdfSecuritySettings) = Nothing) As FormDocument
         File.Copy(Path.Combine(RepoRoot, "stubs/server/data/docs/C100/intro.pdf"), pdf, True)
+        If protect IsNot Nothing Then
+            Dim p = PdfSharp.Pdf.IO.PdfReader.Open(pdf, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Modify)
+            protect(p.SecuritySettings)
+            p.Save(pdf)
+        End If
         f.g_filename = pdf : f.g_title = Path.GetFileName(pdf) : f.g_pdf_filename = Path.GetFileName(pdf)
         f.ButtonItem_New_Click(Nothing, Nothing)
         Return f.GetFormDocument()
@@ -432,6 +437,12 @@ Public Class AnnotationTests
                       Menu(d, 302, 298, d.ToolStripMenuItem_Preview)
                       Assert.Equal(New Size(800, 600), shown)
                       Assert.Equal(Color.Red.ToArgb(), seen.GetPixel(0, 0).ToArgb())
+                      ' With no document open the paint program is not started.
+                      d.DocumentChange = False
+                      d.Close()
+                      Dim bitmaps = Directory.GetFiles(f.g_screencapturepath, "file*.bmp")
+                      f.ButtonItem_Paint.PerformClick()
+                      Assert.Equal(bitmaps, Directory.GetFiles(f.g_screencapturepath, "file*.bmp"))
                   End Sub)
     End Sub
 
@@ -573,7 +584,7 @@ Public Class AnnotationTests
     End Sub
 
     ' With "save as a new PDF" on, Save also writes a copy of the PDF with its annotations, protected by an
-    ' owner password and keeping the document's permissions.
+    ' owner password and keeping the permissions of the (protected, annotations allowed) document.
     <Fact>
     Public Sub SaveAPdfCopy()
         Dim pdf As String = Path.Combine(Path.GetTempPath(), "annot" & Guid.NewGuid().ToString("N") & ".pdf")
@@ -581,7 +592,10 @@ Public Class AnnotationTests
         Try
             InDocumentMode(Sub(f)
                                Answer(Of DialogLogin)(Sub(l) l.Close())
-                               Dim d = Open(f, pdf)
+                               Dim d = Open(f, pdf, Sub(s)
+                                                        s.OwnerPassword = "owner"
+                                                        s.PermitExtractContent = False
+                                                    End Sub)
                                f.ButtonItem_Rectangle.PerformClick()
                                Drag(d, 100, 700, 200, 650)
                                f.g_NewPDFasSave = True
@@ -595,6 +609,7 @@ Public Class AnnotationTests
             Dim saved As New PDFDocument()
             saved.FilePath = copy
             Assert.True(saved.SecurityManager.AllowPrint)
+            Assert.False(saved.SecurityManager.AllowExtractContent)
             Assert.IsType(Of PDFRectangleAnnotation)(saved.Pages(0).Annotations.Last())
         Finally
             For Each x In {pdf, copy, Path.ChangeExtension(pdf, ".xml")}

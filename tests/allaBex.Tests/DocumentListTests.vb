@@ -329,6 +329,25 @@ Public Class DocumentListTests
                     Assert.Equal("Algebra basics", f.g_coursename)
                     Assert.False(Directory.Exists(Path.Combine(Kits, "C100")))
                 End Sub)
+        ' A download that fails (the server cannot read the course) is reported; nothing opens, and no empty folder
+        ' is left to pass for the course later.
+        Dim listing = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "docs", "C100.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(listing))
+        File.WriteAllText(listing, "<telnoNor_Course")
+        Try
+            Session({}, Served("green_option,1"),
+                    Sub()
+                        LoginAlice()
+                        PickRow(Function(r) r.Text = "C100")
+                        AnswerMsg(R.MSG_ERR_SERVER1, DialogResult.OK)
+                    End Sub,
+                    Sub(f)
+                        Assert.Empty(Tabs(f))
+                        Assert.False(Directory.Exists(Path.Combine(Kits, "C100")))
+                    End Sub)
+        Finally
+            File.Delete(listing)
+        End Try
     End Sub
 
     ' Without a login the kits in the local kit folder are listed; the chosen one opens, a document with an

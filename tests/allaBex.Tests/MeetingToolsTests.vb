@@ -295,11 +295,19 @@ Public Class MeetingToolsTests
     <Fact>
     Public Sub MinutesAreSavedThenSharedAsPdf()
         Dim q = "<XMLData><UserID>t1</UserID><CourseID>C100</CourseID><FileName>C100_Minutes.xml</FileName></XMLData>"
+        Dim blocked = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "server", "xml", "_t1", "_C100", "_C100_Minutes.xml")
         Using w As New Client
             Try
                 InCourse("teacher", "teach1", Sub(f)
                                                   Dim m = Minutes(f)
                                                   Assert.True(m.ButtonX8.Visible)
+                                                  ' When the server fails to store them, the error is shown and the minutes stay unsaved.
+                                                  Directory.CreateDirectory(blocked)
+                                                  Confirm()
+                                                  Confirm()
+                                                  m.ButtonX8.PerformClick()
+                                                  Assert.True(f.ButtonItem_QuickSave.Enabled)
+                                                  Directory.Delete(blocked)
                                                   Confirm()
                                                   m.ButtonX8.PerformClick()
                                                   Assert.False(f.ButtonItem_QuickSave.Enabled)
@@ -316,6 +324,7 @@ Public Class MeetingToolsTests
             Finally
                 ' The course as it was for later sessions: the shared PDF removed, the saved minutes emptied (a course
                 ' opens saved minutes only when they are longer than five characters).
+                If Directory.Exists(blocked) Then Directory.Delete(blocked)
                 w.UploadValues(ServerUrl & "/removeDoc.php", New Specialized.NameValueCollection From {{"loginid", "teacher"}, {"password", "teach1"}, {"eventid", "C100"}, {"files", "C100_shareminutes.pdf"}})
                 w.UploadValues(ServerUrl & "/RestViewer.php?mode=save", New Specialized.NameValueCollection From {{"xml", q}, {"xmldata", "-"}})
             End Try

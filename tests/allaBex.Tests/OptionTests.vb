@@ -50,6 +50,15 @@ Public Class OptionTests
                      Assert.Equal("DOM", frm.TextBoxX_WindowsDomain.Text)
                      frm.Button1.PerformClick()
                      frm.Dispose()
+                     ' A work folder that does not exist is refused before anything is kept (the dialog is then cancelled).
+                     frm = New FormOption With {.frmForm1 = f1}
+                     frm.Show()
+                     frm.CheckBoxX_PageView.Checked = False
+                     frm.TextBoxDropDown_WorkPath.Text = Path.Combine(dir, "missing")
+                     Answer(Of Form)(Sub(m) m.Close(), Function(m) m.GetType().Name = "MessageBoxForm")
+                     frm.Button1.PerformClick()
+                     frm.Dispose()
+                     Assert.Equal(dir & "\", f1.g_ekitpath)
                      f1.Dispose()
 
                      Answer(Of DialogServer)(Sub(d)

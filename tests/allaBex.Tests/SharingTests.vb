@@ -219,6 +219,15 @@ Public Class SharingTests
                                     Finally
                                         Server("/removeDoc.php", "loginid=teacher&password=teach1&eventid=C100&files=added.pdf")
                                     End Try
+                                    ' Also with no window open.
+                                    For Each d In f.MdiChildren.OfType(Of FormDocument)()
+                                        d.DocumentChange = False
+                                        d.Close()
+                                    Next
+                                    Click(f, f.ButtonItem_Sync)
+                                    Assert.True(f.ButtonItem_Sync.Checked)
+                                    Post("control-syncoff,r1,")
+                                    Assert.True(Seen(Function() Not f.ButtonItem_Sync.Checked))
                                 End Sub)
     End Sub
 
@@ -237,6 +246,11 @@ Public Class SharingTests
             Assert.Equal("OK", Encoding.ASCII.GetString(r))
         End Using
     End Sub
+
+    ' The annotations that the presenter changes in the properties dialog.
+    Private Shared Function Edited(a As PDFAnnotation) As Boolean
+        Return TypeOf a Is PDFTextMarkupAnnotation OrElse TypeOf a Is PDFInkAnnotation OrElse TypeOf a Is PDFFreeTextAnnotation
+    End Function
 
     ' What a presenter's program sends of each annotation type it sends (also through uploads and a long ink
     ' stroke through a file), of changes made in the properties dialog and of a deletion reaches a participant's page.
@@ -271,7 +285,7 @@ Public Class SharingTests
                                           If a Is video Then d.ha_annotation.Add(a.ID, cap & "clip.mp4")
                                           f.AfterAnnotationAdd(d.PdfPageView1, CType(Activator.CreateInstance(GetType(AfterAnnotationAddEventArgs), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {a}, Nothing), AfterAnnotationAddEventArgs), d)
                                       Next
-                                      For Each a In made.Where(Function(x) TypeOf x Is PDFTextMarkupAnnotation)
+                                      For Each a In made.Where(Function(x) Edited(x))
                                           Answer(Of Form2)(Sub(m)
                                                                m.TextBox_Contents.Text = "changed"
                                                                m.DialogResult = DialogResult.OK
@@ -289,7 +303,7 @@ Public Class SharingTests
                                         Post(m)
                                     Next
                                     Dim page = Function() f.GetFormDocument().PdfDocument1.Pages(0).Annotations
-                                    Seen(Function() page().Count = made.Count - 1 AndAlso page().OfType(Of PDFTextMarkupAnnotation).All(Function(a) a.Contents = "changed"))
+                                    Seen(Function() page().Count = made.Count - 1 AndAlso page().Select(Function(a) a.Contents).SequenceEqual(made.Skip(1).Select(Function(a) If(Edited(a), "changed", a.Contents))))
                                     got = page().ToArray()
                                     ' The video that came with a stamp is played from the capture folder on a double-click.
                                     Dim d = f.GetFormDocument()
@@ -301,7 +315,7 @@ Public Class SharingTests
                                 End Sub)
         ' Free text is shown as a text stamp, as the program makes its own.
         Assert.Equal(made.Skip(1).Select(Function(a) If(a.Type = PDFAnnotationType.FreeText, PDFAnnotationType.Stamp, a.Type)), got.Select(Function(a) a.Type))
-        Assert.Equal(made.Skip(1).Select(Function(a) If(TypeOf a Is PDFTextMarkupAnnotation, "changed", a.Contents)), got.Select(Function(a) a.Contents))
+        Assert.Equal(made.Skip(1).Select(Function(a) If(Edited(a), "changed", a.Contents)), got.Select(Function(a) a.Contents))
         Assert.Equal(made.Skip(1).Select(Function(a) a.PDFRectangle.LLX), got.Select(Function(a) a.PDFRectangle.LLX))
     End Sub
 

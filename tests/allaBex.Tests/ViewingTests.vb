@@ -170,6 +170,11 @@ Public Class ViewingTests
                           Assert.Equal(PDFPageDisplayLayout.TwoColumnLeft, v.PageDisplayLayout)
                           Assert.Equal(Shown(v, 0).Top, Shown(v, 1).Top)
                           Assert.Equal(Math.Round(d.fitWidth_zoom / 2), Math.Round(v.Zoom))
+                          ' With the page box emptied, a layout keeps the page shown.
+                          f.TextBoxItem_currpage.Text = ""
+                          Click(f, "MetroTabItem_Home")
+                          f.ButtonItem_Layout1.PerformClick()
+                          Assert.Equal(PDFPageDisplayLayout.SinglePage, v.PageDisplayLayout)
                       End Sub, MakePdf("wide.pdf", 2, 960, 540))
     End Sub
 
