@@ -67,8 +67,8 @@ Public Class DialogCourse
         If Not DateTimeInput_Start.Text = "" Then
             ' Dates are compared as strings. That orders them correctly only because year, month
             ' and day have fixed widths here, e.g. "2024/03/09" < "2024/03/10". Stored course
-            ' dates must use the same format, and "/" is the current culture's date separator.
-            day = DateTimeInput_Start.Value.ToString("yyyy/MM/dd")
+            ' dates must use the same format, "/" whatever the culture.
+            day = DateTimeInput_Start.Value.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
         End If
 
         AdvTree1.Nodes.Clear()
@@ -122,7 +122,7 @@ Public Class DialogCourse
                 ' The three tests exclude each other, so each entry lands in exactly one group. A
                 ' group is added to the tree only with its first entry, so empty groups never
                 ' show.
-                If tbl_coursedate(i) < Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) < Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_pastday.Nodes.Add(course_node)
                     node_pastday.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_pastday) = False Then
@@ -130,7 +130,7 @@ Public Class DialogCourse
                     End If
                 End If
 
-                If tbl_coursedate(i) = Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) = Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_today.Nodes.Add(course_node)
                     node_today.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_today) = False Then
@@ -138,7 +138,7 @@ Public Class DialogCourse
                     End If
                 End If
 
-                If tbl_coursedate(i) > Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) > Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_weekday.Nodes.Add(course_node)
                     node_weekday.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_weekday) = False Then
@@ -165,7 +165,7 @@ Public Class DialogCourse
         Dim node_weekday As Node
 
         If Not DateTimeInput_Start.Text = "" Then
-            day = DateTimeInput_Start.Value.ToString("yyyy/MM/dd")
+            day = DateTimeInput_Start.Value.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
         End If
 
         AdvTree1.Nodes.Clear()
@@ -210,7 +210,7 @@ Public Class DialogCourse
                 course_node.Cells.Add(New Cell(tbl_coursename(i)))
                 [cdate] = Date.Parse(tbl_coursedate(i))
                 course_node.Cells.Add(New Cell([cdate].ToShortDateString & " " & tbl_coursestart(i) & My.Resources.TEXT_FROM & tbl_courseend(i)))
-                If tbl_coursedate(i) < Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) < Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_pastday.Nodes.Add(course_node)
                     node_pastday.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_pastday) = False Then
@@ -218,7 +218,7 @@ Public Class DialogCourse
                     End If
                 End If
 
-                If tbl_coursedate(i) = Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) = Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_today.Nodes.Add(course_node)
                     node_today.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_today) = False Then
@@ -226,7 +226,7 @@ Public Class DialogCourse
                     End If
                 End If
 
-                If tbl_coursedate(i) > Now().ToString("yyyy/MM/dd") Then
+                If tbl_coursedate(i) > Now().ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                     node_weekday.Nodes.Add(course_node)
                     node_weekday.ExpandAll()
                     If AdvTree1.Nodes.Contains(node_weekday) = False Then

@@ -60,7 +60,7 @@ Public Class DialogLesson
         For cnt As Integer = 1 To tbl_cnt
             ' The dates are compared as text, which orders correctly only while every value uses
             ' the zero-padded yyyy/MM/dd form.
-            If (SuperTabStrip1.SelectedTab.Text = tbl_category(cnt)) And (tbl_coursedate(cnt) <= Now.ToString("yyyy/MM/dd")) And (tbl_coursedateend(cnt) >= Now.ToString("yyyy/MM/dd")) Then
+            If (SuperTabStrip1.SelectedTab.Text = tbl_category(cnt)) And (tbl_coursedate(cnt) <= Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) And (tbl_coursedateend(cnt) >= Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) Then
                 'サムネイル画像取得
                 Dim file_nm As String = ""
                 If frmForm1.g_servertype = 2 Then

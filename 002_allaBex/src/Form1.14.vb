@@ -1445,8 +1445,11 @@ Partial Public Class Form1
 
                 res = HTTPSend_PostData(geturl, post, -1)
 
-                ' With no response, the local copy is made and the document stays marked changed.
+                ' With no response, an error is shown, the local copy is made and the document stays
+                ' marked changed.
                 If res Is Nothing Then
+                    MsgBox(My.Resources.MSG_ERR_SERVER1, MsgBoxStyle.OkOnly, oTitle)
+                    Cursor.Current = Cursors.Default
                     If xmlfile <> g_ekitpath & System.IO.Path.GetFileNameWithoutExtension(attdocname) & ".xml" And Not g_greenoption Then
                         System.IO.File.Copy(xmlfile, g_ekitpath & System.IO.Path.GetFileNameWithoutExtension(attdocname) & ".xml", True)
                     End If

@@ -53,6 +53,10 @@ Partial Public Class Form1
         Dim bResult As Byte() = Nothing
         Try
             bResult = wc.UploadValues(URL, data)
+        Catch ex As System.Net.WebException
+            ' With no answer there is no saved copy to confirm; the upload that follows reports the
+            ' server.
+            Return True
         Finally
             wc.Dispose()
         End Try

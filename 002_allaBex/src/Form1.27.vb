@@ -780,6 +780,7 @@ Partial Public Class Form1
     ''' <remarks></remarks>
     Private Sub ButtonItem_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItem_Close.Click
         ButtonItem_Menu.ClosePopup()
+        If Me.ActiveMdiChild Is Nothing Then Exit Sub
         If Me.ActiveMdiChild.Name = "FormMinutes" Then
             Me.ActiveMdiChild.Close()
             ' The FormMinutes child is closed before its tab is removed, while for a document the

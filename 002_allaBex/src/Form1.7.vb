@@ -348,14 +348,13 @@ Partial Public Class Form1
                             End If
 
 
-                            ' The "/" in "yyyy/MM/dd" is replaced by the current culture's date
-                            ' separator, so the server's date strings must use that same separator
-                            ' and zero padding. Only then does string comparison follow date
-                            ' order, as in "2/01" sorting before "10/01" only when written
-                            ' "02/01".
+                            ' Today is written as "yyyy/MM/dd" whatever the culture, so the server's
+                            ' date strings must use that same separator and zero padding. Only then
+                            ' does string comparison follow date order, as in "2/01" sorting before
+                            ' "10/01" only when written "02/01".
                             If frm2.SuperTabStrip1.Tabs(0).Tag = frm2.tbl_category(frm2.tbl_cnt) _
-                            And frm2.tbl_coursedate(frm2.tbl_cnt) <= Now.ToString("yyyy/MM/dd") _
-                            And frm2.tbl_coursedateend(frm2.tbl_cnt) >= Now.ToString("yyyy/MM/dd") _
+                            And frm2.tbl_coursedate(frm2.tbl_cnt) <= Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) _
+                            And frm2.tbl_coursedateend(frm2.tbl_cnt) >= Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) _
                             Then
 
                                 Dim sim2 As String
@@ -543,7 +542,7 @@ Partial Public Class Form1
 
 
                                 '指定された日付かチェック
-                                If frm2.tbl_coursedate(frm2.tbl_cnt) >= Now.ToString("yyyy/MM/dd") Then
+                                If frm2.tbl_coursedate(frm2.tbl_cnt) >= Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
 
                                     Dim wnode As New DevComponents.AdvTree.Node
                                     wnode.Style = frm2.ElementStyle1
@@ -552,7 +551,7 @@ Partial Public Class Form1
                                     wnode.Cells.Add(New DevComponents.AdvTree.Cell(g_coursename))
                                     wnode.Cells.Add(New DevComponents.AdvTree.Cell(frm2.tbl_coursedate(frm2.tbl_cnt) + " " + frm2.tbl_coursestart(frm2.tbl_cnt) + My.Resources.TEXT_FROM + frm2.tbl_courseend(frm2.tbl_cnt)))
 
-                                    If frm2.tbl_coursedate(frm2.tbl_cnt) = Now.ToString("yyyy/MM/dd") Then
+                                    If frm2.tbl_coursedate(frm2.tbl_cnt) = Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                                         tNode.Nodes.Add(wnode)
                                         tNode.ExpandAll()
                                         If frm2.AdvTree1.Nodes.Contains(tNode) = False Then
@@ -561,7 +560,7 @@ Partial Public Class Form1
 
                                     End If
 
-                                    If frm2.tbl_coursedate(frm2.tbl_cnt) > Now.ToString("yyyy/MM/dd") Then
+                                    If frm2.tbl_coursedate(frm2.tbl_cnt) > Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) Then
                                         fNode.Nodes.Add(wnode)
                                         fNode.ExpandAll()
                                         If frm2.AdvTree1.Nodes.Contains(fNode) = False Then

@@ -520,9 +520,10 @@ Public Class AnnotationTests
 
     ' In a meeting: Save stores the document's annotations and page notes on the server; when the course is
     ' joined again they come back the same (user dave, a participant: no other test sees his saves or messages).
+    ' While the server cannot be reached, Save says so and the document stays changed.
     <Fact>
     Public Sub SavedAnnotationsAndNotesComeBackFromTheServer()
-        Dim saved As String() = Nothing, note As String = "note " & Guid.NewGuid().ToString("N"), p As Integer
+        Dim saved As String() = Nothing, note As String = "note " & Guid.NewGuid().ToString("N"), p As Integer, said As Object = Nothing
         InMeeting(Sub(f, d)
                       ClickItem(f.ButtonItem_Right)
                       p = d.PdfPageView1.PageNumber
@@ -538,6 +539,18 @@ Public Class AnnotationTests
                       Key(d.txtlbl, Keys.Escape)
                       ClickItem(f.ButtonItem_Note)
                       d.RichTextBox1.Text = note
+                      Dim url = f.server_URL, closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
+                      closed.Start()
+                      f.server_URL = "http://127.0.0.1:" & CType(closed.LocalEndpoint, IPEndPoint).Port
+                      closed.Stop()
+                      Answer(Of Form)(Sub(m)
+                                          said = m.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)
+                                          m.Close()
+                                      End Sub, Function(m) m.GetType().Name = "MessageBoxForm")
+                      Press(f, "ButtonItem_QuickSave")
+                      Assert.Equal(Global.allaBex.My.Resources.MSG_ERR_SERVER1, said)
+                      Assert.True(d.DocumentChange)
+                      f.server_URL = url
                       AnswerBox(DialogResult.Yes)
                       Press(f, "ButtonItem_QuickSave")
                       Assert.False(d.DocumentChange)

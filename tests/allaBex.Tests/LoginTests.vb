@@ -76,6 +76,18 @@ Public Class LoginTests
         Return c.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
     End Function
 
+    ' Runs body in a culture whose date separator is not "/" (German: "."); the UI thread's work that body hands it
+    ' (OnUi) runs in the culture of its caller.
+    Private Shared Sub InGerman(body As Action)
+        Dim before = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            body()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
     ' The courses a DialogCourse shows (rows under the day groups).
     Private Shared Function Courses(d As DialogCourse) As String()
         Return Nodes(d.AdvTree1.Nodes).Where(Function(n) n.Tag IsNot Nothing).Select(Function(n) n.Text).ToArray()
@@ -278,13 +290,13 @@ Public Class LoginTests
         Assert.Equal(ServerUrl & "/regist.html", File.ReadAllText(got).Trim())
     End Sub
 
-    ' Course/meeting mode: DialogCourse lists today's and later courses and filters them by room and by date; the
-    ' course opened becomes the program's course and room.
+    ' Course/meeting mode: DialogCourse lists today's and later courses and filters them by room and by date (also
+    ' where the date separator is not "/"); the course opened becomes the program's course and room.
     <Fact>
     Public Sub CourseListFiltersByRoomAndDate()
         WriteConfig("OpenCourse,1", "startpage_url,")
-        Dim all, byRoom, byDate As String()
-        Dim main = Run(Sub()
+        Dim all, byRoom, byDate, today As String(), main As Form1 = Nothing
+        InGerman(Sub() main = Run(Sub()
                            PickServer(0)
                            Login1("alice", "alice1")
                            Answer(Of DialogCourse)(Sub(d)
@@ -294,41 +306,44 @@ Public Class LoginTests
                                                        d.DateTimeInput_Start.Value = Date.Today.AddDays(1)
                                                        byDate = Courses(d)
                                                        d.DateTimeInput_Start.Value = Date.Today
+                                                       today = d.AdvTree1.Nodes.Cast(Of DevComponents.AdvTree.Node).Where(Function(n) n.Text = R.TEXT_TODAY).SelectMany(Function(n) n.Nodes.Cast(Of DevComponents.AdvTree.Node)).Select(Function(n) n.Text).ToArray()
                                                        d.AdvTree1.SelectedNode = Nodes(d.AdvTree1.Nodes).First(Function(n) n.Text = "C100")
                                                        d.ButtonX2.PerformClick()
                                                    End Sub)
-                       End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
+                       End Sub, Function(f) f.ButtonItem_httpstatus.Visible))
         Assert.Equal({"C100", "C200"}, all)
         Assert.Equal({"C100"}, byRoom)
         Assert.Empty(byDate)
+        Assert.Equal({"C100"}, today)
         Assert.Equal("C100", main.g_courseid)
         Assert.Equal("r1", main.my_room)
     End Sub
 
     ' Lesson mode: DialogLesson shows the lessons running today of the first category with their thumbnails from
-    ' getImage.php; a click on another category's tab shows that category's (none today), a click back the first
-    ' ones again; a double-click opens the lesson.
+    ' getImage.php (also where the date separator is not "/"); a click on another category's tab shows that
+    ' category's (none today), a click back the first ones again; a double-click opens the lesson.
     <Fact>
     Public Sub LessonListShowsThumbnailsAndOpensTheLesson()
         WriteConfig("OpenCourse,1", "startpage_url,")
-        Dim lessons, tabs, other, back As String(), pics As Integer(), thumb As Drawing.Size
+        Dim lessons, tabs, other, back As String(), pics As Integer(), thumb As Drawing.Size, main As Form1 = Nothing
         Dim shown = Function(d As DialogLesson) d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
-        Dim main = Run(Sub()
+        InGerman(Sub() main = Run(Sub()
                            PickServer(1)
                            Login1("alice", "alice1")
                            Answer(Of DialogLesson)(Sub(d)
                                                        lessons = shown(d)
                                                        tabs = d.SuperTabStrip1.Tabs.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(t) t.Text).ToArray()
                                                        pics = d.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray()
-                                                       thumb = d.ImageList1.Images(0).Size
                                                        d.SuperTabStrip1.SelectedTabIndex = 1
                                                        other = shown(d)
                                                        d.SuperTabStrip1.SelectedTabIndex = 0
                                                        back = shown(d)
+                                                       If back.Length = 0 Then d.Close() : Return ' none to open (the asserts below fail)
+                                                       thumb = d.ImageList1.Images(0).Size
                                                        d.ListViewEx1.Items(0).Selected = True
                                                        Raise(d.ListViewEx1, "DoubleClick")
                                                    End Sub)
-                       End Sub, Function(f) f.ButtonItem_httpstatus.Visible)
+                       End Sub, Function(f) f.ButtonItem_httpstatus.Visible))
         Assert.Equal({"Algebra basics"}, lessons)
         Assert.Equal({"Math", "Meeting"}, tabs)
         Assert.Equal({0}, pics)
