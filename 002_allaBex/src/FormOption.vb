@@ -40,7 +40,7 @@ Partial Public Class FormOption
         End If
 
         ' The folders entered must exist, before any setting is written.
-        If (System.IO.Directory.Exists(TextBoxDropDown_WorkPath.Text) = False) Then
+        If (TextBoxDropDown_WorkPath.Text <> "" AndAlso System.IO.Directory.Exists(TextBoxDropDown_WorkPath.Text) = False) Then
             MsgBox(My.Resources.MSG_ERR_NOTFOUND_FOLDER, , frmForm1.oTitle)
             TabControl1.SelectedTab = TabItem1
             TextBoxDropDown_WorkPath.Focus()
